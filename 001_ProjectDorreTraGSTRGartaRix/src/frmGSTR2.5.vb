@@ -1,0 +1,244 @@
+Imports System.Data
+Imports System.IO
+Imports Newtonsoft.Json
+Imports Newtonsoft.Json.Linq
+Imports System.Data.SqlClient
+Partial Public Class frmGSTR2
+    Inherits System.Windows.Forms.Form
+
+#Region "Invoice Detail related Codes"
+    Private Sub cmbHSN_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbHSN.SelectedIndexChanged
+        mHSNno = cmbHSN.SelectedItem.ToString
+    End Sub
+
+    Private Sub btnCancel_Click(sender As System.Object, e As System.EventArgs)
+        gbFind.Visible = False : GridInvoice.Focus()
+    End Sub
+
+    Private Sub btnFindOk_Click(sender As System.Object, e As System.EventArgs)
+        mFindNext = False : SearchGrid()
+    End Sub
+    Private m As Integer
+
+    Sub SearchGrid()
+        Dim G As Integer
+        ' The search starts again from the top when the text has changed or Find Next was not
+        ' requested. Otherwise it resumes after row m.
+        If n <> Trim(txtFind.Text) Then mFindNext = False
+        If mFindNext = False Then n = Trim(txtFind.Text)
+        If mFindNext = False Then m = -1
+        If Trim(n) <> "" Then
+            For G = m + 1 To GridInvoice.Rows.Count - 1
+                ' A row matches when the text appears in the joined columns, or when the text is a
+                ' nonzero number equal to the invoice value. "0" matches only as text.
+                If InStr(GridInvoice.Item("altercode", G).Value + " " + GridInvoice.Item("customerName", G).Value + " " + GridInvoice.Item("invoiceNo", G).Value + " " + GridInvoice.Item("Status", G).Value + " " + GridInvoice.Item("customerGSTIN", G).Value + " " + GridInvoice.Item("invoiceDate", G).Value, n) <> 0 Or (IIf(Val(n) = 0, False, Val(GridInvoice.Item("invoiceValue", G).Value) = Val(n))) Then
+                    m = G : mFindNext = True : GoTo Label1
+                End If
+            Next G
+        End If
+Label1:
+        gbFind.Visible = False
+
+        If m = -1 Then
+            MsgBox(" Not Found", MsgBoxStyle.Information) : GridInvoice.Focus() : mFindNext = False
+        Else
+
+            GridInvoice.CurrentCell = GridInvoice.Item(0, m)
+            GridInvoice.Focus()
+            If m > 13 Then
+                GridInvoice.CurrentCell = GridInvoice.Item(0, m - 5)
+            Else
+                GridInvoice.CurrentCell = GridInvoice.Item(0, m)
+
+            End If
+            GridInvoice.CurrentCell = GridInvoice.Item(1, m)
+            GridInvoice.Focus()
+
+        End If
+    End Sub
+
+    Private Sub txtFind_GotFocus(sender As System.Object, e As System.EventArgs)
+        txtFind.SelectAll()
+    End Sub
+    Private Sub txtFind_KeyPress(sender As System.Object, e As System.Windows.Forms.KeyPressEventArgs)
+        ' Typed letters are upper-cased. Enter searches and Esc hides the find box.
+        e.KeyChar = UCase(e.KeyChar)
+        If e.KeyChar = Chr(13) Then SearchGrid()
+        If e.KeyChar = Chr(27) Then gbFind.Visible = False
+    End Sub
+    Private Sub btnFindNext_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnFindNext.Click
+        mFindNext = True : SearchGrid()
+    End Sub
+
+    Private Sub btnInvoiceUpload_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnInvoiceUpload.Click
+        Dim mSelectedInv As Integer = 0, lCount As Integer = 0
+        Dim mTagFound As Boolean = False
+        If IsDBNull(Me.grid_SaleInvoice.Item("invoiceNo", Me.grid_SaleInvoice.CurrentRow.Index).Value) Then Exit Sub
+        Me.btnInvoiceUpload.Cursor = System.Windows.Forms.Cursors.WaitCursor
+        ' A row with no vno ends the scan, and the scan stops at the first tagged row, so lCount
+        ' is at most 1.
+        For r As Integer = 0 To grid_SaleInvoice.RowCount - 1
+            If IsDBNull(grid_SaleInvoice.Item("vno", r).Value) Then Exit For
+            If Me.grid_SaleInvoice.Item("Tag", r).Value = True Then lCount += 1 : mTagFound = True : Exit For
+        Next
+        If mTagFound = True Then
+            ' When none of these combinations holds, nothing is uploaded and no message is shown.
+            If rdStatusB2BR.Checked = True And rdPurchaseStatus.Checked = True Then
+                UploadFailed("B2BR")
+            ElseIf rdStatusB2BR.Checked = True And rdStatusB2BUR.Checked = True Then
+                UploadFailed("B2BUR")
+            ElseIf rdCdnStatus.Checked = True Then
+                UploadFailed("CDN")
+            ElseIf rdIMPGStatus.Checked = True Then
+                UploadFailed("EXPORT")
+            End If
+        Else
+            MessageBox.Show("Please Tag Atleast One Invoice.")
+        End If
+    End Sub
+
+    Private Sub UploadFailed(lSaleType As String, Optional lStatusvno As String = "")
+        Dim lRet As Boolean
+        Dim gJsonParsed_ As JObject
+        Dim ljArr1 As JArray
+        Dim mSndInvData As String = "", mJsonParams As String = "", mRetVno As String = "", lPostData As String
+        Dim dtSaleDetails As New DataTable
+        Dim dtTran As New DataTable
+        Dim lOption As String = "", lurl As String
+        Dim mLastBatch As Integer = gBatch
+        lPostData = ""
+        ' Processes pending UI messages, such as the wait cursor, before the long upload starts.
+        Application.DoEvents()
+        Try
+            ' A missing connection is only logged, and the upload still goes ahead.
+            If CheckForInternetConnection() = False Then CreateTextFile("GSTR2SaleInv.txt", "No Internet Connection", "ErrLog")
+        Catch ex As Exception
+        End Try
+        If lSaleType = "B2BR" Or lSaleType = "B2BUR" Then
+            lOption = "purchaseinvoicelist"
+            lurl = mUrl_PurInvoice
+        ElseIf lSaleType = "CDN" Then
+            lOption = "purchasecdnlist"
+            lurl = mUrl_PurCdn
+        Else
+            lurl = mUrl_PurExport
+        End If
+        Dim lVno As Integer
+        ' The last grid row is left out of the count, so a grid with a single row uploads nothing.
+        Dim lCnt As Integer = grid_SaleInvoice.RowCount - 1
+        If lCnt = 0 Then Exit Sub
+        ShowHideMessage(True, "Uploading data please wait !!!")
+        ProgressBar1.Visible = True : ProgressBar1.Minimum = 0 : ProgressBar1.Maximum = lCnt
+        Try
+            For lVno = 0 To lCnt - 1
+                ProgressBar1.Value = ProgressBar1.Value + 1
+                ' Tagged invoice numbers are quoted, with single quotes doubled, for the SQL IN
+                ' lists. A'1 becomes 'A''1', and the trailing comma is cut at 168.
+                If grid_SaleInvoice.Item("Tag", lVno).Value = True Then grid_SaleInvoice.Rows(lVno).DefaultCellStyle.ForeColor = Color.Green : grid_SaleInvoice.Rows(lVno).DefaultCellStyle.SelectionForeColor = Color.Green : mRetVno = mRetVno + "'" + Replace(grid_SaleInvoice.Item("invoiceNo", lVno).Value.ToString, "'", "''") + "',"
+                ' A batch is sent when the row count reaches mLastBatch or at the last row. With
+                ' gBatch = 50 and lCnt = 120, requests go after rows 50, 100 and 120. The boundary
+                ' moves on only at 193, after GSTR2InvoiceData_Prisavo returned True. If a
+                ' boundary passes with no tagged rows, every later tagged row goes in the final
+                ' request. With gBatch = 0 there is a single request at the end.
+                If mRetVno <> "" And (mLastBatch = lVno + 1 OrElse lCnt = lVno + 1) Then
+                    Try
+                        ' Clears the previous temp table. Any error, such as the table not
+                        ' existing, is ignored.
+                        gda.InsertUpdateDeleteRecord("drop table zzTmpUploadGSTR")
+                    Catch ex2 As Exception
+                    End Try
+                    mRetVno = mRetVno.Substring(0, Len(mRetVno) - 1)
+                    lRet = GSTR2InvoiceData_Prisavo(Format(dtpFrom.Value, "dd-MMM-yyyy"), Format(dtpTo.Value, "dd-MMM-yyyy"), mRetVno, lSaleType, mHSNno, rdvdt.Checked)
+                    If lRet Then
+                        dtSaleDetails = gda.GetDataTable("select * from zzTmpUploadGSTR")
+                        mJsonParams = JsonConvert.SerializeObject(dtSaleDetails)
+                        If dtSaleDetails.Rows.Count > 0 Then
+                            lPostData = "{""" + lOption + """:" + mJsonParams + "}"
+                            ' Waits two seconds before every batch post. This runs on the UI
+                            ' thread, so the form does not respond meanwhile.
+                            System.Threading.Thread.Sleep(2000)
+                            mStrResponse = methodRequest(lurl, lPostData, "POST", lSaleType)
+                            ' Colons are replaced because Windows file names cannot contain them.
+                            ' The log holds the response followed by the request.
+                            CreateTextFile2("PurchaseDet_" + Replace(DateTime.Now, ":", ".") + ".txt", mStrResponse + lPostData, "ErrLog")
+
+                            ' Exit Sub here still runs the Finally block, but it skips
+                            ' DropTempTables below.
+                            If CheckStatusErr() = True Then CreateTextFile("PurInv_Errlog" + mStatusCode.ToString + ".txt", mStrResponse, "ErrLog") : ProgressBar1.Value = 0 : ProgressBar1.Visible = False : Exit Sub
+                            gJsonParsed_ = JObject.Parse(mStrResponse)
+                            Dim jIsInvoiceDeleted1 As JValue
+                            jIsInvoiceDeleted1 = gJsonParsed_.GetValue("transid")
+                            If jIsInvoiceDeleted1 IsNot Nothing Then
+                                ' With a show-all box checked, earlier results for these invoices
+                                ' are cleared in both tables first. A resent invoice then carries
+                                ' no old message next to its new P status.
+                                If Me.ChkShowAllSale.Checked = True Or Me.chkShowAllCDN.Checked Or Me.chkShowAllExp.Checked Then
+                                    gda.InsertUpdateDeleteRecord("update zzTmpUploadGSTR2 set IDResult ='', TransId=0 ,uploadmsg=''  where GSTVnoParty in (" + mRetVno + ")")
+                                    gda.InsertUpdateDeleteRecord("update s set s.IDResult = z.IDResult,s.TransId = z.TransId,s.uploadmsg = z.uploadmsg from SP1GstSumm S  inner join zzTmpUploadGSTR2 z  on (s.Vdt = z.Vdt and S.vtype = z.Vtyp and S.Vno = z.vno)  where s.vdt >= '" + Format(dtpFrom.Value, "dd-MMM-yyyy") + "' and s.vdt <= '" + Format(dtpTo.Value, "dd-MMM-yyyy") + "' and z.GSTVnoParty in (" + mRetVno + ")")
+                                End If
+                                ' Val gives 0 for a non-numeric transid, and CLng ensures only a
+                                ' number reaches the SQL text.
+                                gda.InsertUpdateDeleteRecord("update zzTmpUploadGSTR2 set IDResult ='P', TransId=" + CStr(CLng(Val(jIsInvoiceDeleted1.ToString))) + " where GSTVnoParty in (" + mRetVno + ")")
+                                ' Copies the P status and transaction number into SP1GstSumm,
+                                ' matched on date, type and number and limited to the chosen date
+                                ' range.
+                                gda.InsertUpdateDeleteRecord("update s set s.IDResult =z.IDResult, s.TransId = z.TransId from SP1GstSumm S  inner join zzTmpUploadGSTR2 Z  on (s.Vdt = z.Vdt and S.vtype = z.Vtyp and S.Vno = z.vno)  where s.vdt >= '" + Format(dtpFrom.Value, "dd-MMM-yyyy") + "' and s.vdt <= '" + Format(dtpTo.Value, "dd-MMM-yyyy") + "'  and z.GSTVnoParty in (" + mRetVno + ")")
+                                Get_SaleInvoice(CInt(jIsInvoiceDeleted1), lSaleType)
+                            End If
+                        End If
+                        ' The list is emptied and the next boundary is set gBatch rows further on.
+                        mRetVno = "" : mLastBatch = mLastBatch + gBatch
+                    End If
+
+                End If
+            Next
+        Catch ex As System.Data.SqlClient.SqlException
+            Dim Linenumber As Integer = 0
+            ' The last word of the stack trace is read as a line number, and 0 is logged when it
+            ' is not a number.
+            If Integer.TryParse(ex.StackTrace.Substring(ex.StackTrace.LastIndexOf(" "c)), Linenumber) Then Else Linenumber = 0
+            CreateTextFile("GSTR2PurInvSQL_Errlog_" + Replace(DateTime.Now, ":", ".") + ".txt", ex.Message + vbNewLine + " ErrorLine " + CStr(Linenumber), "ErrLog")
+        Catch ex As System.IO.IOException
+            Dim Linenumber As Integer = 0
+            If Integer.TryParse(ex.StackTrace.Substring(ex.StackTrace.LastIndexOf(" "c)), Linenumber) Then Else Linenumber = 0
+            CreateTextFile("GSTR2PurInvIO_Errlog_" + Replace(DateTime.Now, ":", ".") + ".txt", ex.Message + vbNewLine + " ErrorLine " + CStr(Linenumber), "ErrLog")
+        Catch ex As Exception
+            Dim Linenumber As Integer = 0
+            If Integer.TryParse(ex.StackTrace.Substring(ex.StackTrace.LastIndexOf(" "c)), Linenumber) Then Else Linenumber = 0
+            CreateTextFile("GSTR2PurInv_Errlog_" + Replace(DateTime.Now, ":", ".") + ".txt", ex.Message + vbNewLine + " ErrorLine " + CStr(Linenumber), "ErrLog")
+        Finally
+            dtSaleDetails = Nothing : ljArr1 = Nothing : gJsonParsed_ = Nothing
+            ShowHideMessage(False, "Generating Data Please wait...") : ProgressBar1.Value = 0 : ProgressBar1.Visible = False
+        End Try
+        DropTempTables()
+    End Sub
+
+    Private Sub btnAddInvoice_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        If txtAddInvoice.Text <> "" Then
+            mAddInvoice = True
+            ' Each invoice is appended as a quoted item and the trailing comma is then cut.
+            ' Entering A1 then B2 gives 'A1','B2'.
+            mGSTvno = mGSTvno & IIf(mGSTvno = "", "'", ",'") & Replace(txtAddInvoice.Text, "'", "''") & "',"
+            mGSTvno = Strings.Left(mGSTvno, Len(mGSTvno) - 1)
+            ' mAddInvoice is True only while btnOk_Click runs.
+            btnOk_Click(Nothing, Nothing)
+            txtAddInvoice.Text = "" : txtAddInvoice.Focus() : mAddInvoice = False
+        End If
+    End Sub
+
+    Private Sub txtAddInvoice_GotFocus(sender As System.Object, e As System.EventArgs)
+        txtAddInvoice.SelectAll()
+    End Sub
+
+    Private Sub txtAddInvoice_KeyDown(sender As System.Object, e As System.Windows.Forms.KeyEventArgs)
+        If e.KeyCode = Keys.Enter Then btnAddInvoice.Focus()
+    End Sub
+
+    Private Sub Button2_Click(sender As System.Object, e As System.EventArgs)
+        Me.CancelButton = btnExit
+        Me.gBMonthInput.Enabled = True : Me.GBInvoiceDetails.Enabled = True : Me.CancelButton = btnExit
+        Me.FraInvoice.Visible = False : GridInvoice.Focus()
+    End Sub
+
+#End Region
+End Class

@@ -1,0 +1,125 @@
+Partial Public Class frmGSTR2
+    Inherits System.Windows.Forms.Form
+
+    Private Sub btnExcel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnExcel.Click
+
+        ' Fixed size of 200001 rows; a longer grid raises an index error, which is caught and
+        ' logged below.
+        Dim arr(200000, 8) As Object
+        Dim xlWorkSheet1, xlApp, xlWorkBook, xlWorkSheet As Object
+        Dim path As String
+        Dim arrCol() As String
+        Dim clm As String
+        Dim m As Object, objFile As String
+        Dim cnt As Long = 0
+        Dim timeStr As String = ""
+
+
+        clm = ""
+        objFile = ""
+        m = ""
+        path = ""
+        arrCol = {"Altercode", "Customer Name", "State Code", "GSTIN", "Invoice", "Date", "Amount", "Reason"}
+
+
+        Try
+            For rowIndex As Integer = 0 To grid_SaleInvoice.RowCount - 1
+                ' A row with a null invoice number ends the copy, so no rows after it are
+                ' exported.
+                If IsDBNull(grid_SaleInvoice.Item("invoiceNo", rowIndex).Value) = True Then Exit For
+
+                arr(cnt, 0) = grid_SaleInvoice.Item("altercode", rowIndex).Value
+                arr(cnt, 1) = grid_SaleInvoice.Item("customerName", rowIndex).Value
+                arr(cnt, 2) = grid_SaleInvoice.Item("statecode", rowIndex).Value
+                arr(cnt, 3) = grid_SaleInvoice.Item("customerGSTIN", rowIndex).Value
+                arr(cnt, 4) = grid_SaleInvoice.Item("invoiceNo", rowIndex).Value
+                ' The date goes in as text in dd-MMM-yyyy form, e.g. 05-Mar-2018.
+                arr(cnt, 5) = Convert.ToDateTime(grid_SaleInvoice.Item("invoiceDate", rowIndex).Value).ToString("dd-MMM-yyyy")
+                arr(cnt, 6) = grid_SaleInvoice.Item("invoiceValue", rowIndex).Value
+                arr(cnt, 7) = grid_SaleInvoice.Item("Reason", rowIndex).Value
+
+                rowIndex = rowIndex + 1
+                cnt = cnt + 1
+            Next
+            If cnt > 0 Then
+
+                ' Excel is late bound, so it must be installed; any failure here is only written
+                ' to the error log.
+                xlApp = CreateObject("Excel.Application")
+                xlWorkBook = xlApp.Workbooks.Add()
+                xlWorkSheet = xlApp.Sheets(1)
+                m = "H"
+                With xlWorkSheet
+                    .range("A1:" & m & "1").Value = arrCol
+
+                    ' The header sits in row 1, so data starts at A2 and fills cnt+1 rows by 8
+                    ' columns from the array.
+                    .range("A2").Resize(cnt + 1, 8).Value = arr 'Data
+                    .range("A1:" & m & (cnt + 1)).Font.Name = "Rockwell"
+
+                    .Range("A1:" & m & "1").Interior.Colorindex = 34
+                    .Range("A1:" & m & "1").Font.Color = 1
+                    .Range("A1:" & m & "1").Font.Bold = True
+                    .Range("A1:" & m & "1").Font.Size = 11
+
+                    .range("A1:A" & cnt + 1).EntireColumn.NumberFormat = "@"
+                    .range("C1:C" & cnt + 1).EntireColumn.NumberFormat = "@"
+                    .range("E1:E" & cnt + 1).EntireColumn.NumberFormat = "@"
+
+                    .range("G1:G" & cnt + 1).EntireColumn.NumberFormat = "##0.00"
+
+
+                    .Range("A:" & m).entirecolumn.autofit()
+                End With
+                ' The workbook stays open and unsaved for the user; the local references are
+                ' dropped.
+                xlApp.visible = True
+                xlWorkSheet1 = Nothing
+                xlWorkBook = Nothing
+                xlApp = Nothing
+            End If
+        Catch ex As Exception
+            CreateTextFile("GSTR1SaleFailedInv_Errlog_.txt", ex.Message, "ErrLog")
+        End Try
+
+    End Sub
+
+    Private Sub CmbYear_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbYear.SelectedIndexChanged
+        PickDate()
+    End Sub
+
+    Private Sub cmbMonth_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbMonth.SelectedIndexChanged
+        PickDate()
+    End Sub
+
+    Private Sub ChkShowAllSale_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _
+        ChkShowAllSale.CheckedChanged, chkShowAllCDN.CheckedChanged, chkShowAllExp.CheckedChanged
+        ' Nothing is passed for sender and e, so that handler must not rely on them.
+        btnOk_Click(Nothing, Nothing)
+    End Sub
+
+    Private Sub rdStatusB2BR_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdStatusB2BR.CheckedChanged, _
+        rdStatusB2BUR.CheckedChanged
+        ' Switching between the two buttons raises this for both, so the status load can run
+        ' twice.
+        GetPUR_INVOICES_STATUS("INVOICE")
+    End Sub
+
+    Private Sub btnCreateExcel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCreateExcel.Click
+
+        btnCreateExcel.Cursor = Cursors.WaitCursor
+        ' Export runs only when the first row's second cell holds a value.
+        If IsDBNull(GridInvoice(1, 0).Value) = False Then
+            ShowHideMessage(True, "Generating Data Please wait...")
+            If rdB2BR.Checked = True Or rdB2BUR.Checked = True Then
+                ExcelB2BROrB2BUR()
+            ElseIf rdCdnView.Checked = True Then
+                ExcelCDNR()
+            End If
+            ShowHideMessage(False, "Generating Data Please wait...")
+        End If
+        btnCreateExcel.Cursor = Cursors.Default
+
+    End Sub
+
+End Class

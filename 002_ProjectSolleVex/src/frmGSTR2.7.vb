@@ -1,0 +1,118 @@
+Imports System.Windows.Forms.Application
+Imports Newtonsoft.Json
+Imports System.Web.Script.Serialization
+Imports System.Data.OleDb
+Imports System.Runtime.InteropServices.Marshal
+
+Partial Public Class frmGSTR2
+    Inherits System.Windows.Forms.Form
+
+    Private Sub ExcelRep()
+        ' Holds at most 200,001 rows of 9 columns, and only the first 8 columns are filled. A grid
+        ' with more rows fails with an index error, which ends up in the error log.
+        Dim arr(200000, 8)
+        Dim dtData As System.Data.DataTable
+        Dim dtGst As System.Data.DataTable
+        Dim retCode As String
+        Dim ObjExcel As Object
+        Dim objBook As Object
+        Dim objSheet As Object
+        Dim ls_path As String
+        Dim ColInvoice() As String
+        Dim sRange As Object
+        Dim sMyHead As Object
+        Dim strName As String
+        Dim longTot As Long
+        Dim strsql As String
+        Dim strSorce As String
+        longTot = 0
+        strsql = ""
+        strSorce = ""
+        ls_path = ""
+        retCode = ""
+        dtData = New DataTable
+        dtGst = New DataTable
+        ColInvoice = {"Altercode", "Customer Name", "State Code", "GSTIN", "Invoice", "Date", "Amount", "Status"}
+        strName = ""
+        Try
+            ' If no option is checked, strName stays empty and the title starts with a space.
+            If rdB2BR.Checked = True Then
+                strName = "B2BR"
+            ElseIf rdB2BUR.Checked = True Then
+                strName = "B2BUR"
+            ElseIf rdCdnView.Checked = True Then
+                strName = "CDN"
+            ElseIf rdIMPGView.Checked = True Then
+                strName = "IMPG"
+            End If
+            For cntr1 As Integer = 0 To GridInvoice.RowCount - 1
+                ' Export stops at the first row with a null invoice number, so no rows after it
+                ' are written even if they hold data.
+                If IsDBNull(GridInvoice.Item("invoiceNo", cntr1).Value) = True Then
+                    Exit For
+                End If
+                arr(longTot, 0) = GridInvoice.Item("altercode", cntr1).Value
+                arr(longTot, 1) = GridInvoice.Item("customerName", cntr1).Value
+                arr(longTot, 2) = GridInvoice.Item("statecode", cntr1).Value
+                arr(longTot, 3) = GridInvoice.Item("customerGSTIN", cntr1).Value
+                arr(longTot, 4) = GridInvoice.Item("invoiceNo", cntr1).Value
+                ' Stored as text so the cell shows dd-MMM-yyyy whatever the Excel locale is. A
+                ' null date throws here and is logged.
+                arr(longTot, 5) = Convert.ToDateTime(GridInvoice.Item("invoiceDate", cntr1).Value).ToString("dd-MMM-yyyy")
+                arr(longTot, 6) = GridInvoice.Item("invoiceValue", cntr1).Value
+                arr(longTot, 7) = GridInvoice.Item("Status", cntr1).Value
+                longTot = longTot + 1
+            Next
+            ' Excel is only started when at least one row was collected.
+            If longTot > 0 Then
+                ObjExcel = CreateObject("Excel.Application")
+                objBook = ObjExcel.Workbooks.Add
+                objSheet = ObjExcel.Sheets(1)
+                sMyHead = "H"
+                sRange = objSheet
+                sRange.range("A1:" & sMyHead & "1").merge
+                sRange.range("A2:" & sMyHead & "2").merge
+                sRange.range("A1:" & sMyHead & "1").HorizontalAlignment = -4108
+                sRange.range("A1:" & sMyHead & "1").Font.ColorIndex = 9
+                sRange.range("A1:" & sMyHead & "1").Font.Size = 12
+                sRange.range("A1:" & sMyHead & "1").Value = strName & " PURCHASE INVOICES"
+                sRange.range("A1:" & sMyHead & "1").Font.Bold = True
+                sRange.range("A1:" & sMyHead & "1").Font.Underline = True
+                sRange.range("A2:" & sMyHead & "2").Value = "From : " & dtpFrom.Value & "  To :" & dtpTo.Value
+                sRange.range("A2:" & sMyHead & "2").Font.Bold = True
+                sRange.range("A2:" & sMyHead & "2").Font.Underline = True
+
+                ' The 8 header names fill A4 to H4 across the row.
+                sRange.range("A4:" & sMyHead & "4").Value = ColInvoice
+
+                ' Only the top-left block of arr that fits the resized range is written.
+                sRange.range("A5").Resize(longTot + 1, 8).Value = arr
+                sRange.range("A1:" & sMyHead & longTot + 1).Font.Name = "Rockwell"
+
+                sRange.range("A4:" & sMyHead & "4").Interior.Colorindex = 34
+                sRange.range("A4:" & sMyHead & "4").Font.Color = 1
+                sRange.range("A4:" & sMyHead & "4").Font.Bold = True
+                sRange.range("A4:" & sMyHead & "4").Font.Size = 11
+                sRange.range("A5:A" & longTot + 1).entirecolumn.NumberFormat = "@"
+                sRange.range("E5:E" & longTot + 1).entirecolumn.NumberFormat = "@"
+                sRange.range("G5:G" & longTot + 1).entirecolumn.NumberFormat = "##0.00"
+                sRange.Range("A:" & sMyHead).Entirecolumn.Autofit()
+                sRange = Nothing
+                ' The workbook is left open and visible for the user, and Excel is never closed
+                ' from here.
+                ObjExcel.visible = True
+
+                objBook = Nothing
+                ObjExcel = Nothing
+            End If
+
+        Catch ex As Exception
+            ' Errors, including Excel failing to start, are only logged and never shown to the
+            ' user.
+            CreateTextFile("GSTR2Excel.txt", ex.Message, "ErrLog")
+
+        End Try
+    End Sub
+
+
+End Class

@@ -1,0 +1,162 @@
+Imports System.Data.OleDb
+Partial Public Class frmGSTR2
+    Inherits System.Windows.Forms.Form
+
+    Private Sub btnFormat3_Click(sender As System.Object, e As System.EventArgs) Handles btnFormat3.Click
+        ' Bounds are upper indices, so this holds 300,001 rows of 14 columns; a larger result
+        ' throws, and the Catch below logs it.
+        Dim myarray(300000, 13)
+        Dim drSG As OleDbDataReader
+        Dim dtM As New DataTable, dtD As New DataTable
+        Dim selected As String, selectedType As String = "", Srno As String = "", Narr As String, ExpGR As String = ""
+        Dim strap As String, xlApp As Object, xlSheet As Object, Mcn As Object, Qcn As Object, Ncn As Object, rowcntr As Long, Columnsstring As Object
+        Dim xlRange As Object, arrHead() As String = {"Date", "Invoice", "Party Name", "GSTIN", "HSN", "Amount", "Taxable", "CGST Per", "CGST Amt.", "SGST Per", "SGST Amt.", "IGST Per", "IGST Amt."}, GR As String = ""
+
+        selectedType = ""
+        Try
+
+            If rdB2BR.Checked Then
+                selectedType = "B2BR"
+                ' Ends in "and" because it is spliced between "where" and the next condition. If
+                ' neither supplier radio is checked it stays empty and only the remaining
+                ' conditions apply.
+                GR = " a.GSTno <> '' and "
+            ElseIf rdB2BUR.Checked Then
+                selectedType = "B2BUR"
+                GR = " (a.GSTno = '' or a.GSTno is null) and   "
+            End If
+            ' Any "show all" box drops the IdResult filter. Otherwise only rows whose IdResult is
+            ' empty are listed.
+            If ChkShowAllSale.Checked = True Or chkShowAllCDN.Checked = True Or chkShowAllExp.Checked = True Then
+                ExpGR = ""
+            Else
+                ' Starts with "and" because it is appended after the date range in every query.
+                ExpGR = " and GS.IdResult = '' "
+            End If
+            ' The CDN and IMPG views override selectedType set above and do not use GR.
+            If rdCdnView.Checked = True Then
+                selectedType = "CDN"
+                ' A blank or null TrfAc falls back to acno. Both sides become nvarchar(10) so the
+                ' account match is a string comparison.
+                selected = "select s1.Vdt,s1.GSTVno as InvoiceNo,a.Name,a.GSTNo,G.hsncode,G.GSTOn as taxable," & _
+               "G.CGSTPer  ,G.CGSTAmt,g.SGSTPer,G.SGSTAmt,G.IGSTPer,G.IGSTAmt,GS.BillAmt as Amount  from SP1Gst" & _
+               " G with (nolock) inner join SP1GstSumm GS with (nolock) on (G.Vdt = GS.Vdt and G.vtype = GS.Vtype and G.Vno = GS.vno) " & _
+               " inner join Salepurchase1 s1 with (nolock) on (s1.Vdt = GS.Vdt and S1.vtyp = GS.Vtype and S1.Vno = GS.vno) " & _
+               " inner join Acm a with (nolock) on case when (s1.Trfac is null or s1.TrfAc = '') then Convert(nvarchar(10),s1.acno) else s1.TrfAc end = Convert(nvarchar(10),a.code) and a.slcd = s1.slcd " & _
+               " where s1.GSTvno <> '' and a.GSTno <> '' and (GS.vtype in ('ES') or (GS.vtype like 'DN' and (GS.Inout = 'I' or GS.Inout = '')) or (GS.vtype like 'PR' and S1.Rncn = '*')) " & _
+               " and GS.Rcm = 'N' and GS.lorc <> 'I' and s1.Taxamt <> 0 and GS.vdt between '" & Format(dtpFrom.Value, "dd-MMM-yyyy") & "' and '" & Format(dtpTo.Value, "dd-MMM-yyyy") & "'" & ExpGR
+            ElseIf rdIMPGView.Checked = True Then
+                selectedType = "IMPG"
+                selected = "select s1.Vdt,s1.GSTVno as InvoiceNo,a.Name,a.GSTNo,G.hsncode,G.GSTOn as taxable," & _
+                "G.CGSTPer  ,G.CGSTAmt,g.SGSTPer,G.SGSTAmt,G.IGSTPer,G.IGSTAmt,GS.BillAmt as Amount  from SP1Gst" & _
+                " G with (nolock) inner join SP1GstSumm GS with (nolock) on (G.Vdt = GS.Vdt and G.vtype = GS.Vtype and G.Vno = GS.vno)" & _
+                " inner join Salepurchase1 s1 with (nolock) on (s1.Vdt = GS.Vdt and S1.vtyp = GS.Vtype and S1.Vno = GS.vno) " & _
+                " inner join Acm a with (nolock) on case when (s1.Trfac is null or s1.TrfAc = '') then Convert(nvarchar(10),s1.acno) else s1.TrfAc end =" & _
+                " Convert(nvarchar(10),a.code) and a.slcd = s1.slcd  where GS.GSTvno <> '' and GS.vtype in" & _
+                " ('PB') and GS.lorc = 'I' and GS.Rcm = 'N' and GS.vdt between '" & Format(dtpFrom.Value, "dd-MMM-yyyy") & "' and '" & Format(dtpTo.Value, "dd-MMM-yyyy") & "' " & ExpGR
+            Else
+
+                selected = "select s1.Vdt,s1.GSTVno as InvoiceNo,a.Name,a.GSTNo,G.hsncode,G.GSTOn as taxable," & _
+"G.CGSTPer,G.CGSTAmt,g.SGSTPer,G.SGSTAmt,G.IGSTPer,G.IGSTAmt,GS.BillAmt as Amount " & _
+" from SP1Gst G with (nolock) " & _
+" inner join SP1GstSumm GS with (nolock) on (G.Vdt = GS.Vdt and G.vtype = GS.Vtype and G.Vno = GS.vno) " & _
+" inner join Salepurchase1 s1 with (nolock) on (s1.Vdt = GS.Vdt and S1.vtyp = GS.Vtype and S1.Vno = GS.vno) " & _
+" inner join Acm a with (nolock) on case when (s1.Trfac is null or s1.TrfAc = '') then Convert(nvarchar(10),s1.acno) else s1.TrfAc end = Convert(nvarchar(10),a.code) and a.slcd = s1.slcd " & _
+" where" & GR & " a.lorc <> 'I' and (S1.trntype = 'PB' or (S1.trntype='BR' and GS.Lorc = 'C')) " & _
+" and GS.vdt between '" & Format(dtpFrom.Value, "dd-MMM-yyyy") & "' and '" & Format(dtpTo.Value, "dd-MMM-yyyy") & "'" & ExpGR
+            End If
+            drSG = gda.GetRecords(selected)
+            If drSG.HasRows Then
+                xlApp = CreateObject("Excel.Application")
+                xlSheet = xlApp.Workbooks.Add
+                Mcn = xlApp.Sheets(1)
+                ' Column M is the 13th column, matching the 13 headers and array indices 0 to 12.
+                Columnsstring = "M"
+                rowcntr = 0
+                Do While drSG.Read
+                    ' A null vdt makes this conversion throw, which ends the export through the
+                    ' Catch.
+                    myarray(rowcntr, 0) = Convert.ToDateTime(drSG.Item("vdt")).ToString("dd-MMM-yyyy")
+                    myarray(rowcntr, 1) = drSG.Item("InvoiceNo")
+                    myarray(rowcntr, 2) = drSG.Item("name")
+                    myarray(rowcntr, 3) = drSG.Item("GSTNo")
+                    myarray(rowcntr, 4) = drSG.Item("hsncode")
+                    myarray(rowcntr, 5) = drSG.Item("Amount")
+                    myarray(rowcntr, 6) = drSG.Item("taxable")
+                    myarray(rowcntr, 7) = drSG.Item("CGSTPer")
+                    myarray(rowcntr, 8) = drSG.Item("CGSTAmt")
+                    myarray(rowcntr, 9) = drSG.Item("SGSTPer")
+                    myarray(rowcntr, 10) = drSG.Item("SGSTAmt")
+                    myarray(rowcntr, 11) = drSG.Item("IGSTPer")
+                    myarray(rowcntr, 12) = drSG.Item("IGSTAmt")
+                    rowcntr = rowcntr + 1
+                Loop
+                drSG.Close()
+
+                If rowcntr > 0 Then
+
+
+                    Ncn = Mcn
+                    Ncn.Range("A1:" & Columnsstring & "1").merge
+                    Ncn.Range("A2:" & Columnsstring & "2").merge
+                    Ncn.Range("A1:" & Columnsstring & "1").HorizontalAlignment = -4108
+                    Ncn.Range("A1:" & Columnsstring & "1").Font.ColorIndex = 9
+                    Ncn.Range("A1:" & Columnsstring & "1").Font.Size = 12
+                    ' ToUpper applies only to the literal, giving for example "CDN PURCHASE
+                    ' INVOICES". With no type chosen the title starts with a space.
+                    Ncn.Range("A1:" & Columnsstring & "1").Value = selectedType & " Purchase INVOICES".ToUpper
+                    Ncn.Range("A1:" & Columnsstring & "1").Font.Bold = True
+                    Ncn.Range("A1:" & Columnsstring & "1").Font.Underline = True
+                    Ncn.Range("A2:" & Columnsstring & "2").Value = "From : " & dtpFrom.Value & "  To :" & dtpTo.Value
+                    Ncn.Range("A2:" & Columnsstring & "2").Font.Bold = True
+                    Ncn.Range("A2:" & Columnsstring & "2").Font.Underline = True
+
+                    ' Headers sit on row 4, so data starts on row 5.
+                    Ncn.Range("A4:" & Columnsstring & "4").Value = arrHead
+                    ' Excel fills the range from the top-left of the array. The extra row receives
+                    ' the unfilled array row rowcntr, which is blank.
+                    Ncn.Range("A5").Resize(rowcntr + 1, 13).Value = myarray
+                    Ncn.Range("A1:" & Columnsstring & rowcntr + 1).Font.Name = "Rockwell"
+                    Ncn.Range("A4:" & Columnsstring & "4").Interior.Colorindex = 34
+                    Ncn.Range("A4:" & Columnsstring & "4").Font.Color = 1
+                    Ncn.Range("A4:" & Columnsstring & "4").Font.Bold = True
+                    Ncn.Range("A4:" & Columnsstring & "4").Font.Size = 11
+                    ' EntireColumn formats the whole column, so the row bounds in the address do
+                    ' not limit it.
+                    Ncn.Range("B5:B" & rowcntr + 1).EntireColumn.NumberFormat = "@"
+                    Ncn.Range("D5:D" & rowcntr + 1).EntireColumn.NumberFormat = "@"
+                    Ncn.Range("E5:E" & rowcntr + 1).EntireColumn.NumberFormat = "@"
+                    Ncn.Range("F5:F" & rowcntr + 1).EntireColumn.NumberFormat = "##0.00"
+                    Ncn.Range("G5:G" & rowcntr + 1).EntireColumn.NumberFormat = "##0.00"
+                    Ncn.Range("H5:H" & rowcntr + 1).EntireColumn.NumberFormat = "##0.00"
+
+                    Ncn.Range("I5:I" & rowcntr + 1).EntireColumn.NumberFormat = "##0.00"
+                    Ncn.Range("J5:J" & rowcntr + 1).EntireColumn.NumberFormat = "##0.00"
+                    Ncn.Range("K5:K" & rowcntr + 1).EntireColumn.NumberFormat = "##0.00"
+                    Ncn.Range("L5:L" & rowcntr + 1).EntireColumn.NumberFormat = "##0.00"
+                    Ncn.Range("M5:M" & rowcntr + 1).EntireColumn.NumberFormat = "##0.00"
+                    ' Autofit runs after fonts and formats are set so the widths match the final
+                    ' text.
+                    Ncn.Range("A:" & Columnsstring).entirecolumn.autofit()
+                    Ncn = Nothing
+                End If
+                ' Excel is left open for the user and never quit here; only the references are
+                ' released.
+                xlApp.Visible = True
+                xlSheet = Nothing
+                xlApp = Nothing
+
+            Else
+                ' No rows means Excel is never started.
+                drSG.Close()
+                Exit Sub
+            End If
+        Catch ex As Exception
+            ' Only the message is written, so the stack trace is lost and the user is not told of
+            ' the failure.
+            CreateTextFile("GSTR2" & "F" & "3.txt", ex.Message, "ErrLog")
+        End Try
+    End Sub
+
+
+End Class
