@@ -48,41 +48,40 @@ Partial Public Class frmGSTR2
         strWhere = ""
 
         'from sp1Gstsumm table 
-        If lFlag = "B2BR" Then
+        If lFlag = "INVOICE" And rdStatusB2BR.Checked Then
             strWhere = "a.GSTno <> '' and  "
-        ElseIf lFlag = "B2BUR" Then
+        ElseIf lFlag = "INVOICE" And rdStatusB2BUR.Checked Then
             strWhere = "(a.GSTno = '' or a.GSTno is null) and  "
         End If
 
         Try
             If lFlag = "INVOICE" Then
                 ' The account is joined through TrfAc when it is filled, otherwise through acno.
-                ' Both sides are compared as nvarchar(10). When acno is -1, the name comes from
+                ' Both sides are compared as text. When acno is -1, the name comes from
                 ' Narr1.
-                mStrsql = "select isnull(a.altercode,'') as altercode,case when s1.acno = -1 then s1.Narr1 else a.Name end as customerName,a.statecode,a.GSTNo as customerGSTIN " & _
-                " ,isnull(s1.GSTvno,'') as invoiceNo,Convert(nvarchar,GS.vdt,103) as invoiceDate,GS.BillAmt as invoiceValue,GS.UploadMsg as Reason,GS.Vno as [Vno],GS.Vtype as [Vtype] " & _
-                " from SP1GstSumm GS with (nolock) inner join Salepurchase1 s1 with (nolock) on (s1.Vdt = GS.Vdt and S1.vtyp = GS.Vtype and S1.Vno = GS.vno) " & _
-                " inner join Acm a with (nolock) on case when (s1.Trfac is null or s1.TrfAc = '') then Convert(nvarchar(10),s1.acno) else s1.TrfAc end = Convert(nvarchar(10),a.code) and " & _
-                " case when s1.trfac ='' or s1.TrfAc is null or LEFT(s1.trfac,1)='#'  or s1.localcent = 'C' then s1.slcd else a.slcd end  = a.slcd " & _
-                " where " & strWhere & "  a.lorc <> 'I' and (S1.trntype = 'PB' or (S1.trntype='BR' and GS.Lorc = 'C')) and GS.IdResult = 'F' and GS.vdt between '" & Format(dtpFrom.Value, "dd-MMM-yyyy") & "' and '" & Format(dtpTo.Value, "dd-MMM-yyyy") & "' order by a.Name,GS.Vdt,GS.Vtype,GS.vno"
+                mStrsql = "select iif(isnull(a.altercode),'',a.altercode) as altercode,iif(s1.acno = -1,s1.Narr1,a.Name) as customerName,a.statecode,a.GSTNo as customerGSTIN " & _
+                " ,iif(isnull(s1.GSTvno),'',s1.GSTvno) as invoiceNo,format(GS.vdt,'dd/mm/yyyy') as invoiceDate,GS.BillAmt as invoiceValue,GS.UploadMsg as Reason,GS.Vno as [Vno],GS.Vtype as [Vtype] " & _
+                " from (SP1GstSumm GS inner join Salepurchase1 s1 on (s1.Vdt = GS.Vdt and S1.vtyp = GS.Vtype and S1.Vno = GS.vno)) " & _
+                " inner join Acm a on iif(s1.Trfac is null or s1.TrfAc = '',cstr(s1.acno),s1.TrfAc) = cstr(a.code) and " & _
+                " iif(s1.trfac ='' or s1.TrfAc is null or LEFT(s1.trfac,1)='#'  or s1.localcent = 'C',s1.slcd,a.slcd)  = a.slcd " & _
+                " where " & strWhere & "  a.lorc <> 'I' and (S1.trntype = 'PB' or (S1.trntype='BR' and GS.Lorc = 'C')) and GS.IdResult = 'F' and GS.vdt between #" & Format(dtpFrom.Value, "dd-MMM-yyyy") & "# and #" & Format(dtpTo.Value, "dd-MMM-yyyy") & "# order by a.Name,GS.Vdt,GS.Vtype,GS.vno"
 
             ElseIf lFlag = "CDN" Then
-                mStrsql = "select isnull(a.altercode,'') as altercode,case when s1.acno = -1 then s1.Narr1 else a.Name end as customerName, a.statecode,a.GSTNo as customerGSTIN,isnull(s1.GSTvno,'') as invoiceNo, " & _
-                " Convert(nvarchar,GS.vdt,103) as invoiceDate,GS.BillAmt as invoiceValue,GS.UploadMsg as Reason,s1.Vno as [Vno],GS.Vtype as Vtype " & _
-                " from SP1GstSumm GS with (nolock) inner join Salepurchase1 s1 with (nolock) on (s1.Vdt = GS.Vdt and S1.vtyp = GS.Vtype and S1.Vno = GS.vno) " & _
-                " inner join Acm a with (nolock) on case when (s1.Trfac is null or s1.TrfAc = '') then Convert(nvarchar(10),s1.acno) else s1.TrfAc end = Convert(nvarchar(10),a.code) and a.slcd = s1.slcd" & _
+                mStrsql = "select iif(isnull(a.altercode),'',a.altercode) as altercode,iif(s1.acno = -1,s1.Narr1,a.Name) as customerName, a.statecode,a.GSTNo as customerGSTIN,iif(isnull(s1.GSTvno),'',s1.GSTvno) as invoiceNo, " & _
+                " format(GS.vdt,'dd/mm/yyyy') as invoiceDate,GS.BillAmt as invoiceValue,GS.UploadMsg as Reason,s1.Vno as [Vno],GS.Vtype as Vtype " & _
+                " from (SP1GstSumm GS inner join Salepurchase1 s1 on (s1.Vdt = GS.Vdt and S1.vtyp = GS.Vtype and S1.Vno = GS.vno)) " & _
+                " inner join Acm a on iif(s1.Trfac is null or s1.TrfAc = '',cstr(s1.acno),s1.TrfAc) = cstr(a.code) and a.slcd = s1.slcd" & _
                 " where (GS.vtype in ('ES') or (GS.vtype like 'DN' and (GS.Inout = 'I' or GS.Inout = '')) or (GS.vtype like 'PR' and S1.Rncn = '*')) and GS.IdResult = 'F' and GS.Rcm = 'N' and GS.lorc <> 'I' and " & _
-                " GS.vdt between '" & Format(dtpFrom.Value, "dd-MMM-yyyy") & "' and '" & Format(dtpTo.Value, "dd-MMM-yyyy") & "' order by GS.Vdt,GS.Vtype,GS.vno"
+                " GS.vdt between #" & Format(dtpFrom.Value, "dd-MMM-yyyy") & "# and #" & Format(dtpTo.Value, "dd-MMM-yyyy") & "# order by GS.Vdt,GS.Vtype,GS.vno"
 
             ElseIf lFlag = "IMPG" Then
                 mStrsql = "select a.altercode,a.Name as customerName,a.statecode,a.GSTNo as customerGSTIN, " & _
-                "isnull(GS.GSTvno,'') as invoiceNo,Convert(nvarchar,GS.vdt,103) as invoiceDate,GS.BillAmt as invoiceValue,GS.UploadMsg as Reason,GS.Vno as Vno,GS.Vtype as Vtype " & _
-                " from SP1GstSumm GS with (nolock) inner join Salepurchase1 s1 with (nolock) on (s1.Vdt = GS.Vdt and S1.vtyp = GS.Vtype and S1.Vno = GS.vno) " & _
-                " inner join Acm a with (nolock) on (a.code = s1.Acno and a.slcd = s1.slcd)" & _
-                " where GS.vtype in ('PB') and GS.IdResult = 'F' and GS.lorc = 'I' and GS.Rcm = 'N' and GS.vdt between '" & Format(dtpFrom.Value, "dd-MMM-yyyy") & "' and '" & Format(dtpTo.Value, "dd-MMM-yyyy") & "' order by a.Name,GS.Vdt,GS.Vtype,GS.vno"
+                "iif(isnull(GS.GSTvno),'',GS.GSTvno) as invoiceNo,format(GS.vdt,'dd/mm/yyyy') as invoiceDate,GS.BillAmt as invoiceValue,GS.UploadMsg as Reason,GS.Vno as Vno,GS.Vtype as Vtype " & _
+                " from (SP1GstSumm GS inner join Salepurchase1 s1 on (s1.Vdt = GS.Vdt and S1.vtyp = GS.Vtype and S1.Vno = GS.vno)) " & _
+                " inner join Acm a on (a.code = s1.Acno and a.slcd = s1.slcd)" & _
+                " where GS.vtype in ('PB') and GS.IdResult = 'F' and GS.lorc = 'I' and GS.Rcm = 'N' and GS.vdt between #" & Format(dtpFrom.Value, "dd-MMM-yyyy") & "# and #" & Format(dtpTo.Value, "dd-MMM-yyyy") & "# order by a.Name,GS.Vdt,GS.Vtype,GS.vno"
             End If
-            ' All three status queries keep only rows with IdResult 'F'. They read with nolock, so
-            ' uncommitted rows can appear.
+            ' All three status queries keep only rows with IdResult 'F'.
             dtPurInv = gda.GetDataTable(mStrsql)
             If dtPurInv.Rows.Count < 15 Then
                 ' The loop runs from Count to 15 inclusive, so the grid always ends up with 16
@@ -164,8 +163,8 @@ Partial Public Class frmGSTR2
             End If
 
             mStrsql = "select G.HSNCode as hsnsac,G.GSTOn as taxablevalue,G.IGSTPer as igstRate,G.IGSTAmt as igstAmount,G.CGSTPer as cgstRate,G.CGSTAmt as cgstAmount, " & _
-            "G.SGSTPer as sgstRate,G.SGSTAmt as sgstAmount,G.TotQty as quantity,G.GSTCessPer as cessRate,G.GSTCessAmt as cessAmount from SP1Gst G with (nolock) where " & _
-            "G.vno=" & vno & " and G.vtype='" & Vtype & "' and G.vdt='" & invoiceDate & "'"
+            "G.SGSTPer as sgstRate,G.SGSTAmt as sgstAmount,G.TotQty as quantity,G.GSTCessPer as cessRate,G.GSTCessAmt as cessAmount from SP1Gst G where " & _
+            "G.vno=" & vno & " and G.vtype='" & Vtype & "' and G.vdt=#" & invoiceDate & "#"
             dtGet = gda.GetDataTable(mStrsql)
             If dtGet.Rows.Count < 5 Then
                 ' This pads the detail grid to 6 rows the same way, so an empty result still has a

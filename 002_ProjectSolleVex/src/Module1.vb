@@ -727,10 +727,10 @@ err1:
                 Else
                     strSQLinv = "select  processgstin,branchcode,Partyname as customername,GSTvno as invoiceno, " & _
                         " format(vdt,'dd/mm/yyyy') as invoicedate,cstr(Amt) as invoicevalue," & _
-                        " '' as ecommercegstin,iif(isnull(rem2),'',rem2) as shippingbillcode,cast(rem1 as int) as shippingbillno," & _
+                        " '' as ecommercegstin,iif(isnull(rem2),'',rem2) as shippingbillcode,val(rem1) as shippingbillno," & _
                         " format(Rem1dt,'dd/mm/yyyy')  as shippingbilldate,'' as advancedocumentno, " & _
                         " '' as advancedocumentdate,'' as advancedocumentamount,'' as advancedocumenttax," & _
-                        "'' as Advancedocumentcess,  '' as paymentofgst,case when cgstper+sgstper+IGSTPer = 0 then 'Exempt' else 'Taxable' end " & _
+                        "'' as Advancedocumentcess,  '' as paymentofgst,iif(cgstper+sgstper+IGSTPer = 0,'Exempt','Taxable') " & _
                         " as isexempted,HSNCode as hsnsac,'' as description, " & _
                         " '' as productid,'PAC' as uqc,cstr(TotQty) as quantity," & _
                         "cstr(GSTOn) as taxablevalue,  cstr(IGSTPer) as igstrate,cstr(IGSTAmt) as igstamount,'NO' as cancelled " & _
@@ -742,18 +742,18 @@ err1:
                         " iif(vtyp = 'DN','Debit','Credit') as typeofnote,GstVno as originaldcnoteno," & _
                         "format(Vdt,'dd/mm/yyyy') as originaldcnotedate,Gstvno as reviseddcnoteno," & _
                         "format(vdt,'dd/mm/yyyy') as reviseddcnotedate,  cstr(amt01+taxamt) as totaldiffvalue, " & _
-                        "iif(vtyp = 'DN','Correction in Invoice' else case when vtyp = 'CN' then 'Change in POS' else 'Sales Return' end end as reasonfornote, " & _
-                        " iif(vtyp = 'DN','Correction in Invoice' else case when vtyp = 'CN' then 'Change in POS' else 'Sales Return' end end as reasonfornotetxt, " & _
+                        "iif(vtyp = 'DN','Correction in Invoice',iif(vtyp = 'CN','Change in POS','Sales Return')) as reasonfornote, " & _
+                        " iif(vtyp = 'DN','Correction in Invoice',iif(vtyp = 'CN','Change in POS','Sales Return')) as reasonfornotetxt, " & _
                         " iif(gstvno = '' or gstvno is null,iif(GSTVNOParty = '' or GSTVNOParty is null,'',GSTVNOParty),gstvno) as originalinvno, " & _
-                        " iif(mRefVdt is null,iif(GSTVnoPartyDT is null,format(vdt,'dd/mm/yyyy') else Convert(nvarchar,GSTVnoPartyDT,103) end else " & _
-                        " Convert(nvarchar,mRefVdt,103)  end as originalinvdate, " & _
+                        " iif(mRefVdt is null,iif(GSTVnoPartyDT is null,format(vdt,'dd/mm/yyyy'),format(GSTVnoPartyDT,'dd/mm/yyyy')), " & _
+                        " format(mRefVdt,'dd/mm/yyyy')) as originalinvdate, " & _
                         " Left(statecode,2) as pos,cstr(Amt) as InvoiceValue," & _
                         "'Taxable' as isExmpted,HSNCode as hsnsac,'' as description,'' as productid,'PAC' as uqc,cstr(TotQty) as quantity," & _
                         "cstr(GSTOn) as diffvalue,  cstr(IGSTPer) as igstrate,cstr(IGSTAmt) as igstamount,cstr(CGSTPer) as cgstrate,cstr(CGSTAmt) as cgstamount, " & _
                         " cstr(SGSTPer) as sgstrate,cstr(SGSTAmt) as sgstamount,cstr(GSTCessAmt) as cessamount,'' as utgstrate,'' as utgstamount,'No' as cancelled,'B2B' as TypeofInvoice " & _
                         " into zzTmpUploadGSTR from zzTmpUploadGSTR1 where GSTvno in ( " & gstvno & ")"
                 Else
-                    strSQLinv = "select processgstin,branchcode,case when appdt > vdt then '' else GSTNo end as gstin,Partyname as customername, " & _
+                    strSQLinv = "select processgstin,branchcode,iif(appdt > vdt,'',GSTNo) as gstin,Partyname as customername, " & _
                         " iif(vtyp = 'DN','Debit','Credit') as typeofnote, " & _
                         " GstVno as reviseddcnoteno, " & _
                         " format(Vdt,'dd/mm/yyyy') as reviseddcnotedate,cstr(amt01+taxamt) as totaldiffvalue, " & _
@@ -803,7 +803,7 @@ err1:
                     " into zzTmpUploadGSTR  " & _
                     " from zzTmpUploadGSTR1 where GSTvno in ( " & gstvno & ")"
                 Else
-                    strSQLinv = "select processgstin,branchcode,Left(statecode,2) as statecode,PartyName as customername,'' as customergstin,GSTvno as originalinvoiceno,Convert(nvarchar,vdt,103) as originalinvoicedate,'' as originalgstin, " & _
+                    strSQLinv = "select processgstin,branchcode,Left(statecode,2) as statecode,PartyName as customername,'' as customergstin,GSTvno as originalinvoiceno,format(vdt,'dd/mm/yyyy') as originalinvoicedate,'' as originalgstin, " & _
                     " GSTvno as invoiceNo,format(vdt,'dd/mm/yyyy') as invoiceDate,cstr(Amt) as invoicevalue, " & _
                     " Left(statecode,2) as pos,'' as invtype,'0' as reversecharge,'' as ecommercegstin,'' as advancedocumentno,'' as advancedocumentdate," & _
                     "'' as advancedocumentamount,'' as advancedocumenttax,'' as Advancedocumentcess,iif(cgstper+sgstper+IGSTPer = 0,'Exempt','Taxable') as isexempted," & _
@@ -867,7 +867,7 @@ err1:
 
                 strSQLinv = " select  '" & gGSTNo & "'  as processgstin,'" & gBranch & "' as branchcode,Gstno as supplierGSTIN, " &
                                 " iif(GSTNo = '','','R') as gstinInvoiceType,PartyName as supplierName, " &
-                                " GSTvno as invoiceNo,format(" & lDate & ",'dd/mm/yyyy') as invoiceDate, " &
+                                " GSTVnoParty as invoiceNo,format(" & lDate & ",'dd/mm/yyyy') as invoiceDate, " &
                                 " '' as totaltaxablevalue,cstr(Amt) as totalinvoicevalue,'' as totaltaxitc, " &
                                 " Left(statecode,2) as pos,'NO' as reversecharge,'' as supplyreversecharge,'' as advancedocumentno,'' as advancedocumentdate,'Taxable' as isexmpted, " &
                                 " HSNCode as hsnsac,'' as description,'' as productcode,'Bdl' as uqc,cstr(TotQty) as quantity,cstr(GSTOn) as taxablevalue, " &
@@ -880,7 +880,7 @@ err1:
             ElseIf type = "B2BUR" Then
                 strSQLinv = " select  '" & gGSTNo & "'  as processgstin,'" & gBranch & "' as branchcode,Gstno as supplierGSTIN, " &
                                 " iif(GSTNo = '','','R') as gstinInvoiceType,PartyName as supplierName, " &
-                                " GSTvno as invoiceNo,format(" & lDate & ",'dd/mm/yyyy') as invoiceDate, " &
+                                " GSTVnoParty as invoiceNo,format(" & lDate & ",'dd/mm/yyyy') as invoiceDate, " &
                                 " '' as totaltaxablevalue,cstr(Amt) as totalinvoicevalue,'' as totaltaxitc, " &
                                 " Left(statecode,2) as pos,'NO' as reversecharge,'' as supplyreversecharge,'' as advancedocumentno,'' as advancedocumentdate,'Taxable' as isexmpted, " &
                                 " HSNCode as hsnsac,'' as description,'' as productcode,'Bdl' as uqc,cstr(TotQty) as quantity,cstr(GSTOn) as taxablevalue, " &

@@ -205,8 +205,8 @@ Partial Public Class frmGSTR
                     ' With any Show All box ticked, the batch's earlier upload status, transaction
                     ' id and message are cleared before re-uploading.
                     If ChkShowAllSale.Checked = True Or cmdShowAllCDN.Checked = True Or cmdShowAllExp.Checked = True Then
-                        gda.InsertUpdateDeleteRecord("update zzTmpUploadGSTR2 set IDResult ='', TransId=0 ,uploadmsg=''  where GSTVno in (" + mGSTvno + ")")
-                        gda.InsertUpdateDeleteRecord("update SP1GstSumm S inner join zzTmpUploadGSTR1 z  on (s.Vdt = z.Vdt and S.vtype = z.Vtyp and S.Vno = z.vno)  set s.IDResult = z.IDResult,s.TransId = z.TransId,s.uploadmsg = z.uploadmsg   where s.vdt >= #" + Format(dtpFrom.Value, "dd-MMM-yyyy") + "# and s.vdt <= #" + Format(dtpTo.Value, "dd-MMM-yyyy") + "# and z.GSTVnoParty in (" + mGSTvno + ")")
+                        gda.InsertUpdateDeleteRecord("update zzTmpUploadGSTR1 set IDResult ='', TransId=0 ,uploadmsg=''  where GSTVno in (" + mGSTvno + ")")
+                        gda.InsertUpdateDeleteRecord("update SP1GstSumm S inner join zzTmpUploadGSTR1 z  on (s.Vdt = z.Vdt and S.vtype = z.Vtyp and S.Vno = z.vno)  set s.IDResult = z.IDResult,s.TransId = z.TransId,s.uploadmsg = z.uploadmsg   where s.vdt >= #" + Format(dtpFrom.Value, "dd-MMM-yyyy") + "# and s.vdt <= #" + Format(dtpTo.Value, "dd-MMM-yyyy") + "# and z.GSTvno in (" + mGSTvno + ")")
                     End If
                     Dim mStatus As Boolean
 
@@ -244,8 +244,8 @@ Partial Public Class frmGSTR
                                     ' A returned transid marks the whole batch as 'P' and copies
                                     ' it to SP1GstSumm within the chosen dates. Get_SaleInvoice
                                     ' then overwrites the rejected invoices with 'F'.
-                                    gda.InsertUpdateDeleteRecord("update zzTmpUploadGSTR1 set IDResult ='P', TransId=" + CLng(mtransid).ToString(System.Globalization.CultureInfo.InvariantCulture) + " where GSTVnoParty in (" + mGSTvno + ")")
-                                    gda.InsertUpdateDeleteRecord("update  SP1GstSumm s inner join zzTmpUploadGSTR1 Z  on (s.Vdt = z.Vdt and S.vtype = z.Vtyp and S.Vno = z.vno)   set s.IDResult =z.IDResult, s.TransId = z.TransId   where s.vdt >= #" + Format(dtpFrom.Value, "dd-MMM-yyyy") + "# and s.vdt <= #" + Format(dtpTo.Value, "dd-MMM-yyyy") + "#  and z.GSTVnoParty in (" + mGSTvno + ")")
+                                    gda.InsertUpdateDeleteRecord("update zzTmpUploadGSTR1 set IDResult ='P', TransId=" + CLng(mtransid).ToString(System.Globalization.CultureInfo.InvariantCulture) + " where GSTvno in (" + mGSTvno + ")")
+                                    gda.InsertUpdateDeleteRecord("update  SP1GstSumm s inner join zzTmpUploadGSTR1 Z  on (s.Vdt = z.Vdt and S.vtype = z.Vtyp and S.Vno = z.vno)   set s.IDResult =z.IDResult, s.TransId = z.TransId   where s.vdt >= #" + Format(dtpFrom.Value, "dd-MMM-yyyy") + "# and s.vdt <= #" + Format(dtpTo.Value, "dd-MMM-yyyy") + "#  and z.GSTvno in (" + mGSTvno + ")")
 
                                     Get_SaleInvoice(CInt(mtransid), lSaleType)
 

@@ -41,7 +41,7 @@ Partial Public Class frmGSTR
             End If
 
             lstrsql = " Select s.vdt,s.vtyp,s.vno,iif(isnull(a.altercode),'',a.altercode) as Altercode," & _
-                      "iif(s.acno = -1,s.Narr1,a.Name) as PartyName,  a.statecode,iif(a.gstno <> '',''," & _
+                      "iif(s.acno = -1,s.Narr1,a.Name) as PartyName,  a.statecode,iif(a.gstno is null,''," & _
                       "a.GSTNo) as GSTNO,  iif(isnull(s.GSTvno),'',s.GSTvno) as GstVno ,S.amt,s.amt01," & _
                       "s.taxamt,Sp1.IdResult, '" & gGSTNo & "'  as processgstin,'" & gBranch & "' as branchcode,  " & _
                       "iif(isnull(s.rem2),'',s.rem2) as Rem2,iif(isnull(s.rem1),'',s.rem1) as Rem1,s.Rem1dt,left(sg.hsncode," & CInt(cmbHSN.Text) & ") as HsnCode,sg.cgstper," & _
@@ -140,7 +140,7 @@ Partial Public Class frmGSTR
                           " and S.Vno = sp1.vno)  inner join Sp1gst sg on s.Vdt = sg.Vdt and S.vtype = sg.Vtype" & _
                           " and S.Vno = sg.vno)   where s.GSTno <> '' and " & _
                           " S.vtype = 'VS' and S.vdt between #" & Format(dtpFrom.Value, "dd-MMM-yyyy") & "# and" & _
-                          " #" & Format(dtpTo.Value, "dd-MMM-yyyy") & "# " & lSCheck
+                          " #" & Format(dtpTo.Value, "dd-MMM-yyyy") & "# " & Replace(Replace(lSCheck, "s.GSTvno", "sp1.GSTvno"), "A.altercode in (" & mGSTvno & ") or A.", "s.")
 
                 gda.InsertUpdateDeleteRecord(lstrsql)
                 gda.InsertUpdateDeleteRecord("Update zzTmpUploadGSTR1 set vno1=1")
@@ -187,14 +187,14 @@ Partial Public Class frmGSTR
                            " from zzTmpUploadGSTR1 where vno1=1 "
                 Else
                     mStrsql = " select Altercode,PartyName as CustomerName,statecode,GSTNo  as CustomerGSTIN," & _
-                         "GSTvno as invoiceNo,convert(varchar(10),vdt,103)  as invoiceDate,Amt as invoiceValue,case when IdResult = 'F' then 'Failed' else '' end as Status,Vno,Vtyp as Vtype,Amt as invoiceValue1" & _
+                         "GSTvno as invoiceNo,format(vdt,'dd/mm/yyyy')  as invoiceDate,Amt as invoiceValue,iif(IdResult = 'F','Failed','') as Status,Vno,Vtyp as Vtype,Amt as invoiceValue1" & _
                          " from zzTmpUploadGSTR1 where vno1=2 " & _
                          " group by altercode,PartyName,statecode,GSTNo,GSTvno,vdt,Amt,IdResult,Vno,Vtyp " & _
                          " order by PartyName,vdt,Vtyp,vno"
 
-                    lField = "select isnull(sum(GSTOn),0) as taxable,isnull(sum(CGSTAmt),0) as Cgstamt," & _
-                           "isnull(Sum(SGSTAmt),0) as Sgstamt,isnull(Sum(IGSTAmt),0) as Igstamt, " & _
-                           " isnull(sum(CGSTAmt),0) as Cgstamt1,isnull(Sum(SGSTAmt),0) as Sgstamt1,isnull(Sum(IGSTAmt),0) as Igstamt1" & _
+                    lField = "select iif(isnull(sum(GSTOn)),0,sum(GSTOn)) as taxable,iif(isnull(sum(CGSTAmt)),0,sum(CGSTAmt)) as Cgstamt," & _
+                           "iif(isnull(Sum(SGSTAmt)),0,Sum(SGSTAmt)) as Sgstamt,iif(isnull(Sum(IGSTAmt)),0,Sum(IGSTAmt)) as Igstamt, " & _
+                           " iif(isnull(sum(CGSTAmt)),0,sum(CGSTAmt)) as Cgstamt1,iif(isnull(Sum(SGSTAmt)),0,Sum(SGSTAmt)) as Sgstamt1,iif(isnull(Sum(IGSTAmt)),0,Sum(IGSTAmt)) as Igstamt1" & _
                            " from zzTmpUploadGSTR1 where vno1=2   "
                 End If
 

@@ -124,7 +124,7 @@ Partial Public Class frmGSTR
                             If (Not lTransid Is Nothing) Then
                                 If Long.TryParse(lTransid.ToString, Globalization.NumberStyles.Integer, Globalization.CultureInfo.InvariantCulture, lTransidNo) Then
                                     gda.InsertUpdateDeleteRecord("update SP1GstSumm GS  inner join Salepurchase1 s1 on (s1.Vdt = GS.Vdt and S1.vtyp = GS.Vtype and S1.Vno = GS.vno)  set IDResult ='P', TransId=" & lTransidNo.ToString(Globalization.CultureInfo.InvariantCulture) &
-                                                        " where Gs.vdt between '" & Format(dtpFrom.Value, "dd-MMM-yyyy") & "' and '" & Format(dtpTo.Value, "dd-MMM-yyyy") & "' and s1.GSTvno in(" & lVno & ")")
+                                                        " where Gs.vdt between #" & Format(dtpFrom.Value, "dd-MMM-yyyy") & "# and #" & Format(dtpTo.Value, "dd-MMM-yyyy") & "# and s1.GSTvno in(" & lVno & ")")
                                 Else
                                     CreateTextFile("SaleInv_Errlog_Transid.txt", mStrResponse, "ErrLog")
                                 End If

@@ -81,6 +81,7 @@ Partial Public Class frmGSTR
             headers(34) = "Transaction No"
             headers(35) = "Transaction Date"
             headers(36) = "Bussiness Name"
+            headers = headers(0).Split(vbTab).Concat(headers.Skip(1)).ToArray()
 
             cInvSeries = ""
             slvSheet = CreateObject("Excel.Application")

@@ -19,11 +19,13 @@ Partial Public Class frmGSTR
                 FillB2bSale()
                 mStrsql = "select iif(isnull(altercode),'',altercode) as Altercode, PartyName as customerName, statecode, GSTNo as customerGSTIN, GSTvno as invoiceNo,Format(vdt,'dd/mm/yyyy') as invoiceDate,Amt as invoiceValue,UploadMsg as Reason, Vno,Vtyp as Vtype,transid from zzTmpUploadGSTR1 where TransID <> 0  order by Vdt, Vtyp,vno"
             ElseIf lFlag = "CDN" Then
+                FillDNCN()
                 ' The nested iif returns GSTNo only when it is non-empty and appdt is before vdt.
                 ' Every other case, including both amount checks, yields an empty GSTIN.
                 mStrsql = "select  altercode , PartyName as customerName, statecode, iif(GSTNo = '' and Localcent = 'C' and Amt >= 250000,'',iif(GSTNo = '' and Localcent = 'L' and Amt < 250000,'',iif(gstno <> '' and (appdt < vdt),gstno,''))) as customerGSTIN, GSTvno as invoiceNo,format(vdt,'dd-mmm-yyyy') as invoiceDate,Amt as invoiceValue,UploadMsg as Reason, Vno as Vno,Vtyp as Vtype,transid from zzTmpUploadGSTR1 where TransID <> 0  order by Vdt,Vtyp,vno"
             ElseIf lFlag = "EXPORT" Then
-                mStrsql = "select altercode,PartyName as customerName, statecode,GSTNo as customerGSTIN, iif(isnull(GSTvno),'',isnull(GSTvno)) as invoiceNo,format(vdt,'dd-mmm-yyyy') as invoiceDate,Amt as invoiceValue,UploadMsg as Reason, Vno,Vtyp as Vtype,transid from zzTmpUploadGSTR1 where TransID <> 0 order by  Vdt, Vtyp , vno"
+                FillExport()
+                mStrsql = "select altercode,PartyName as customerName, statecode,GSTNo as customerGSTIN, iif(isnull(GSTvno),'',GSTvno) as invoiceNo,format(vdt,'dd-mmm-yyyy') as invoiceDate,Amt as invoiceValue,UploadMsg as Reason, Vno,Vtyp as Vtype,transid from zzTmpUploadGSTR1 where TransID <> 0 order by  Vdt, Vtyp , vno"
             End If
 
             lTAB = gda.GetDataTable(mStrsql)
@@ -211,6 +213,7 @@ Partial Public Class frmGSTR
         ElseIf rdSaleStatus.Checked = True Then
             GBInvoiceDetails.Text = "SALE INVOICE STATUS"
             SetgbGetSaleInvoice()
+            GetSALE_INVOICES_STATUS("INVOICE")
         ElseIf rdCdnStatus.Checked = True Then
             GBInvoiceDetails.Text = "SALE CDN STATUS"
             SetgbGetSaleInvoice()
@@ -255,8 +258,6 @@ Partial Public Class frmGSTR
             ' each time a status view opens.
             If rdSaleStatus.Checked = True And RdInvalid.Checked Then
                 UploadDataKARVY_Failed("B2B", "", False)
-            ElseIf rdCdnStatus.Checked = True And RdInvalid.Checked Then
-                UploadDataKARVY_Failed("B2C", "", False)
             ElseIf rdCdnStatus.Checked = True And RdInvalid.Checked Then
                 UploadDataKARVY_Failed("CDN", "", False)
             ElseIf rdExportStatus.Checked = True And RdInvalid.Checked Then
@@ -350,9 +351,8 @@ Partial Public Class frmGSTR
         Dim lImonth As Integer
 
         Try
-            ' For the current year the range always covers today's month, whatever month is
-            ' selected in cmbMonth.
-            If CDbl(cmbYear.SelectedItem.ToString) = Now.Year Then
+            ' For the current year, a month not yet ended gives today's month.
+            If CDbl(cmbYear.SelectedItem.ToString) = Now.Year AndAlso [DateTime].ParseExact(cmbMonth.SelectedItem.ToString(), "MMM", System.Globalization.CultureInfo.CurrentCulture).Month >= Now.Month Then
                 lToday = Now
                 dtpFrom.Value = CDate("01" & "-" & MonthName(lToday.Month) & "-" & lToday.Year)
                 ' DaysInMonth gives the last day of the month, for example 29 for February 2024.

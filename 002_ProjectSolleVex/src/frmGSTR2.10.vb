@@ -123,7 +123,7 @@ Partial Public Class frmGSTR2
             Select Case True
                 Case rdStatusB2BR.Checked And rdPurchaseStatus.Checked
                     UploadFailed("B2BR")
-                Case rdStatusB2BR.Checked And rdStatusB2BUR.Checked
+                Case rdStatusB2BUR.Checked And rdPurchaseStatus.Checked
                     UploadFailed("B2BUR")
                 Case rdCdnStatus.Checked
                     UploadFailed("CDN")
@@ -171,8 +171,7 @@ Partial Public Class frmGSTR2
             lUrl = mUrl_PurExport
         End If
 
-        ' The last grid row is left out of the upload, so a grid with one row uploads nothing.
-        Dim lCount As Integer = grid_SaleInvoice.RowCount - 1
+        Dim lCount As Integer = grid_SaleInvoice.RowCount
         If lCount = 0 Then Exit Sub
         ShowHideMessage(True, "Uploading data please wait !!!")
         ProgressBar1.Visible = True
@@ -337,7 +336,7 @@ Partial Public Class frmGSTR2
         Dim lSql As String = ""
         Dim lUrl As String = ""
 
-        If lFlag = "B2BR" Then
+        If lFlag = "B2BR" Or lFlag = "B2BUR" Then
             lUrl = mUrl_GetPurInvoice & lTrnId.ToString & "&=&type=Invalid"
         ElseIf lFlag = "CDN" Then
             lUrl = mUrl_GetPurCdn & lTrnId.ToString & "&=&type=Invalid"
@@ -376,9 +375,8 @@ Partial Public Class frmGSTR2
                         lSql = "update zzTmpUploadGSTR2 set IDResult='F' ,UploadMsg= '" & Replace(mIDMsg, "'", "''") & "' where GSTVnoParty in ('" & Replace(mGSTvno, "'", "''") & "')"
                         gda.InsertUpdateDeleteRecord(lSql)
 
-                        ' Unlike the upload step, this copy matches on GSTvno and is not limited
-                        ' to the date range.
-                        lSql = "update  SP1GstSumm s inner join zzTmpUploadGSTR2 Z  on (s.Vdt = z.Vdt and S.vtype = z.Vtyp and S.Vno = z.vno)  set  s.IDResult=z.idresult ,s.UploadMsg= z.UploadMsg   where z.GSTvno = ('" & Replace(mGSTvno, "'", "''") & "')"
+                        ' This copy is not limited to the date range.
+                        lSql = "update  SP1GstSumm s inner join zzTmpUploadGSTR2 Z  on (s.Vdt = z.Vdt and S.vtype = z.Vtyp and S.Vno = z.vno)  set  s.IDResult=z.idresult ,s.UploadMsg= z.UploadMsg   where z.GSTVnoParty = ('" & Replace(mGSTvno, "'", "''") & "')"
                         gda.InsertUpdateDeleteRecord(lSql)
 
                     Next

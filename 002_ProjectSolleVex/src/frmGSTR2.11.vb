@@ -96,7 +96,7 @@ Partial Public Class frmGSTR2
 
         ElseIf rdIMPGView.Checked = True Then
             SqlStr = " select Altercode,PartyName as CustomerName,statecode,GSTNo  as CustomerGSTIN,GSTVNOParty as invoiceNo," _
-                              & "convert(varchar(10),vdt,103)  as invoiceDate,Amt as invoiceValue,Vno,Vtyp as Vtype,iif(IdResult = 'F','Failed','') as Status from zzTmpUploadGSTR2 where vno1=4 " _
+                              & "format(vdt,'dd/mm/yyyy')  as invoiceDate,Amt as invoiceValue,Vno,Vtyp as Vtype,iif(IdResult = 'F','Failed','') as Status from zzTmpUploadGSTR2 where vno1=4 " _
                                 & " group by altercode,PartyName,statecode,GSTNo,GSTvno,vdt,Amt,IdResult,Vno,Vtyp,gstvnoparty,pbillno" _
                                 & " order by PartyName,vdt,Vtyp,vno"
 

@@ -116,7 +116,7 @@ Partial Public Class frmGSTR2
 
             ElseIf lFlag = "IMPG" Then
                 FillIMPG()
-                mStrsql = " select Altercode,PartyName as CustomerName,statecode,GSTNo  as CustomerGSTIN,GSTVNOParty as invoiceNo,convert(varchar(10),vdt,103)  as invoiceDate," &
+                mStrsql = " select Altercode,PartyName as CustomerName,statecode,GSTNo  as CustomerGSTIN,GSTVNOParty as invoiceNo,format(vdt,'dd/mm/yyyy')  as invoiceDate," &
                     "Amt as invoiceValue,Vno,Vtyp as Vtype," &
                     "iif(IdResult = 'F','Failed','') as Status from zzTmpUploadGSTR2 where vno1=4  group by altercode,PartyName,statecode,GSTNo,GSTvno,vdt,Amt,IdResult,Vno,Vtyp,gstvnoparty,pbillno" &
                     " order by PartyName,vdt,Vtyp,vno"

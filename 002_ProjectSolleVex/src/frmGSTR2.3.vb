@@ -31,7 +31,7 @@ Partial Public Class frmGSTR2
                         " as processgstin,'" & gBranch & "' as branchcode  ," & _
                         "left(sg.hsncode," & cmbHSN.Text & ") as HsnCode,sg.cgstper,sg.sgstper,sg.igstper,sg.gston," & _
                         "sg.cgstamt,sg.sgstamt,sg.igstamt,sg.gstcessper,sg.gstcessamt,sg.TotQty,3 as Vno1,s.mRefVdt,s.mRefvtype," & _
-                        "  s.mRefvno,iif(s.GstVnoParty or s.GstVnoParty ='',s.pbillno,s.GstVnoParty) as GSTVnoParty," & _
+                        "  s.mRefvno,iif(s.GstVnoParty is null or s.GstVnoParty ='',s.pbillno,s.GstVnoParty) as GSTVnoParty," & _
                         "  s.GSTVnoPartyDT,Sp1.TransId,sp1.UploadMsg ,s.Localcent,s.Pbillno,ae.appdt,s11.gstvnoparty as RefGstVno,s11.vdt as RefGstvdt,iif(isnull(S.Pbilldt),s.vdt,S.Pbilldt) as Pbilldt " & _
                         "  into zzTmpUploadGSTR2 " & _
                         " from (((((Salepurchase1 s inner join Sp1Gst sg " & _
@@ -74,15 +74,15 @@ Partial Public Class frmGSTR2
                 lAddCondition = " and SP1.IdResult = '' "
             End If
             If (mAddInvoice = True) Then
-                lAddCondition = " and (s1.GSTvno in (" & mGSTvno & ") or a.altercode in (" & mGSTvno & ") or a.GSTNo in (" & mGSTvno & "))"
+                lAddCondition = " and (s.GSTvno in (" & mGSTvno & ") or a.altercode in (" & mGSTvno & ") or a.GSTNo in (" & mGSTvno & "))"
             End If
             lAddinvQry = " Select s.vdt,s.vtyp,s.vno,iif(isnull(a.altercode),'',a.altercode) as Altercode,iif(s.acno = -1,s.Narr1,a.Name) as PartyName, " & _
                         " a.statecode,a.GSTNO,iif(isnull(s.GSTvno),'',s.GSTvno) as GstVno,S.amt,s.amt01,s.taxamt,Sp1.IdResult," & _
                         "  '" & gGSTNo & "' " & _
                         " as processgstin,'" & gBranch & "' as branchcode, " & _
                         " left(sg.hsncode," & cmbHSN.Text & ") as HsnCode,sg.cgstper,sg.sgstper,sg.igstper,sg.gston," & _
-                        "sg.cgstamt,sg.sgstamt,sg.igstamt,sg.gstcessper,sg.gstcessamt,sg.TotQty,3 as Vno1,s.mRefVdt,s.mRefvtype," & _
-                        "s.mRefvno,case when s.GSTVnoParty='' or s.GSTVnoParty is null then case when s.pbillno ='' or s.pbillno is null then s.gstvno else s.pbillno end else s.GSTVnoParty end as GSTVnoParty," & _
+                        "sg.cgstamt,sg.sgstamt,sg.igstamt,sg.gstcessper,sg.gstcessamt,sg.TotQty,4 as Vno1,s.mRefVdt,s.mRefvtype," & _
+                        "s.mRefvno,iif(s.GSTVnoParty='' or s.GSTVnoParty is null,iif(s.pbillno ='' or s.pbillno is null,s.gstvno,s.pbillno),s.GSTVnoParty) as GSTVnoParty," & _
                         "s.GSTVnoPartyDT,Sp1.TransId,sp1.UploadMsg ,s.Localcent,s.Pbillno,ae.appdt " & _
                         " into zzTmpUploadGSTR2 " & _
                         " from ((((Salepurchase1 s inner join Sp1Gst sg" & _

@@ -41,35 +41,35 @@ Partial Public Class frmGSTR2
                 sheetname = "CDN"
 
                 sstring = "select s1.GSTVno,s1.Vdt,a.Name,GS.BillAmt as Amount, sum(G.GSTOn) as taxable," _
-                        & "sum(isnull(G.CGSTAmt,0)) as CGST  ,sum(isnull(G.SGSTAmt,0)) as SGST,sum(isnull(G.IGSTAmt,0)) as IGST,a.StateCode " _
-                        & " from SP1Gst G with (nolock) inner join SP1GstSumm GS with (nolock) on (G.Vdt = GS.Vdt and G.vtype = GS.Vtype and G.Vno = GS.vno) " _
-                        & " inner join Salepurchase1 s1 with (nolock) on (s1.Vdt = GS.Vdt and S1.vtyp = GS.Vtype and S1.Vno = GS.vno) " _
-                        & " inner join Acm a with (nolock) on case when (s1.Trfac is null or s1.TrfAc = '') then Convert(nvarchar(10),s1.acno) else s1.TrfAc end = Convert(nvarchar(10),a.code) and a.slcd = s1.slcd " _
+                        & "sum(iif(isnull(G.CGSTAmt),0,G.CGSTAmt)) as CGST  ,sum(iif(isnull(G.SGSTAmt),0,G.SGSTAmt)) as SGST,sum(iif(isnull(G.IGSTAmt),0,G.IGSTAmt)) as IGST,a.StateCode " _
+                        & " from ((SP1Gst G inner join SP1GstSumm GS on (G.Vdt = GS.Vdt and G.vtype = GS.Vtype and G.Vno = GS.vno)) " _
+                        & " inner join Salepurchase1 s1 on (s1.Vdt = GS.Vdt and S1.vtyp = GS.Vtype and S1.Vno = GS.vno)) " _
+                        & " inner join Acm a on iif(s1.Trfac is null or s1.TrfAc = '',cstr(s1.acno),s1.TrfAc) = cstr(a.code) and a.slcd = s1.slcd " _
                         & " where s1.GSTvno <> '' and a.GSTno <> '' and (GS.vtype in ('ES') or (GS.vtype like 'DN' and (GS.Inout = 'I' or GS.Inout = ''))" _
                         & " or (GS.vtype like 'PR' and S1.Rncn = '*')) " _
-                        & " and GS.Rcm = 'N' and GS.lorc <> 'I' and s1.Taxamt <> 0 and GS.vdt between '" & Format(dtpFrom.Value, "dd-MMM-yyyy") & "' and '" & Format(dtpTo.Value, "dd-MMM-yyyy") & "'" & endR _
+                        & " and GS.Rcm = 'N' and GS.lorc <> 'I' and s1.Taxamt <> 0 and GS.vdt between #" & Format(dtpFrom.Value, "dd-MMM-yyyy") & "# and #" & Format(dtpTo.Value, "dd-MMM-yyyy") & "#" & endR _
                         & " group by s1.gstvno,s1.vdt,a.name,a.statecode,GS.BillAmt order by s1.vdt,s1.gstvno,a.name"
 
             ElseIf rdIMPGView.Checked = True Then
                 sheetname = "IMPG"
 
                 sstring = "select s1.GSTVno,s1.Vdt,a.Name,GS.BillAmt as Amount, sum(G.GSTOn) as taxable," _
-                        & "sum(isnull(G.CGSTAmt,0)) as CGST  ,sum(isnull(G.SGSTAmt,0)) as SGST,sum(isnull(G.IGSTAmt,0)) as IGST,a.StateCode " _
-                        & " from SP1Gst G with (nolock) inner join SP1GstSumm GS with (nolock) on (G.Vdt = GS.Vdt and G.vtype = GS.Vtype and G.Vno = GS.vno)" _
-                        & " inner join Salepurchase1 s1 with (nolock) on (s1.Vdt = GS.Vdt and S1.vtyp = GS.Vtype and S1.Vno = GS.vno) " _
-                        & " inner join Acm a with (nolock) on case when (s1.Trfac is null or s1.TrfAc = '') then Convert(nvarchar(10),s1.acno) else s1.TrfAc end = Convert(nvarchar(10),a.code) and a.slcd = s1.slcd " _
-                        & " where GS.GSTvno <> '' and GS.vtype in ('PB') and GS.lorc = 'I' and GS.Rcm = 'N' and GS.vdt between '" & Format(dtpFrom.Value, "dd-MMM-yyyy") & "' and '" & Format(dtpTo.Value, "dd-MMM-yyyy") & "' " & endR _
+                        & "sum(iif(isnull(G.CGSTAmt),0,G.CGSTAmt)) as CGST  ,sum(iif(isnull(G.SGSTAmt),0,G.SGSTAmt)) as SGST,sum(iif(isnull(G.IGSTAmt),0,G.IGSTAmt)) as IGST,a.StateCode " _
+                        & " from ((SP1Gst G inner join SP1GstSumm GS on (G.Vdt = GS.Vdt and G.vtype = GS.Vtype and G.Vno = GS.vno))" _
+                        & " inner join Salepurchase1 s1 on (s1.Vdt = GS.Vdt and S1.vtyp = GS.Vtype and S1.Vno = GS.vno)) " _
+                        & " inner join Acm a on iif(s1.Trfac is null or s1.TrfAc = '',cstr(s1.acno),s1.TrfAc) = cstr(a.code) and a.slcd = s1.slcd " _
+                        & " where GS.GSTvno <> '' and GS.vtype in ('PB') and GS.lorc = 'I' and GS.Rcm = 'N' and GS.vdt between #" & Format(dtpFrom.Value, "dd-MMM-yyyy") & "# and #" & Format(dtpTo.Value, "dd-MMM-yyyy") & "# " & endR _
                         & " group by s1.gstvno,s1.vdt,a.name,a.statecode,GS.BillAmt order by s1.vdt,s1.gstvno,a.name "
 
             Else
                 sstring = "select s1.GSTVno,s1.Vdt,a.Name,GS.BillAmt as Amount, sum(G.GSTOn) as taxable," _
-                        & "sum(isnull(G.CGSTAmt,0)) as [CGST],sum(isnull(G.SGSTAmt,0)) as [SGST]  ,sum(isnull(G.IGSTAmt,0)) as [IGST],a.StateCode" _
-                        & " from SP1Gst G with (nolock) " _
-                        & " inner join SP1GstSumm GS with (nolock) on (G.Vdt = GS.Vdt and G.vtype = GS.Vtype and G.Vno = GS.vno) " _
-                        & " inner join Salepurchase1 s1 with (nolock) on (s1.Vdt = GS.Vdt and S1.vtyp = GS.Vtype and S1.Vno = GS.vno) " _
-                        & " inner join Acm a with (nolock) on case when (s1.Trfac is null or s1.TrfAc = '') then Convert(nvarchar(10),s1.acno) else s1.TrfAc end = Convert(nvarchar(10),a.code) and a.slcd = s1.slcd " _
+                        & "sum(iif(isnull(G.CGSTAmt),0,G.CGSTAmt)) as [CGST],sum(iif(isnull(G.SGSTAmt),0,G.SGSTAmt)) as [SGST]  ,sum(iif(isnull(G.IGSTAmt),0,G.IGSTAmt)) as [IGST],a.StateCode" _
+                        & " from ((SP1Gst G " _
+                        & " inner join SP1GstSumm GS on (G.Vdt = GS.Vdt and G.vtype = GS.Vtype and G.Vno = GS.vno)) " _
+                        & " inner join Salepurchase1 s1 on (s1.Vdt = GS.Vdt and S1.vtyp = GS.Vtype and S1.Vno = GS.vno)) " _
+                        & " inner join Acm a on iif(s1.Trfac is null or s1.TrfAc = '',cstr(s1.acno),s1.TrfAc) = cstr(a.code) and a.slcd = s1.slcd " _
                         & " where" & filtstring & " a.lorc <> 'I' and (S1.trntype = 'PB' or (S1.trntype='BR' and GS.Lorc = 'C'))" _
-                        & " and GS.vdt between '" & Format(dtpFrom.Value, "dd-MMM-yyyy") & "' and '" & Format(dtpTo.Value, "dd-MMM-yyyy") & "'" & endR _
+                        & " and GS.vdt between #" & Format(dtpFrom.Value, "dd-MMM-yyyy") & "# and #" & Format(dtpTo.Value, "dd-MMM-yyyy") & "#" & endR _
                         & " group by s1.gstvno,s1.vdt,a.name,a.statecode,GS.BillAmt order by s1.vdt,s1.gstvno,a.name"
             End If
 

@@ -36,34 +36,34 @@ Partial Public Class frmGSTR2
             ' The CDN and IMPG views override selectedType set above and do not use GR.
             If rdCdnView.Checked = True Then
                 selectedType = "CDN"
-                ' A blank or null TrfAc falls back to acno. Both sides become nvarchar(10) so the
+                ' A blank or null TrfAc falls back to acno. Both sides become text so the
                 ' account match is a string comparison.
                 selected = "select s1.Vdt,s1.GSTVno as InvoiceNo,a.Name,a.GSTNo,G.hsncode,G.GSTOn as taxable," & _
-               "G.CGSTPer  ,G.CGSTAmt,g.SGSTPer,G.SGSTAmt,G.IGSTPer,G.IGSTAmt,GS.BillAmt as Amount  from SP1Gst" & _
-               " G with (nolock) inner join SP1GstSumm GS with (nolock) on (G.Vdt = GS.Vdt and G.vtype = GS.Vtype and G.Vno = GS.vno) " & _
-               " inner join Salepurchase1 s1 with (nolock) on (s1.Vdt = GS.Vdt and S1.vtyp = GS.Vtype and S1.Vno = GS.vno) " & _
-               " inner join Acm a with (nolock) on case when (s1.Trfac is null or s1.TrfAc = '') then Convert(nvarchar(10),s1.acno) else s1.TrfAc end = Convert(nvarchar(10),a.code) and a.slcd = s1.slcd " & _
+               "G.CGSTPer  ,G.CGSTAmt,g.SGSTPer,G.SGSTAmt,G.IGSTPer,G.IGSTAmt,GS.BillAmt as Amount  from ((SP1Gst" & _
+               " G inner join SP1GstSumm GS on (G.Vdt = GS.Vdt and G.vtype = GS.Vtype and G.Vno = GS.vno)) " & _
+               " inner join Salepurchase1 s1 on (s1.Vdt = GS.Vdt and S1.vtyp = GS.Vtype and S1.Vno = GS.vno)) " & _
+               " inner join Acm a on iif(s1.Trfac is null or s1.TrfAc = '',cstr(s1.acno),s1.TrfAc) = cstr(a.code) and a.slcd = s1.slcd " & _
                " where s1.GSTvno <> '' and a.GSTno <> '' and (GS.vtype in ('ES') or (GS.vtype like 'DN' and (GS.Inout = 'I' or GS.Inout = '')) or (GS.vtype like 'PR' and S1.Rncn = '*')) " & _
-               " and GS.Rcm = 'N' and GS.lorc <> 'I' and s1.Taxamt <> 0 and GS.vdt between '" & Format(dtpFrom.Value, "dd-MMM-yyyy") & "' and '" & Format(dtpTo.Value, "dd-MMM-yyyy") & "'" & ExpGR
+               " and GS.Rcm = 'N' and GS.lorc <> 'I' and s1.Taxamt <> 0 and GS.vdt between #" & Format(dtpFrom.Value, "dd-MMM-yyyy") & "# and #" & Format(dtpTo.Value, "dd-MMM-yyyy") & "#" & ExpGR
             ElseIf rdIMPGView.Checked = True Then
                 selectedType = "IMPG"
                 selected = "select s1.Vdt,s1.GSTVno as InvoiceNo,a.Name,a.GSTNo,G.hsncode,G.GSTOn as taxable," & _
-                "G.CGSTPer  ,G.CGSTAmt,g.SGSTPer,G.SGSTAmt,G.IGSTPer,G.IGSTAmt,GS.BillAmt as Amount  from SP1Gst" & _
-                " G with (nolock) inner join SP1GstSumm GS with (nolock) on (G.Vdt = GS.Vdt and G.vtype = GS.Vtype and G.Vno = GS.vno)" & _
-                " inner join Salepurchase1 s1 with (nolock) on (s1.Vdt = GS.Vdt and S1.vtyp = GS.Vtype and S1.Vno = GS.vno) " & _
-                " inner join Acm a with (nolock) on case when (s1.Trfac is null or s1.TrfAc = '') then Convert(nvarchar(10),s1.acno) else s1.TrfAc end =" & _
-                " Convert(nvarchar(10),a.code) and a.slcd = s1.slcd  where GS.GSTvno <> '' and GS.vtype in" & _
-                " ('PB') and GS.lorc = 'I' and GS.Rcm = 'N' and GS.vdt between '" & Format(dtpFrom.Value, "dd-MMM-yyyy") & "' and '" & Format(dtpTo.Value, "dd-MMM-yyyy") & "' " & ExpGR
+                "G.CGSTPer  ,G.CGSTAmt,g.SGSTPer,G.SGSTAmt,G.IGSTPer,G.IGSTAmt,GS.BillAmt as Amount  from ((SP1Gst" & _
+                " G inner join SP1GstSumm GS on (G.Vdt = GS.Vdt and G.vtype = GS.Vtype and G.Vno = GS.vno))" & _
+                " inner join Salepurchase1 s1 on (s1.Vdt = GS.Vdt and S1.vtyp = GS.Vtype and S1.Vno = GS.vno)) " & _
+                " inner join Acm a on iif(s1.Trfac is null or s1.TrfAc = '',cstr(s1.acno),s1.TrfAc) =" & _
+                "cstr(a.code) and a.slcd = s1.slcd  where GS.GSTvno <> '' and GS.vtype in" & _
+                " ('PB') and GS.lorc = 'I' and GS.Rcm = 'N' and GS.vdt between #" & Format(dtpFrom.Value, "dd-MMM-yyyy") & "# and #" & Format(dtpTo.Value, "dd-MMM-yyyy") & "# " & ExpGR
             Else
 
                 selected = "select s1.Vdt,s1.GSTVno as InvoiceNo,a.Name,a.GSTNo,G.hsncode,G.GSTOn as taxable," & _
 "G.CGSTPer,G.CGSTAmt,g.SGSTPer,G.SGSTAmt,G.IGSTPer,G.IGSTAmt,GS.BillAmt as Amount " & _
-" from SP1Gst G with (nolock) " & _
-" inner join SP1GstSumm GS with (nolock) on (G.Vdt = GS.Vdt and G.vtype = GS.Vtype and G.Vno = GS.vno) " & _
-" inner join Salepurchase1 s1 with (nolock) on (s1.Vdt = GS.Vdt and S1.vtyp = GS.Vtype and S1.Vno = GS.vno) " & _
-" inner join Acm a with (nolock) on case when (s1.Trfac is null or s1.TrfAc = '') then Convert(nvarchar(10),s1.acno) else s1.TrfAc end = Convert(nvarchar(10),a.code) and a.slcd = s1.slcd " & _
+" from ((SP1Gst G " & _
+" inner join SP1GstSumm GS on (G.Vdt = GS.Vdt and G.vtype = GS.Vtype and G.Vno = GS.vno)) " & _
+" inner join Salepurchase1 s1 on (s1.Vdt = GS.Vdt and S1.vtyp = GS.Vtype and S1.Vno = GS.vno)) " & _
+" inner join Acm a on iif(s1.Trfac is null or s1.TrfAc = '',cstr(s1.acno),s1.TrfAc) = cstr(a.code) and a.slcd = s1.slcd " & _
 " where" & GR & " a.lorc <> 'I' and (S1.trntype = 'PB' or (S1.trntype='BR' and GS.Lorc = 'C')) " & _
-" and GS.vdt between '" & Format(dtpFrom.Value, "dd-MMM-yyyy") & "' and '" & Format(dtpTo.Value, "dd-MMM-yyyy") & "'" & ExpGR
+" and GS.vdt between #" & Format(dtpFrom.Value, "dd-MMM-yyyy") & "# and #" & Format(dtpTo.Value, "dd-MMM-yyyy") & "#" & ExpGR
             End If
             drSG = gda.GetRecords(selected)
             If drSG.HasRows Then
