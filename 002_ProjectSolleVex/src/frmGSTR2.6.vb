@@ -38,7 +38,6 @@ Partial Public Class frmGSTR2
                 arr(cnt, 6) = grid_SaleInvoice.Item("invoiceValue", rowIndex).Value
                 arr(cnt, 7) = grid_SaleInvoice.Item("Reason", rowIndex).Value
 
-                rowIndex = rowIndex + 1
                 cnt = cnt + 1
             Next
             If cnt > 0 Then
@@ -120,6 +119,139 @@ Partial Public Class frmGSTR2
         End If
         btnCreateExcel.Cursor = Cursors.Default
 
+    End Sub
+
+    ''' <summary>
+    ''' Writes every line of the pending purchase list in zzTmpUploadGSTR2 (B2BR or B2BUR) to a new
+    ''' Excel workbook, one row per HSN line of each supplier invoice.
+    ''' </summary>
+    Private Sub ExcelB2BROrB2BUR()
+        Dim rsExcel As OleDb.OleDbDataReader
+        Dim xlApp, xlWorkBook, xlWorkSheet As Object
+        Dim dims(200000, 21) As Object
+        Dim nId As Long = 0
+        Dim cCol As String = "V"
+        Dim headers() As String = {"GSTIN of the supplier", "Name of the supplier", "Supplier invoice no", "Voucher no",
+            "Invoice date", "Invoice value", "Place of supply", "Reverse charge", "Supply type", "HSN/ SAC", "Quantity", "UQC",
+            "Taxable value", "IGST rate", "IGST amount", "CGST rate", "CGST amount", "SGST rate", "SGST amount", "Cess amount",
+            "Company GSTIN", "Branch Code"}
+        Try
+            rsExcel = gda.GetRecords("select Left(statecode,2) as pos,* from zzTmpUploadGSTR2 order by PartyName,vdt,vtyp,vno")
+            Do While rsExcel.Read
+                dims(nId, 0) = "'" & rsExcel("GSTNo")
+                dims(nId, 1) = rsExcel("PartyName")
+                dims(nId, 2) = "'" & rsExcel("GSTVnoParty")
+                dims(nId, 3) = "'" & rsExcel("GstVno")
+                dims(nId, 4) = "'" & rsExcel("vdt")
+                dims(nId, 5) = rsExcel("Amt")
+                dims(nId, 6) = "'" & rsExcel("pos")
+                dims(nId, 7) = "N"
+                dims(nId, 8) = IIf(rsExcel("Localcent") & "" = "C", "INTER", "INTRA")
+                dims(nId, 9) = "'" & rsExcel("HsnCode")
+                dims(nId, 10) = rsExcel("TotQty")
+                dims(nId, 11) = "PAC"
+                dims(nId, 12) = rsExcel("GSTOn")
+                dims(nId, 13) = rsExcel("Igstper")
+                dims(nId, 14) = rsExcel("IGSTAmt")
+                dims(nId, 15) = rsExcel("Cgstper")
+                dims(nId, 16) = rsExcel("CGSTAmt")
+                dims(nId, 17) = rsExcel("Sgstper")
+                dims(nId, 18) = rsExcel("SGSTAmt")
+                dims(nId, 19) = rsExcel("GSTCessAmt")
+                dims(nId, 20) = rsExcel("processgstin")
+                dims(nId, 21) = rsExcel("branchcode")
+                nId = nId + 1
+            Loop
+            rsExcel.Close()
+
+            xlApp = CreateObject("Excel.Application")
+            xlWorkBook = xlApp.Workbooks.Add
+            xlWorkSheet = xlApp.Sheets(1)
+            If nId > 0 Then
+                With xlWorkSheet
+                    .range("A1:" & cCol & "1").HorizontalAlignment = -4108
+                    .range("A1:" & cCol & "1").Font.Size = 12
+                    .range("A1:" & cCol & "1").Font.Bold = True
+                    .range("A1:" & cCol & "1").Value = headers
+                    .range("A2").Resize(nId, 22).Value = dims
+                    .range("A1:" & cCol & nId + 1).Font.Name = "Calibri"
+                    .Range("A:" & cCol).entirecolumn.autofit
+                End With
+            End If
+            xlApp.visible = True
+            xlWorkBook = Nothing
+            xlApp = Nothing
+        Catch ex As Exception
+            CreateTextFile("GSTR2B2BExcel.txt", ex.Message, "ErrLog")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Writes every line of the pending purchase credit/debit note list in zzTmpUploadGSTR2 to a new
+    ''' Excel workbook, with the type and reason the upload sends and the invoice each note refers to.
+    ''' </summary>
+    Private Sub ExcelCDNR()
+        Dim rsExcel As OleDb.OleDbDataReader
+        Dim xlApp, xlWorkBook, xlWorkSheet As Object
+        Dim dims(200000, 23) As Object
+        Dim nId As Long = 0
+        Dim cCol As String = "X"
+        Dim headers() As String = {"GSTIN of the supplier", "Name of the supplier", "Type", "Note/Voucher No", "Note/Voucher Date",
+            "Total Value", "Reason For Note", "Invoice No", "Invoice Date", "Indicate whether the supply is taxable/exempt/Non-GST",
+            "HSN / SAC", "Quantity", "UQC", "Taxable value", "IGST Rate", "IGST Amount", "CGST Rate", "CGST Amount", "SGST Rate",
+            "SGST Amount", "Cess Amount", "Company GSTIN", "Branch Code", "POS"}
+        Try
+            rsExcel = gda.GetRecords("select Left(statecode,2) as pos,* from zzTmpUploadGSTR2 order by PartyName,vdt,vtyp,vno")
+            Do While rsExcel.Read
+                dims(nId, 0) = "'" & rsExcel("GSTNo")
+                dims(nId, 1) = rsExcel("PartyName")
+                ' As in the upload: CN is a credit note, DN and PR debit notes.
+                dims(nId, 2) = IIf(rsExcel("vtyp") = "CN", "Credit", "Debit")
+                dims(nId, 3) = "'" & rsExcel("GSTVnoParty")
+                dims(nId, 4) = "'" & rsExcel("vdt")
+                dims(nId, 5) = rsExcel("Amt")
+                dims(nId, 6) = IIf(rsExcel("vtyp") = "DN", "Correction in Invoice", IIf(rsExcel("vtyp") = "CN", "Change in POS", "Sales Return"))
+                dims(nId, 7) = "'" & rsExcel("RefGstVno")
+                dims(nId, 8) = "'" & rsExcel("RefGstvdt")
+                dims(nId, 9) = IIf(rsExcel("cgstper") + rsExcel("sgstper") + rsExcel("igstper") = 0, "Exempt", "Taxable")
+                dims(nId, 10) = "'" & rsExcel("HsnCode")
+                dims(nId, 11) = rsExcel("TotQty")
+                dims(nId, 12) = "PAC"
+                dims(nId, 13) = rsExcel("GSTOn")
+                dims(nId, 14) = rsExcel("Igstper")
+                dims(nId, 15) = rsExcel("IGSTAmt")
+                dims(nId, 16) = rsExcel("Cgstper")
+                dims(nId, 17) = rsExcel("CGSTAmt")
+                dims(nId, 18) = rsExcel("Sgstper")
+                dims(nId, 19) = rsExcel("SGSTAmt")
+                dims(nId, 20) = rsExcel("GSTCessAmt")
+                dims(nId, 21) = rsExcel("processgstin")
+                dims(nId, 22) = rsExcel("branchcode")
+                dims(nId, 23) = "'" & rsExcel("pos")
+                nId = nId + 1
+            Loop
+            rsExcel.Close()
+
+            xlApp = CreateObject("Excel.Application")
+            xlWorkBook = xlApp.Workbooks.Add
+            xlWorkSheet = xlApp.Sheets(1)
+            If nId > 0 Then
+                With xlWorkSheet
+                    .range("A1:" & cCol & "1").HorizontalAlignment = -4108
+                    .range("A1:" & cCol & "1").Font.Size = 12
+                    .range("A1:" & cCol & "1").Font.Bold = True
+                    .range("A1:" & cCol & "1").Value = headers
+                    .range("A2").Resize(nId, 24).Value = dims
+                    .range("A1:" & cCol & nId + 1).Font.Name = "Calibri"
+                    .Range("A:" & cCol).entirecolumn.autofit
+                End With
+            End If
+            xlApp.visible = True
+            xlWorkBook = Nothing
+            xlApp = Nothing
+        Catch ex As Exception
+            CreateTextFile("GSTR2CDNExcel.txt", ex.Message, "ErrLog")
+        End Try
     End Sub
 
 End Class
