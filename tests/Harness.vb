@@ -66,6 +66,17 @@ Public Module Harness
         Next
     End Sub
 
+    Private web As WebStandIn.ProxyServer
+
+    ''' <summary>Starts the web stand-in once for the test run and sends the program's web requests through it.</summary>
+    Public Sub StartWeb()
+        If web IsNot Nothing Then Exit Sub
+        Dim port = FreePort()
+        web = New WebStandIn.ProxyServer(port)
+        web.Start()
+        Net.WebRequest.DefaultWebProxy = New Net.WebProxy("127.0.0.1", port)
+    End Sub
+
     ''' <summary>A free TCP port on the loopback address.</summary>
     Public Function FreePort() As Integer
         Dim l As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)

@@ -74,7 +74,7 @@ err1:
         Dim rst As OleDbDataReader
         rst = gda.GetRecords("select count(*),cgst,sgst,igst,altercode,name from master where slcd = 'HC' group by cgst,sgst,igst,altercode,name having count(*) > 1")
         If rst.HasRows Then
-            gda.InsertUpdateDeleteRecord("delete * from master where slcd = 'HC' and [altercode] not in (select last([altercode]) from  master where slcd = 'HC')")
+            gda.InsertUpdateDeleteRecord("delete * from master where slcd = 'HC' and [code] not in (select last([code]) from  master where slcd = 'HC' group by cgst,sgst,igst,altercode,name)")
         End If
         rst.Close()
     End Sub

@@ -1,0 +1,83 @@
+-- Stand-in data: sample accounting rows of SolleVex's esdata.mdb (Access SQL), loaded when the Access stand-in makes a new database.
+-- One company, parties with and without GSTIN, HSN rows, and sale and purchase vouchers of each kind the GSTR-1 and GSTR-2 screens list, in Nov and Dec 2026.
+INSERT INTO control (Compname1, branch, fyearfrom, fyearto, gstno) VALUES ('SOLLEVEX PHARMA DISTRIBUTORS', 'PUNE', #01-Apr-2026#, #31-Mar-2027#, '27AAECS1234F1ZO');
+
+INSERT INTO master (code, slcd, altercode, name, cgst, sgst, igst) VALUES (1, 'HC', '30049099', 'MEDICAMENTS', 6.0, 6.0, 0.0);
+INSERT INTO master (code, slcd, altercode, name, cgst, sgst, igst) VALUES (2, 'HC', '30049099', 'MEDICAMENTS', 0.0, 0.0, 12.0);
+INSERT INTO master (code, slcd, altercode, name, cgst, sgst, igst) VALUES (3, 'HC', '30049099', 'MEDICAMENTS', 6.0, 6.0, 0.0);
+INSERT INTO master (code, slcd, altercode, name, cgst, sgst, igst) VALUES (4, 'HC', '30039090', 'AYURVEDIC MEDICINES', 0.0, 0.0, 12.0);
+INSERT INTO master (code, slcd, altercode, name, cgst, sgst, igst) VALUES (5, 'HC', '30049099', 'MEDICAMENTS', 2.5, 2.5, 0.0);
+INSERT INTO master (code, slcd, altercode, name, cgst, sgst, igst) VALUES (6, 'HC', '29420090', 'ORGANIC COMPOUNDS', 0.0, 0.0, 18.0);
+INSERT INTO master (code, slcd, altercode, name, cgst, sgst, igst) VALUES (7, 'HC', '30039090', 'AYURVEDIC MEDICINES', 0.0, 0.0, 0.0);
+
+INSERT INTO Acm (code, slcd, altercode, name, email, statecode, GSTNo, lorc) VALUES (101, 'SL', 'C101', 'SHREE GANESH MEDICALS', 'ganesh.medicals@example.com', '27', '27AAPFS1234K1ZW', 'L');
+INSERT INTO Acm (code, slcd, altercode, name, email, statecode, GSTNo, lorc) VALUES (102, 'SL', 'C102', 'KARNATAKA PHARMA TRADERS', 'kpt@example.com', '29', '29AADCK5678L1ZS', 'C');
+INSERT INTO Acm (code, slcd, altercode, name, email, statecode, GSTNo, lorc) VALUES (103, 'SL', 'C103', 'RAHUL MEDICAL STORES', '', '27', '', 'L');
+INSERT INTO Acm (code, slcd, altercode, name, email, statecode, GSTNo, lorc) VALUES (104, 'SL', 'C104', 'GLOBAL HEALTH LLC', 'orders@example.com', '96', '', 'I');
+INSERT INTO Acm (code, slcd, altercode, name, email, statecode, GSTNo, lorc) VALUES (-1, 'SL', 'CASH', 'CASH', '', '27', '', 'L');
+INSERT INTO Acm (code, slcd, altercode, name, email, statecode, GSTNo, lorc) VALUES (201, 'PL', 'S201', 'MAHA DRUG DISTRIBUTORS', 'mdd@example.com', '27', '27AAGCM4321P1Z5', 'L');
+INSERT INTO Acm (code, slcd, altercode, name, email, statecode, GSTNo, lorc) VALUES (202, 'PL', 'S202', 'GUJARAT LIFESCIENCES', 'gl@example.com', '24', '24AABCG8765Q1ZW', 'C');
+INSERT INTO Acm (code, slcd, altercode, name, email, statecode, GSTNo, lorc) VALUES (203, 'PL', 'S203', 'LOCAL HERBAL SUPPLIER', '', '27', '', 'L');
+INSERT INTO Acm (code, slcd, altercode, name, email, statecode, GSTNo, lorc) VALUES (204, 'PL', 'S204', 'SWISS API AG', 'sales@example.com', '96', '', 'I');
+INSERT INTO acmextra (code, slcd, appdt, gsttype) VALUES (101, 'SL', #01-Jul-2017#, 'R');
+INSERT INTO acmextra (code, slcd, appdt, gsttype) VALUES (102, 'SL', #01-Jul-2017#, 'R');
+INSERT INTO acmextra (code, slcd, appdt, gsttype) VALUES (201, 'PL', #01-Jul-2017#, 'R');
+INSERT INTO acmextra (code, slcd, appdt, gsttype) VALUES (202, 'PL', #01-Jul-2017#, 'R');
+
+-- Sales: B2B (local and inter-state), B2C (unregistered party and cash), export, credit note, sale return and debit note.
+INSERT INTO Salepurchase1 (vdt, vtyp, vno, trntype, acno, slcd, localcent, amt, amt01, taxamt, GSTvno) VALUES (#20-Nov-2026#, 'S1', 91, 'SB', 101, 'SL', 'L', 8960.0, 8000.0, 960.0, 'SV/2627/0091');
+INSERT INTO SP1GstSumm (vdt, vtype, vno, BillAmt, Lorc, Rcm, Inout, CGSTtax, SGSTtax, IGSTTax, GSTvno, GSTVnoParty, IDResult, UploadMsg, TransId) VALUES (#20-Nov-2026#, 'S1', 91, 8960.0, 'L', 'N', 'O', 480.0, 480.0, 0.0, 'SV/2627/0091', '', '', '', 0);
+INSERT INTO SP1Gst (vdt, vtype, vno, HSNCode, TotQty, GSTOn, CGSTPer, SGSTPer, IGSTPer, CGSTAmt, SGSTAmt, IGSTAmt, GSTCessPer, GSTCessAmt) VALUES (#20-Nov-2026#, 'S1', 91, '30049099', 80.0, 8000.0, 6.0, 6.0, 0.0, 480.0, 480.0, 0.0, 0.0, 0.0);
+INSERT INTO Salepurchase1 (vdt, vtyp, vno, trntype, acno, slcd, localcent, amt, amt01, taxamt, GSTvno) VALUES (#02-Dec-2026#, 'S1', 101, 'SB', 101, 'SL', 'L', 11200.0, 10000.0, 1200.0, 'SV/2627/0101');
+INSERT INTO SP1GstSumm (vdt, vtype, vno, BillAmt, Lorc, Rcm, Inout, CGSTtax, SGSTtax, IGSTTax, GSTvno, GSTVnoParty, IDResult, UploadMsg, TransId) VALUES (#02-Dec-2026#, 'S1', 101, 11200.0, 'L', 'N', 'O', 600.0, 600.0, 0.0, 'SV/2627/0101', '', '', '', 0);
+INSERT INTO SP1Gst (vdt, vtype, vno, HSNCode, TotQty, GSTOn, CGSTPer, SGSTPer, IGSTPer, CGSTAmt, SGSTAmt, IGSTAmt, GSTCessPer, GSTCessAmt) VALUES (#02-Dec-2026#, 'S1', 101, '30049099', 100.0, 10000.0, 6.0, 6.0, 0.0, 600.0, 600.0, 0.0, 0.0, 0.0);
+INSERT INTO Salepurchase1 (vdt, vtyp, vno, trntype, acno, slcd, localcent, amt, amt01, taxamt, GSTvno) VALUES (#04-Dec-2026#, 'S1', 102, 'SB', 102, 'SL', 'C', 7840.0, 7000.0, 840.0, 'SV/2627/0102');
+INSERT INTO SP1GstSumm (vdt, vtype, vno, BillAmt, Lorc, Rcm, Inout, CGSTtax, SGSTtax, IGSTTax, GSTvno, GSTVnoParty, IDResult, UploadMsg, TransId) VALUES (#04-Dec-2026#, 'S1', 102, 7840.0, 'C', 'N', 'O', 0.0, 0.0, 840.0, 'SV/2627/0102', '', '', '', 0);
+INSERT INTO SP1Gst (vdt, vtype, vno, HSNCode, TotQty, GSTOn, CGSTPer, SGSTPer, IGSTPer, CGSTAmt, SGSTAmt, IGSTAmt, GSTCessPer, GSTCessAmt) VALUES (#04-Dec-2026#, 'S1', 102, '30049099', 50.0, 5000.0, 0.0, 0.0, 12.0, 0.0, 0.0, 600.0, 0.0, 0.0);
+INSERT INTO SP1Gst (vdt, vtype, vno, HSNCode, TotQty, GSTOn, CGSTPer, SGSTPer, IGSTPer, CGSTAmt, SGSTAmt, IGSTAmt, GSTCessPer, GSTCessAmt) VALUES (#04-Dec-2026#, 'S1', 102, '30039090', 40.0, 2000.0, 0.0, 0.0, 12.0, 0.0, 0.0, 240.0, 0.0, 0.0);
+INSERT INTO Salepurchase1 (vdt, vtyp, vno, trntype, acno, slcd, localcent, amt, amt01, taxamt, GSTvno) VALUES (#05-Dec-2026#, 'S1', 103, 'SB', 103, 'SL', 'L', 1680.0, 1500.0, 180.0, 'SV/2627/0103');
+INSERT INTO SP1GstSumm (vdt, vtype, vno, BillAmt, Lorc, Rcm, Inout, CGSTtax, SGSTtax, IGSTTax, GSTvno, GSTVnoParty, IDResult, UploadMsg, TransId) VALUES (#05-Dec-2026#, 'S1', 103, 1680.0, 'L', 'N', 'O', 90.0, 90.0, 0.0, 'SV/2627/0103', '', '', '', 0);
+INSERT INTO SP1Gst (vdt, vtype, vno, HSNCode, TotQty, GSTOn, CGSTPer, SGSTPer, IGSTPer, CGSTAmt, SGSTAmt, IGSTAmt, GSTCessPer, GSTCessAmt) VALUES (#05-Dec-2026#, 'S1', 103, '30049099', 15.0, 1500.0, 6.0, 6.0, 0.0, 90.0, 90.0, 0.0, 0.0, 0.0);
+INSERT INTO Salepurchase1 (vdt, vtyp, vno, trntype, acno, slcd, Narr1, localcent, amt, amt01, taxamt, GSTvno) VALUES (#07-Dec-2026#, 'S1', 104, 'SB', -1, 'SL', 'WALK-IN CUSTOMER', 'L', 525.0, 500.0, 25.0, 'SV/2627/0104');
+INSERT INTO SP1GstSumm (vdt, vtype, vno, BillAmt, Lorc, Rcm, Inout, CGSTtax, SGSTtax, IGSTTax, GSTvno, GSTVnoParty, IDResult, UploadMsg, TransId) VALUES (#07-Dec-2026#, 'S1', 104, 525.0, 'L', 'N', 'O', 12.5, 12.5, 0.0, 'SV/2627/0104', '', '', '', 0);
+INSERT INTO SP1Gst (vdt, vtype, vno, HSNCode, TotQty, GSTOn, CGSTPer, SGSTPer, IGSTPer, CGSTAmt, SGSTAmt, IGSTAmt, GSTCessPer, GSTCessAmt) VALUES (#07-Dec-2026#, 'S1', 104, '30049099', 5.0, 500.0, 2.5, 2.5, 0.0, 12.5, 12.5, 0.0, 0.0, 0.0);
+INSERT INTO Salepurchase1 (vdt, vtyp, vno, trntype, acno, slcd, localcent, amt, amt01, taxamt, GSTvno, rem1, rem2, rem1dt) VALUES (#09-Dec-2026#, 'SE', 1, 'SB', 104, 'SL', 'C', 20000.0, 20000.0, 0.0, 'EX/2627/0001', '7654321', 'INNSA1', #10-Dec-2026#);
+INSERT INTO SP1GstSumm (vdt, vtype, vno, BillAmt, Lorc, Rcm, Inout, CGSTtax, SGSTtax, IGSTTax, GSTvno, GSTVnoParty, IDResult, UploadMsg, TransId) VALUES (#09-Dec-2026#, 'SE', 1, 20000.0, 'C', 'N', 'O', 0.0, 0.0, 0.0, 'EX/2627/0001', '', '', '', 0);
+INSERT INTO SP1Gst (vdt, vtype, vno, HSNCode, TotQty, GSTOn, CGSTPer, SGSTPer, IGSTPer, CGSTAmt, SGSTAmt, IGSTAmt, GSTCessPer, GSTCessAmt) VALUES (#09-Dec-2026#, 'SE', 1, '30049099', 200.0, 20000.0, 0.0, 0.0, 0.0, 0.0, 0.0, 0.0, 0.0, 0.0);
+INSERT INTO Salepurchase1 (vdt, vtyp, vno, trntype, acno, slcd, slcd1, localcent, amt, amt01, taxamt, GSTvno, mRefVdt, mRefvtype, mRefVno) VALUES (#11-Dec-2026#, 'CN', 1, 'CN', 101, 'SL', 'SA', 'L', 1120.0, 1000.0, 120.0, 'CN/2627/0001', #20-Nov-2026#, 'S1', 91);
+INSERT INTO SP1GstSumm (vdt, vtype, vno, BillAmt, Lorc, Rcm, Inout, CGSTtax, SGSTtax, IGSTTax, GSTvno, GSTVnoParty, IDResult, UploadMsg, TransId) VALUES (#11-Dec-2026#, 'CN', 1, 1120.0, 'L', 'N', 'O', 60.0, 60.0, 0.0, 'CN/2627/0001', '', '', '', 0);
+INSERT INTO SP1Gst (vdt, vtype, vno, HSNCode, TotQty, GSTOn, CGSTPer, SGSTPer, IGSTPer, CGSTAmt, SGSTAmt, IGSTAmt, GSTCessPer, GSTCessAmt) VALUES (#11-Dec-2026#, 'CN', 1, '30049099', 10.0, 1000.0, 6.0, 6.0, 0.0, 60.0, 60.0, 0.0, 0.0, 0.0);
+INSERT INTO Salepurchase1 (vdt, vtyp, vno, trntype, acno, slcd, localcent, amt, amt01, taxamt, GSTvno, mRefVdt, mRefvtype, mRefVno) VALUES (#12-Dec-2026#, 'R1', 1, 'SR', 102, 'SL', 'C', 560.0, 500.0, 60.0, 'SR/2627/0001', #04-Dec-2026#, 'S1', 102);
+INSERT INTO SP1GstSumm (vdt, vtype, vno, BillAmt, Lorc, Rcm, Inout, CGSTtax, SGSTtax, IGSTTax, GSTvno, GSTVnoParty, IDResult, UploadMsg, TransId) VALUES (#12-Dec-2026#, 'R1', 1, 560.0, 'C', 'N', 'O', 0.0, 0.0, 60.0, 'SR/2627/0001', '', '', '', 0);
+INSERT INTO SP1Gst (vdt, vtype, vno, HSNCode, TotQty, GSTOn, CGSTPer, SGSTPer, IGSTPer, CGSTAmt, SGSTAmt, IGSTAmt, GSTCessPer, GSTCessAmt) VALUES (#12-Dec-2026#, 'R1', 1, '30049099', 5.0, 500.0, 0.0, 0.0, 12.0, 0.0, 0.0, 60.0, 0.0, 0.0);
+INSERT INTO Salepurchase1 (vdt, vtyp, vno, trntype, acno, slcd, slcd1, localcent, amt, amt01, taxamt, GSTvno, mRefVdt, mRefvtype, mRefVno) VALUES (#14-Dec-2026#, 'DN', 1, 'DN', 101, 'SL', 'SA', 'L', 224.0, 200.0, 24.0, 'DN/2627/0001', #20-Nov-2026#, 'S1', 91);
+INSERT INTO SP1GstSumm (vdt, vtype, vno, BillAmt, Lorc, Rcm, Inout, CGSTtax, SGSTtax, IGSTTax, GSTvno, GSTVnoParty, IDResult, UploadMsg, TransId) VALUES (#14-Dec-2026#, 'DN', 1, 224.0, 'L', 'N', 'O', 12.0, 12.0, 0.0, 'DN/2627/0001', '', '', '', 0);
+INSERT INTO SP1Gst (vdt, vtype, vno, HSNCode, TotQty, GSTOn, CGSTPer, SGSTPer, IGSTPer, CGSTAmt, SGSTAmt, IGSTAmt, GSTCessPer, GSTCessAmt) VALUES (#14-Dec-2026#, 'DN', 1, '30049099', 2.0, 200.0, 6.0, 6.0, 0.0, 12.0, 12.0, 0.0, 0.0, 0.0);
+-- A sale booked in trndet (VS).
+INSERT INTO trndet (vdt, vtype, vno, suppname, statecode, GSTNo, dramt, pbillno, pbilldt) VALUES (#10-Dec-2026#, 'VS', 1, 'DECCAN HOSPITAL SUPPLIES', '27', '27AAACD2468H1ZP', 3360.0, 'VS/2627/0001', #10-Dec-2026#);
+INSERT INTO SP1GstSumm (vdt, vtype, vno, BillAmt, Lorc, Rcm, Inout, CGSTtax, SGSTtax, IGSTTax, GSTvno, GSTVnoParty, IDResult, UploadMsg, TransId) VALUES (#10-Dec-2026#, 'VS', 1, 3360.0, 'L', 'N', 'O', 180.0, 180.0, 0.0, 'JV/2627/0001', '', '', '', 0);
+INSERT INTO SP1Gst (vdt, vtype, vno, HSNCode, TotQty, GSTOn, CGSTPer, SGSTPer, IGSTPer, CGSTAmt, SGSTAmt, IGSTAmt, GSTCessPer, GSTCessAmt) VALUES (#10-Dec-2026#, 'VS', 1, '30049099', 30.0, 3000.0, 6.0, 6.0, 0.0, 180.0, 180.0, 0.0, 0.0, 0.0);
+
+-- Purchases: B2B from registered suppliers (local and inter-state), from an unregistered supplier, an import (IMPG), a credit note and a purchase return.
+INSERT INTO Salepurchase1 (vdt, vtyp, vno, trntype, acno, slcd, localcent, amt, amt01, taxamt, GSTvno, GSTVNOParty, GSTVnoPartyDT, pbillno, pbilldt) VALUES (#03-Dec-2026#, 'PB', 1, 'PB', 201, 'PL', 'L', 22400.0, 20000.0, 2400.0, 'PB/2627/0001', 'MDD/5501', #02-Dec-2026#, 'MDD/5501', #02-Dec-2026#);
+INSERT INTO SP1GstSumm (vdt, vtype, vno, BillAmt, Lorc, Rcm, Inout, CGSTtax, SGSTtax, IGSTTax, GSTvno, GSTVnoParty, IDResult, UploadMsg, TransId) VALUES (#03-Dec-2026#, 'PB', 1, 22400.0, 'L', 'N', 'I', 1200.0, 1200.0, 0.0, 'PB/2627/0001', 'MDD/5501', '', '', 0);
+INSERT INTO SP1Gst (vdt, vtype, vno, HSNCode, TotQty, GSTOn, CGSTPer, SGSTPer, IGSTPer, CGSTAmt, SGSTAmt, IGSTAmt, GSTCessPer, GSTCessAmt) VALUES (#03-Dec-2026#, 'PB', 1, '30049099', 200.0, 20000.0, 6.0, 6.0, 0.0, 1200.0, 1200.0, 0.0, 0.0, 0.0);
+INSERT INTO Salepurchase1 (vdt, vtyp, vno, trntype, acno, slcd, localcent, amt, amt01, taxamt, GSTvno, GSTVNOParty, GSTVnoPartyDT, pbillno, pbilldt) VALUES (#06-Dec-2026#, 'PB', 2, 'PB', 202, 'PL', 'C', 16800.0, 15000.0, 1800.0, 'PB/2627/0002', 'GL/2627/889', #05-Dec-2026#, 'GL/2627/889', #05-Dec-2026#);
+INSERT INTO SP1GstSumm (vdt, vtype, vno, BillAmt, Lorc, Rcm, Inout, CGSTtax, SGSTtax, IGSTTax, GSTvno, GSTVnoParty, IDResult, UploadMsg, TransId) VALUES (#06-Dec-2026#, 'PB', 2, 16800.0, 'C', 'N', 'I', 0.0, 0.0, 1800.0, 'PB/2627/0002', 'GL/2627/889', '', '', 0);
+INSERT INTO SP1Gst (vdt, vtype, vno, HSNCode, TotQty, GSTOn, CGSTPer, SGSTPer, IGSTPer, CGSTAmt, SGSTAmt, IGSTAmt, GSTCessPer, GSTCessAmt) VALUES (#06-Dec-2026#, 'PB', 2, '30049099', 150.0, 15000.0, 0.0, 0.0, 12.0, 0.0, 0.0, 1800.0, 0.0, 0.0);
+INSERT INTO Salepurchase1 (vdt, vtyp, vno, trntype, acno, slcd, localcent, amt, amt01, taxamt, GSTvno, GSTVNOParty, GSTVnoPartyDT, pbillno, pbilldt) VALUES (#08-Dec-2026#, 'PB', 3, 'PB', 203, 'PL', 'L', 3000.0, 3000.0, 0.0, 'PB/2627/0003', '45', #08-Dec-2026#, '45', #08-Dec-2026#);
+INSERT INTO SP1GstSumm (vdt, vtype, vno, BillAmt, Lorc, Rcm, Inout, CGSTtax, SGSTtax, IGSTTax, GSTvno, GSTVnoParty, IDResult, UploadMsg, TransId) VALUES (#08-Dec-2026#, 'PB', 3, 3000.0, 'L', 'N', 'I', 0.0, 0.0, 0.0, 'PB/2627/0003', '45', '', '', 0);
+INSERT INTO SP1Gst (vdt, vtype, vno, HSNCode, TotQty, GSTOn, CGSTPer, SGSTPer, IGSTPer, CGSTAmt, SGSTAmt, IGSTAmt, GSTCessPer, GSTCessAmt) VALUES (#08-Dec-2026#, 'PB', 3, '30039090', 60.0, 3000.0, 0.0, 0.0, 0.0, 0.0, 0.0, 0.0, 0.0, 0.0);
+INSERT INTO Salepurchase1 (vdt, vtyp, vno, trntype, acno, slcd, localcent, amt, amt01, taxamt, GSTvno, GSTVNOParty, GSTVnoPartyDT, pbillno, pbilldt) VALUES (#11-Dec-2026#, 'PB', 4, 'PB', 204, 'PL', 'I', 59000.0, 50000.0, 9000.0, 'BOE/4471029', 'SAPI-7781', #25-Nov-2026#, 'SAPI-7781', #25-Nov-2026#);
+INSERT INTO SP1GstSumm (vdt, vtype, vno, BillAmt, Lorc, Rcm, Inout, CGSTtax, SGSTtax, IGSTTax, GSTvno, GSTVnoParty, IDResult, UploadMsg, TransId) VALUES (#11-Dec-2026#, 'PB', 4, 59000.0, 'I', 'N', 'I', 0.0, 0.0, 9000.0, 'BOE/4471029', 'SAPI-7781', '', '', 0);
+INSERT INTO SP1Gst (vdt, vtype, vno, HSNCode, TotQty, GSTOn, CGSTPer, SGSTPer, IGSTPer, CGSTAmt, SGSTAmt, IGSTAmt, GSTCessPer, GSTCessAmt) VALUES (#11-Dec-2026#, 'PB', 4, '29420090', 25.0, 50000.0, 0.0, 0.0, 18.0, 0.0, 0.0, 9000.0, 0.0, 0.0);
+INSERT INTO Salepurchase1 (vdt, vtyp, vno, trntype, acno, slcd, slcd1, localcent, amt, amt01, taxamt, GSTvno, GSTVNOParty, GSTVnoPartyDT, pbillno, pbilldt, mRefVdt, mRefvtype, mRefVno) VALUES (#10-Dec-2026#, 'CN', 2, 'CN', 201, 'PL', 'PU', 'L', 1120.0, 1000.0, 120.0, 'CN/2627/0002', 'MDD/CN/77', #10-Dec-2026#, 'MDD/CN/77', #10-Dec-2026#, #03-Dec-2026#, 'PB', 1);
+INSERT INTO SP1GstSumm (vdt, vtype, vno, BillAmt, Lorc, Rcm, Inout, CGSTtax, SGSTtax, IGSTTax, GSTvno, GSTVnoParty, IDResult, UploadMsg, TransId) VALUES (#10-Dec-2026#, 'CN', 2, 1120.0, 'L', 'N', 'I', 60.0, 60.0, 0.0, 'CN/2627/0002', 'MDD/CN/77', '', '', 0);
+INSERT INTO SP1Gst (vdt, vtype, vno, HSNCode, TotQty, GSTOn, CGSTPer, SGSTPer, IGSTPer, CGSTAmt, SGSTAmt, IGSTAmt, GSTCessPer, GSTCessAmt) VALUES (#10-Dec-2026#, 'CN', 2, '30049099', 10.0, 1000.0, 6.0, 6.0, 0.0, 60.0, 60.0, 0.0, 0.0, 0.0);
+INSERT INTO Salepurchase1 (vdt, vtyp, vno, trntype, acno, slcd, localcent, amt, amt01, taxamt, GSTvno, GSTVNOParty, GSTVnoPartyDT, pbillno, pbilldt, mRefVdt, mRefvtype, mRefVno, rncn) VALUES (#12-Dec-2026#, 'PR', 1, 'PR', 202, 'PL', 'C', 2240.0, 2000.0, 240.0, 'PR/2627/0001', 'PR/2627/0001', #12-Dec-2026#, 'PR/2627/0001', #12-Dec-2026#, #06-Dec-2026#, 'PB', 2, '*');
+INSERT INTO SP1GstSumm (vdt, vtype, vno, BillAmt, Lorc, Rcm, Inout, CGSTtax, SGSTtax, IGSTTax, GSTvno, GSTVnoParty, IDResult, UploadMsg, TransId) VALUES (#12-Dec-2026#, 'PR', 1, 2240.0, 'C', 'N', 'I', 0.0, 0.0, 240.0, 'PR/2627/0001', 'PR/2627/0001', '', '', 0);
+INSERT INTO SP1Gst (vdt, vtype, vno, HSNCode, TotQty, GSTOn, CGSTPer, SGSTPer, IGSTPer, CGSTAmt, SGSTAmt, IGSTAmt, GSTCessPer, GSTCessAmt) VALUES (#12-Dec-2026#, 'PR', 1, '30049099', 20.0, 2000.0, 0.0, 0.0, 12.0, 0.0, 0.0, 240.0, 0.0, 0.0);
+-- A purchase booked in trndet (VP).
+INSERT INTO trndet (vdt, vtype, vno, suppname, statecode, GSTNo, dramt, pbillno, pbilldt) VALUES (#07-Dec-2026#, 'VP', 1, 'PUNE LAB SUPPLIES', '27', '27AAFCP1357M1Z3', 5600.0, 'PLS/1203', #06-Dec-2026#);
+INSERT INTO SP1GstSumm (vdt, vtype, vno, BillAmt, Lorc, Rcm, Inout, CGSTtax, SGSTtax, IGSTTax, GSTvno, GSTVnoParty, IDResult, UploadMsg, TransId) VALUES (#07-Dec-2026#, 'VP', 1, 5600.0, 'L', 'N', 'I', 300.0, 300.0, 0.0, 'JV/2627/0002', 'PLS/1203', '', '', 0);
+INSERT INTO SP1Gst (vdt, vtype, vno, HSNCode, TotQty, GSTOn, CGSTPer, SGSTPer, IGSTPer, CGSTAmt, SGSTAmt, IGSTAmt, GSTCessPer, GSTCessAmt) VALUES (#07-Dec-2026#, 'VP', 1, '30049099', 50.0, 5000.0, 6.0, 6.0, 0.0, 300.0, 300.0, 0.0, 0.0, 0.0);
