@@ -1,4 +1,4 @@
-' Stand-in helper: opens a SQLite database file through Mono.Data.Sqlite and runs SQL scripts on it (shared by the database stand-ins).
+' Stand-in helper: opens a SQLite database file through Mono.Data.Sqlite (shared by the database stand-ins).
 Public Module Store
 
     ' Opens (creating if missing) the SQLite file at path; dates are stored as ISO 8601 text (yyyy-MM-dd HH:mm:ss).
@@ -7,12 +7,5 @@ Public Module Store
         cn.Open()
         Return cn
     End Function
-
-    ' Runs a script of SQLite statements as it stands.
-    Public Sub RunScript(cn As SqliteConnection, script As String)
-        Using cmd As New SqliteCommand(script, cn)
-            cmd.ExecuteNonQuery()
-        End Using
-    End Sub
 
 End Module
