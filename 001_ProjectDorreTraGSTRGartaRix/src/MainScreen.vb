@@ -66,12 +66,14 @@ Public Class MainScreen
             dr = gda.GetRecords("SELECT column_name FROM INFORMATION_SCHEMA.COLUMNS WHERE table_name = 'SP1GstSumm' AND column_name in ('IDResult')")
             If dr.HasRows Then
             Else
+                dr.Close()
                 gda.InsertUpdateDeleteRecord("alter table SP1GstSumm add IDResult nvarchar(1) not null default ''", 0)
             End If
             dr.Close()
             dr = gda.GetRecords("SELECT column_name FROM INFORMATION_SCHEMA.COLUMNS WHERE table_name = 'SP1GstSumm' AND column_name in ('UploadMsg')")
             If dr.HasRows Then
             Else
+                dr.Close()
                 gda.InsertUpdateDeleteRecord("alter table SP1GstSumm add UploadMsg nvarchar(250) not null default ''", 0)
             End If
             dr.Close()
@@ -79,6 +81,7 @@ Public Class MainScreen
             dr = gda.GetRecords("SELECT column_name FROM INFORMATION_SCHEMA.COLUMNS WHERE table_name = 'tpsettings' AND column_name in ('group_org')")
             If dr.HasRows Then
             Else
+                dr.Close()
                 gda.InsertUpdateDeleteRecord("alter table tpsettings add Group_Org nvarchar(50) not null default ''", 0)
             End If
             dr.Close()

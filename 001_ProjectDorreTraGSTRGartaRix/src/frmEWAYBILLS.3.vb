@@ -8,6 +8,7 @@ Partial Public Class frmEWAYBILLS
         ' This callback is global to the AppDomain and applies to every HTTPS request, not just
         ' this form.
         ServicePointManager.ServerCertificateValidationCallback = AddressOf ValidateRemoteCertificate
+        mUrl_EwayBills = gEWAYUrl
         ' A failed connect is only logged, and loading continues.
         If db.State = ConnectionState.Closed Then
             Dim blnReturn As Boolean = Connect()

@@ -223,7 +223,7 @@ Partial Public Class frmEWAYBILLS
                        " left join acmextra ae with (nolock) on s1.acno=ae.code,control c with(nolock) " &
                        " where (GS.Vtype like 'S[0-9B]' or GS.vtype like 'Z[1-9]' or GS.vtype like 'ES' or (GS.vtype like 'BT' and GS.Lorc = 'C')) " &
                        "and GS.vdt between '" & dtfrom & "' and '" & dtto & "' " & mAddcond &
-                       " and s1.GSTvno in (' " & SqlText(gstvno) & "') ;" &
+                       " and s1.GSTvno in (" & gstvno & ") ;" &
                        " " &
                        " select GS.GSTvno as [GSTvno],convert(varchar,M.code) as product_code,M.name as product_name,M.name as [desc]," &
                        "case when G.HSNCode is null then NULL else convert(int,left(G.HSNCode," & mHSNno & ")) End as hsn_sac,'PAC' as uqc,convert(int,G.TotQty) as qty " &
@@ -235,8 +235,9 @@ Partial Public Class frmEWAYBILLS
                        "'" & SqlText(txtVehicleNo.Text.Trim()) & "' as tvnum into zzTmpEwayJsonItems from SP1Gst G with (nolock)  " &
                        " inner join SP1GstSumm GS with (nolock)on (G.Vdt = GS.Vdt and G.vtype = GS.Vtype and G.Vno = GS.vno) " &
                        "inner join Salepurchase1 s1 with (nolock) on (s1.Vdt = G.Vdt and S1.vtyp = G.Vtype and S1.Vno = G.vno) " &
+                       " left join master M with (nolock) on (G.HSNCode=M.altercode and G.CGSTPer = M.CGST and G.SGSTPer=M.SGST and G.IGSTPer = M.IGST and M.slcd = 'HC') " &
                        " where (GS.Vtype like 'S[0-9B]' or GS.vtype like 'Z[1-9]' or GS.vtype like 'ES' or (GS.vtype like 'BT' and GS.Lorc = 'C')) and GS.vdt between '" & dtfrom & "' and '" &
-                       dtto & "' " & mAddcond & " and S1.GSTvno in (' " & SqlText(gstvno) & "') "
+                       dtto & "' " & mAddcond & " and S1.GSTvno in (" & gstvno & ") "
 
             Else
                 ' Sub-supply type and transport mode are inserted without quotes, so their
@@ -271,7 +272,7 @@ Partial Public Class frmEWAYBILLS
                        " inner join SP1GstSumm GS with (nolock)on (G.Vdt = GS.Vdt and G.vtype = GS.Vtype and G.Vno = GS.vno) " &
                        "inner join Salepurchase1 s1 with (nolock) on (s1.Vdt = G.Vdt and S1.vtyp = G.Vtype and S1.Vno = G.vno) " &
                        " where (GS.Vtype like 'S[0-9B]' or GS.vtype like 'Z[1-9]' or GS.vtype like 'ES' or (GS.vtype like 'BT' and GS.Lorc = 'C')) and GS.vdt between '" & dtfrom & "' and '" &
-                       dtto & "' and s1.GSTvno in (' " & SqlText(gstvno) & "') "
+                       dtto & "' and s1.GSTvno in ('" & SqlText(gstvno) & "') "
             End If
             ' Both SELECT ... INTO statements run in a single batch. If either one fails, the
             ' function returns False and the caller skips that invoice.
@@ -299,6 +300,7 @@ Partial Public Class frmEWAYBILLS
         If mFindNext = False Then d = -1 : 'find first row
         If Trim(f) <> "" Then
             For k = d + 1 To GridInv.Rows.Count - 1
+                If IsDBNull(GridInv.Item("invoiceNo", k).Value) Then Exit For
                 ' A row matches if the text occurs anywhere in the joined fields, or if the text
                 ' is a nonzero number equal to the invoice value. A search for "0" or other
                 ' non-numeric text therefore never matches on value.
@@ -403,12 +405,12 @@ Partial Public Class frmEWAYBILLS
         End If
     End Sub
     Private Sub dtpFrom_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles dtpFrom.GotFocus
-        ' iFocus is 1 only while dtpFrom has focus.
+        ' iFocus is 1 only while dtpFrom has focus, or while a mouse press on Exit takes it away.
         iFocus = 1
     End Sub
 
     Private Sub dtpFrom_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles dtpFrom.LostFocus
-        iFocus = 0
+        If Not (MouseButtons = MouseButtons.Left AndAlso btnExit.RectangleToScreen(btnExit.ClientRectangle).Contains(MousePosition)) Then iFocus = 0
     End Sub
     Private Sub dtpTo_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles dtpTo.Validating
         ' Cancelling keeps focus in dtpTo until the From date is no later than the To date. Equal

@@ -10,6 +10,7 @@ Partial Public Class frmEWAYBILLS
     Inherits System.Windows.Forms.Form
 
     Private d As Integer
+    Private f As String
 
     Private Sub cmbHSN_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles cmbHSN.KeyDown
         If e.KeyCode = Keys.Enter Then
@@ -304,8 +305,8 @@ Partial Public Class frmEWAYBILLS
 
     Private Sub btnCreateExcel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCreateExcel.Click
         btnCreateExcel.Cursor = Windows.Forms.Cursors.WaitCursor
-        ' Export runs only when the cell at column 1, row 1 holds a value other than DBNull.
-        If IsDBNull(GridInv.Item(1, 1).Value) = False Then
+        ' Export runs only when the cell at column 1 of the first row holds a value other than DBNull.
+        If IsDBNull(GridInv.Item(1, 0).Value) = False Then
             ShowHideMessage(True, "Generating Data Please wait...")
             ExcelRep()
             ShowHideMessage(False, "Generating Data Please wait...")

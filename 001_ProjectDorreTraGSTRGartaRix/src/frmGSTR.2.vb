@@ -1,7 +1,7 @@
 Partial Public Class frmGSTR
     Inherits System.Windows.Forms.Form
 
-    Private Sub btnExcel_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub btnExcel_Click(sender As System.Object, e As System.EventArgs) Handles btnExcel.Click
         ' Upper bounds are inclusive, so this holds 200001 rows by 9 columns; a grid longer than
         ' that overflows the index and lands in the error log.
         Dim ExcelArray(200000, 8) As Object

@@ -174,6 +174,8 @@ Partial Public Class frmGSTR
         If Not mFindNext Then gFound = -1
         If Trim(gFindString) <> "" Then
             For i = gFound + 1 To GridInvoice.Rows.Count - 1
+                ' The blank rows that pad the list end the search.
+                If IsDBNull(GridInvoice.Item("invoiceNo", i).Value) Then Exit For
                 ' A numeric search also matches rows whose invoiceValue equals that number. Text
                 ' that evaluates to 0 is matched only as text.
                 found = InStr(GridInvoice.Item("altercode", i).Value + " " + GridInvoice.Item("customerName", i).Value + " " + GridInvoice.Item("invoiceNo", i).Value + " " + GridInvoice.Item("Status", i).Value + " " + GridInvoice.Item("customerGSTIN", i).Value + " " + GridInvoice.Item("invoiceDate", i).Value, gFindString) <> 0 _

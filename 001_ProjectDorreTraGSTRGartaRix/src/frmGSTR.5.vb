@@ -41,24 +41,24 @@ Partial Public Class frmGSTR
         End If
     End Sub
 
-    Private Sub cmbMonth_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmbMonth_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbMonth.SelectedIndexChanged
         PickDate()
     End Sub
     Private Sub cmbHSN_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbHSN.SelectedIndexChanged
         mHSNno = cmbHSN.SelectedItem.ToString()
     End Sub
-    Private Sub CmbYear_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CmbYear_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbYear.SelectedIndexChanged
         PickDate()
     End Sub
-    Private Sub ChkShowAN_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ChkShowAN_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ChkShowSaleAmend.CheckedChanged
 
     End Sub
 
-    Private Sub chkShowCDNAmend_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chkShowCDNAmend_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkShowCDNAmend.CheckedChanged
 
     End Sub
 
-    Private Sub chkShowExpAmend_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chkShowExpAmend_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkShowExpAmend.CheckedChanged
 
     End Sub
     ''' <summary>
@@ -118,7 +118,7 @@ Partial Public Class frmGSTR
     ''' The valid view allows deletion only, so upload is hidden. Clearing Tag All first keeps
     ''' earlier tags from carrying over to the reloaded list.
     ''' </summary>
-    Private Sub RdValid_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub RdValid_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles RdValid.CheckedChanged
         chkTagAll.Checked = False
         Dim mGridGstr1Type As String
         If RdValid.Checked = True Then
@@ -137,14 +137,14 @@ Partial Public Class frmGSTR
         End If
 
     End Sub
-    Private Sub btnInvoiceDel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnInvoiceDel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnInvoiceDel.Click
         Dim lvnolistupload As New List(Of String)
         Me.btnInvoiceDel.Cursor = System.Windows.Forms.Cursors.WaitCursor
         ShowHideMessage(True, "Generating Data Please wait...")
         ' Stops at the first row without an invoice number, so tagged rows after a blank row are
         ' not sent. Each tagged row is a separate request.
         For i As Integer = 0 To Me.grid_SaleInvoice.RowCount - 1
-            If IsDBNull(Me.grid_SaleInvoice.Item("invoiceno", i).Value) = True Then
+            If IsDBNull(Me.grid_SaleInvoice.Item("invoiceNo", i).Value) = True Then
                 Exit For
             End If
             If Me.grid_SaleInvoice.Item("Tag", i).Value = True Then
@@ -161,7 +161,7 @@ Partial Public Class frmGSTR
         Me.btnInvoiceDel.Cursor = System.Windows.Forms.Cursors.Default
         ShowHideMessage(False, "Generating Data Please wait...")
     End Sub
-    Private Sub chkTagAll_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chkTagAll_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkTagAll.CheckedChanged
         If Me.chkTagAll.Checked = True Then
             ' Tagging stops at the first blank row, but untagging clears every row, including
             ' padding.
@@ -178,7 +178,7 @@ Partial Public Class frmGSTR
         End If
     End Sub
 
-    Private Sub btnInvoiceUpload_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnInvoiceUpload_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnInvoiceUpload.Click
         Dim lRowCnt As Integer = 0
         Dim lRowCheckCnt As Integer = 0
         Dim lTagChecked As Boolean = False
@@ -188,7 +188,7 @@ Partial Public Class frmGSTR
         ' This loop only checks that at least one row is tagged and exits on the first one. This
         ' loop stops on a null vno rather than a null invoiceNo.
         For lRowCnt = 0 To Me.grid_SaleInvoice.RowCount - 1
-            If IsDBNull(Me.grid_SaleInvoice.Item("vno", lRowCnt).Value) = True Then
+            If IsDBNull(Me.grid_SaleInvoice.Item("Vno", lRowCnt).Value) = True Then
                 Exit For
             End If
             If Me.grid_SaleInvoice.Item("Tag", lRowCnt).Value = True Then
@@ -203,8 +203,6 @@ Partial Public Class frmGSTR
             If rdSaleStatus.Checked = True And RdInvalid.Checked = True Then
                 UploadDataPRISAVO_Failed("B2B", "", False)
             ElseIf rdCdnStatus.Checked = True And RdInvalid.Checked = True Then
-                UploadDataPRISAVO_Failed("B2C", "", False)
-            ElseIf rdCdnStatus.Checked = True And RdInvalid.Checked = True Then
                 UploadDataPRISAVO_Failed("CDN", "", False)
             ElseIf rdExportStatus.Checked = True And RdInvalid.Checked = True Then
                 UploadDataPRISAVO_Failed("EXPORT", "", False)
@@ -214,7 +212,7 @@ Partial Public Class frmGSTR
         End If
     End Sub
 
-    Private Sub BtnExitRef_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub BtnExitRef_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnExitRef.Click
         TxtInvoiceRef.Text = ""
         Me.CancelButton = btnExit
         gBMonthInput.Enabled = True
@@ -223,7 +221,7 @@ Partial Public Class frmGSTR
         FraUpdateRef.Visible = False
         GridInvoice.Focus()
     End Sub
-    Private Sub btnUpdateRef_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnUpdateRef_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnUpdateRef.Click
         Dim mrdr As SqlDataReader
         Dim lVno As Long = 0
         Dim lVtype As String = ""
@@ -252,10 +250,12 @@ Partial Public Class frmGSTR
             ' reference voucher found above.
             mUpdSql = "Update salepurchase1 set mrefvdt='" & mrdr("vdt") & "',mrefvtype ='" & mrdr("vtyp").ToString().Replace("'", "''") & "' ,mrefvno=" & mrdr("vno") & _
                      " where vdt='" & Format((ltmpInvoiceDate), "dd-MMM-yyyy") & "' and vtyp ='" & lVtype.Replace("'", "''") & "' and vno=" & lVno
+            mrdr.Close()
             gda.InsertUpdateDeleteRecord(mUpdSql, 0)
             ' Also stamps the reference on the upload table, so the reloaded grid shows RefGstVno.
             gda.InsertUpdateDeleteRecord("Update zzTmpUploadGSTR1 set RefGstVno='" & TxtInvoiceRef.Text.Trim().Replace("'", "''") & "',RefGstVdt='" & Format((Me.DTFromRef.Value), "dd-MMM-yyyy") & "' where vdt='" & Format((ltmpInvoiceDate), "dd-MMM-yyyy") & "' and vtyp ='" & lVtype.Replace("'", "''") & "' and vno=" & lVno, 0)
         Else
+            mrdr.Close()
             MsgBox("Invoice Not Found", MsgBoxStyle.Information)
             TxtInvoiceRef.Focus()
             Exit Sub
@@ -264,9 +264,9 @@ Partial Public Class frmGSTR
         ' DN vouchers and vtyp values of R followed by one digit are negated in invoiceValue,
         ' while invoiceValue1 keeps the raw Amt. For example, a 1000 invoice and a 200 DN give
         ' invoiceValue totals of 800 and invoiceValue1 totals of 1200.
-        mStrsql = " select Altercode,PartyName as CustomerName,statecode,GSTNo  as CustomerGSTIN,GSTvno as invoiceNo," & _
+        mStrsql = " select Altercode as altercode,PartyName as customerName,statecode,GSTNo  as customerGSTIN,GSTvno as invoiceNo," & _
                    "convert(varchar(10),vdt,103)  as invoiceDate,  (Amt  * case when vtyp in ('DN') or Vtyp Like 'R[0-9]' then -1 else 1 end) as invoiceValue," & _
-                   "case when IdResult = 'F' then 'Failed' else '' end as Status,Vno,Vtyp as Vtype,Amt as invoiceValue1,RefGstVno " & _
+                   "case when IdResult = 'F' then 'Failed' else '' end as Status,Vno as Vno,Vtyp as Vtype,Amt as invoiceValue1,RefGstVno " & _
                    " from zzTmpUploadGSTR1 where vno1=3 " & _
                    " group by altercode,PartyName,statecode,GSTNo,GSTvno,vdt,Amt,IdResult,Vno,Vtyp,RefGstVno " & _
                    " order by PartyName,vdt,Vtyp,vno"
@@ -316,17 +316,17 @@ Partial Public Class frmGSTR
         ' Closes the reference panel and re-enables the main groups once the grid is refreshed.
         BtnExitRef_Click(Nothing, Nothing)
     End Sub
-    Private Sub TxtInvoiceRef_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub TxtInvoiceRef_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TxtInvoiceRef.KeyDown
         If e.KeyCode = Keys.Enter Then
             DTFromRef.Focus()
         End If
     End Sub
-    Private Sub DTFromRef_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub DTFromRef_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles DTFromRef.KeyDown
         If e.KeyCode = Keys.Enter Then
             btnUpdateRef.Focus()
         End If
     End Sub
-    Private Sub TxtInvoiceRef_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub TxtInvoiceRef_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TxtInvoiceRef.KeyPress
         Dim lEdt As TextBox
         Dim lEdtName As String
 
@@ -344,7 +344,7 @@ Partial Public Class frmGSTR
             e.Handled = True
         End If
     End Sub
-    Private Sub TxtInvoiceRef_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub TxtInvoiceRef_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles TxtInvoiceRef.Validating
         Dim lEdt As TextBox
         Dim lEdtName As String
         Dim mDr As SqlDataReader
@@ -363,6 +363,7 @@ Partial Public Class frmGSTR
             Else
                 DTFromRef.Value = Now
             End If
+            mDr.Close()
         End If
     End Sub
 End Class

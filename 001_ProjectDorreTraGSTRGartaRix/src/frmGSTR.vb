@@ -31,8 +31,8 @@ Partial Public Class frmGSTR
             .Columns("invoiceDate").Width = 75
             .Columns("invoiceValue").Width = 90
             .Columns("Status").Width = 70
-            .Columns("Vno").Width = 0
-            .Columns("Vtype").Width = 0
+            .Columns("Vno").Visible = False
+            .Columns("Vtype").Visible = False
 
             ' The upload reads the invoice number from this cell, so an edit here changes the
             ' value that is sent.

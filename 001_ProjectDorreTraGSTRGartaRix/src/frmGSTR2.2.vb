@@ -327,9 +327,6 @@ Partial Public Class frmGSTR2
 
             ' Vno and Vtype are hidden but stay in the grid so FillInvalidPurInvSummary can read
             ' them.
-            .Columns("Vno").Width = 0
-            .Columns("Vtype").Width = 0
-
             .Columns("Vno").Visible = False
             .Columns("Vtype").Visible = False
 

@@ -255,7 +255,7 @@ Partial Public Class frmGSTR2
         Dim str As String = ""
         Dim mURL As String = ""
 
-        If lFlag = "B2BR" Then
+        If lFlag = "B2BR" Or lFlag = "B2BUR" Then
             ' The transaction id is appended directly, so the stored base URL must end where that
             ' value begins.
             mURL = mUrl_GetPurInvoice & lTrnId.ToString & "&=&type=Invalid"

@@ -86,9 +86,9 @@ Partial Public Class frmGSTR2
     Private Sub rdStatusB2BR_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdStatusB2BR.CheckedChanged, rdStatusB2BUR.CheckedChanged
         GetPUR_INVOICES_STATUS("INVOICE")
     End Sub
-    Private Sub btnCreateExcel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnCreateExcel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCreateExcel.Click
         btnCreateExcel.Cursor = Cursors.WaitCursor
-        If IsDBNull(GridInvoice.Item(1, 1).Value) = False Then
+        If IsDBNull(GridInvoice.Item(1, 0).Value) = False Then
             ShowHideMessage(True, "Generating Data Please wait...")
             ' Both B2B variants share one export routine.
             If rdB2BR.Checked = True Or rdB2BUR.Checked = True Then

@@ -11,11 +11,11 @@ Partial Public Class frmGSTR2
         mHSNno = cmbHSN.SelectedItem.ToString
     End Sub
 
-    Private Sub btnCancel_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub btnCancel_Click(sender As System.Object, e As System.EventArgs) Handles btnCancel.Click
         gbFind.Visible = False : GridInvoice.Focus()
     End Sub
 
-    Private Sub btnFindOk_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub btnFindOk_Click(sender As System.Object, e As System.EventArgs) Handles btnFindOk.Click
         mFindNext = False : SearchGrid()
     End Sub
     Private m As Integer
@@ -29,6 +29,8 @@ Partial Public Class frmGSTR2
         If mFindNext = False Then m = -1
         If Trim(n) <> "" Then
             For G = m + 1 To GridInvoice.Rows.Count - 1
+                ' The blank rows that pad the list end the search.
+                If IsDBNull(GridInvoice.Item("invoiceNo", G).Value) Then Exit For
                 ' A row matches when the text appears in the joined columns, or when the text is a
                 ' nonzero number equal to the invoice value. "0" matches only as text.
                 If InStr(GridInvoice.Item("altercode", G).Value + " " + GridInvoice.Item("customerName", G).Value + " " + GridInvoice.Item("invoiceNo", G).Value + " " + GridInvoice.Item("Status", G).Value + " " + GridInvoice.Item("customerGSTIN", G).Value + " " + GridInvoice.Item("invoiceDate", G).Value, n) <> 0 Or (IIf(Val(n) = 0, False, Val(GridInvoice.Item("invoiceValue", G).Value) = Val(n))) Then
@@ -57,10 +59,10 @@ Label1:
         End If
     End Sub
 
-    Private Sub txtFind_GotFocus(sender As System.Object, e As System.EventArgs)
+    Private Sub txtFind_GotFocus(sender As System.Object, e As System.EventArgs) Handles txtFind.GotFocus
         txtFind.SelectAll()
     End Sub
-    Private Sub txtFind_KeyPress(sender As System.Object, e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub txtFind_KeyPress(sender As System.Object, e As System.Windows.Forms.KeyPressEventArgs) Handles txtFind.KeyPress
         ' Typed letters are upper-cased. Enter searches and Esc hides the find box.
         e.KeyChar = UCase(e.KeyChar)
         If e.KeyChar = Chr(13) Then SearchGrid()
@@ -78,14 +80,14 @@ Label1:
         ' A row with no vno ends the scan, and the scan stops at the first tagged row, so lCount
         ' is at most 1.
         For r As Integer = 0 To grid_SaleInvoice.RowCount - 1
-            If IsDBNull(grid_SaleInvoice.Item("vno", r).Value) Then Exit For
+            If IsDBNull(grid_SaleInvoice.Item("Vno", r).Value) Then Exit For
             If Me.grid_SaleInvoice.Item("Tag", r).Value = True Then lCount += 1 : mTagFound = True : Exit For
         Next
         If mTagFound = True Then
             ' When none of these combinations holds, nothing is uploaded and no message is shown.
             If rdStatusB2BR.Checked = True And rdPurchaseStatus.Checked = True Then
                 UploadFailed("B2BR")
-            ElseIf rdStatusB2BR.Checked = True And rdStatusB2BUR.Checked = True Then
+            ElseIf rdStatusB2BUR.Checked = True And rdPurchaseStatus.Checked = True Then
                 UploadFailed("B2BUR")
             ElseIf rdCdnStatus.Checked = True Then
                 UploadFailed("CDN")
@@ -124,8 +126,7 @@ Label1:
             lurl = mUrl_PurExport
         End If
         Dim lVno As Integer
-        ' The last grid row is left out of the count, so a grid with a single row uploads nothing.
-        Dim lCnt As Integer = grid_SaleInvoice.RowCount - 1
+        Dim lCnt As Integer = grid_SaleInvoice.RowCount
         If lCnt = 0 Then Exit Sub
         ShowHideMessage(True, "Uploading data please wait !!!")
         ProgressBar1.Visible = True : ProgressBar1.Minimum = 0 : ProgressBar1.Maximum = lCnt
@@ -213,7 +214,7 @@ Label1:
         DropTempTables()
     End Sub
 
-    Private Sub btnAddInvoice_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnAddInvoice_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnAddInvoice.Click
         If txtAddInvoice.Text <> "" Then
             mAddInvoice = True
             ' Each invoice is appended as a quoted item and the trailing comma is then cut.
@@ -226,15 +227,15 @@ Label1:
         End If
     End Sub
 
-    Private Sub txtAddInvoice_GotFocus(sender As System.Object, e As System.EventArgs)
+    Private Sub txtAddInvoice_GotFocus(sender As System.Object, e As System.EventArgs) Handles txtAddInvoice.GotFocus
         txtAddInvoice.SelectAll()
     End Sub
 
-    Private Sub txtAddInvoice_KeyDown(sender As System.Object, e As System.Windows.Forms.KeyEventArgs)
+    Private Sub txtAddInvoice_KeyDown(sender As System.Object, e As System.Windows.Forms.KeyEventArgs) Handles txtAddInvoice.KeyDown
         If e.KeyCode = Keys.Enter Then btnAddInvoice.Focus()
     End Sub
 
-    Private Sub Button2_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub Button2_Click(sender As System.Object, e As System.EventArgs) Handles Button2.Click
         Me.CancelButton = btnExit
         Me.gBMonthInput.Enabled = True : Me.GBInvoiceDetails.Enabled = True : Me.CancelButton = btnExit
         Me.FraInvoice.Visible = False : GridInvoice.Focus()

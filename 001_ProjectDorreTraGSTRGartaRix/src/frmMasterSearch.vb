@@ -173,6 +173,7 @@ Public Class frmMasterSearch
             Else
                 MessageBox.Show("Invalid Code.", "Sample Distributors", MessageBoxButtons.OK)
             End If
+            lRsNew.Close()
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Sample Distributors", MessageBoxButtons.OK)
         End Try
