@@ -7,6 +7,8 @@ Imports System.Threading
 Public Module Harness
 
     Public ReadOnly Messages As New List(Of String)
+    ''' <summary>Answers (Yes, No …) for the next message boxes, in order; a box with none left is closed.</summary>
+    Public ReadOnly Answers As New Queue(Of DialogResult)
     Private ReadOnly whenShown As New List(Of KeyValuePair(Of Type, Action(Of Form)))
     Private uiThread As Thread
     Private marshal As Control
@@ -53,7 +55,7 @@ Public Module Harness
             Dim text = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
             If text IsNot Nothing Then
                 Messages.Add(CStr(text.GetValue(f)))
-                f.Close()
+                If Answers.Count > 0 Then f.DialogResult = Answers.Dequeue() Else f.Close()
                 Continue For
             End If
             If Not f.Visible Then Continue For
@@ -62,7 +64,7 @@ Public Module Harness
                 pending = whenShown.FirstOrDefault(Function(p) p.Key Is f.GetType())
                 If pending.Key IsNot Nothing Then whenShown.Remove(pending)
             End SyncLock
-            If pending.Key IsNot Nothing Then pending.Value(f)
+            If pending.Key IsNot Nothing Then pending.Value.Invoke(f)
         Next
     End Sub
 

@@ -248,7 +248,7 @@ Partial Public Class frmGSTR
             mrdr.Read()
             ' Links the selected voucher, identified by its date, type and number, to the
             ' reference voucher found above.
-            mUpdSql = "Update salepurchase1 set mrefvdt='" & mrdr("vdt") & "',mrefvtype ='" & mrdr("vtyp").ToString().Replace("'", "''") & "' ,mrefvno=" & mrdr("vno") & _
+            mUpdSql = "Update salepurchase1 set mrefvdt='" & Format(mrdr("vdt"), "dd-MMM-yyyy") & "',mrefvtype ='" & mrdr("vtyp").ToString().Replace("'", "''") & "' ,mrefvno=" & mrdr("vno") & _
                      " where vdt='" & Format((ltmpInvoiceDate), "dd-MMM-yyyy") & "' and vtyp ='" & lVtype.Replace("'", "''") & "' and vno=" & lVno
             mrdr.Close()
             gda.InsertUpdateDeleteRecord(mUpdSql, 0)

@@ -120,6 +120,16 @@ Partial Public Class frmGSTR
         End With
     End Sub
 
+    Private Sub grid_SaleInvoice_CellContentClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles grid_SaleInvoice.CellContentClick
+        FillInvalidSaleInvSummary()
+    End Sub
+
+    Private Sub btnExitgbSaleInvoice_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnExitgbSaleInvoice.Click
+        gbGetSaleInvoice.Visible = False
+        gBMonthInput.Enabled = True
+        GridInvoice.Enabled = True
+    End Sub
+
     ''' <summary>
     ''' Opens the status panel over the list, on the Invalid view with its Upload button.
     ''' </summary>

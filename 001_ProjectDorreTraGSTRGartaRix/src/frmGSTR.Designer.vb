@@ -1371,7 +1371,7 @@ Partial Class frmGSTR
         '
         Me.LblRef.AutoSize = True
         Me.LblRef.Font = New System.Drawing.Font("Perpetua Titling MT", 9.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.LblRef.Location = New System.Drawing.Point(850, -1)
+        Me.LblRef.Location = New System.Drawing.Point(840, -1)
         Me.LblRef.Name = "LblRef"
         Me.LblRef.Size = New System.Drawing.Size(72, 16)
         Me.LblRef.TabIndex = 2

@@ -294,7 +294,7 @@ Friend Class TdsSession
         ElseIf d = "BIT" Then
             Return "B"c
         ElseIf d.StartsWith("DECIMAL") OrElse d.StartsWith("NUMERIC") OrElse d.StartsWith("MONEY") Then
-            Dim m As RegularExpressions.Match = RegularExpressions.Regex.Match(d, "\((\d+)\s*(?:,\s*(\d+))?\)")
+            Dim m As RegularExpressions.Match = RegularExpressions.Regex.Match(d, "\(\s*(\d+)\s*(?:,\s*(\d+)\s*)?\)")
             p = If(d.StartsWith("MONEY"), CByte(19), If(m.Success, CByte(m.Groups(1).Value), CByte(18)))
             s = If(d.StartsWith("MONEY"), CByte(4), If(m.Groups(2).Success, CByte(m.Groups(2).Value), CByte(0)))
             Return "D"c
