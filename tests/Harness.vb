@@ -64,7 +64,7 @@ Public Module Harness
                 pending = whenShown.FirstOrDefault(Function(p) p.Key Is f.GetType())
                 If pending.Key IsNot Nothing Then whenShown.Remove(pending)
             End SyncLock
-            If pending.Key IsNot Nothing Then pending.Value.Invoke(f)
+            If pending.Key IsNot Nothing Then f.BeginInvoke(pending.Value, f)
         Next
     End Sub
 
