@@ -1,0 +1,160 @@
+' The e-way bill screen of DorreTra: its jobs from MainScreen's EWAY BILLS menu on the SQL Server and web stand-ins.
+Public Class EWayBillTests
+    Private Shared sql As SqlServerStandIn.TdsServer
+    Private Shared sqlPort As Integer
+    Private Shared ReadOnly Property Forms As Global.ProjectDorreTraGSTRGartaRix.My.MyProject.MyForms
+        Get
+            Return Global.ProjectDorreTraGSTRGartaRix.My.MyProject.Forms
+        End Get
+    End Property
+
+    ''' <summary>Starts the stand-ins once; each test starts with e-way credentials registered, no saved defaults and no e-way bills but the sample's.</summary>
+    Public Sub New()
+        If sql Is Nothing Then
+            sqlPort = FreePort()
+            sql = New SqlServerStandIn.TdsServer(sqlPort, IO.Path.Combine(IO.Path.GetTempPath(), "dorre-eway-" & sqlPort))
+            sql.Start()
+            StartWeb()
+        End If
+        IO.File.WriteAllLines(IO.Path.Combine(Application.StartupPath, "ServerDetail.txt"), {"127.0.0.1," & sqlPort, "EWAYTEST", "sa", "any"})
+        If db.State = ConnectionState.Open AndAlso Not db.ConnectionString.Contains("EWAYTEST") Then db.Close()
+        Run("delete from tpsettings")
+        Run("insert into tpsettings (TPName, UserID, Pword, Token, WebSync) values ('EWAYBILL', 'ewayuser', 'ewaypw', 'ewaytoken', 'https://ewb.example/api')")
+        Run("delete from eWayBillDet where TrnNo > 1")
+        Run("delete from eWayBillSumm where TrnNo > 1")
+        Run("delete from Defaults where FormName = 'frmEWAYBILLS'")
+        Messages.Clear()
+        Answers.Clear()
+    End Sub
+
+    Private Shared Function Run(lSql As String) As Object
+        If db.State = ConnectionState.Closed Then Connect()
+        Using cmd As New SqlClient.SqlCommand(lSql, db)
+            Return cmd.ExecuteScalar()
+        End Using
+    End Function
+
+    ''' <summary>Opens the screen from the menu and lists November's outward invoices of any amount.</summary>
+    Private Shared Function Open() As frmEWAYBILLS
+        Dim f As frmEWAYBILLS = Nothing
+        OnUi(Sub()
+                 Forms.MainScreen.Show()
+                 Forms.MainScreen.MenuItemEWAYBills.PerformClick()
+                 f = Forms.frmEWAYBILLS
+                 f.dtpFrom.Value = #11/1/2026# : f.dtpTo.Value = #11/30/2026# : f.txtBillAmt.Text = "0"
+                 f.rdOutward.Checked = True
+             End Sub)
+        Return f
+    End Function
+
+    Private Shared Function Listed(f As frmEWAYBILLS) As String()
+        Return f.GridInv.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells("invoiceNo").Value).OfType(Of String).ToArray()
+    End Function
+
+    ''' <summary>Tags the listed invoices, opens the settings panel and saves it with a transporter (answering Yes).</summary>
+    Private Shared Sub Save(f As frmEWAYBILLS, ParamArray invoices As String())
+        OnUi(Sub()
+                 For Each r As DataGridViewRow In f.GridInv.Rows
+                     r.Cells("Tag").Value = invoices.Contains(TryCast(r.Cells("invoiceNo").Value, String))
+                 Next
+                 f.btnUpload.PerformClick()
+                 f.mTransCode = 1 : f.txtTransCode.Text = "T01" : f.txtTransName.Text = "SPEED ROADWAYS"
+                 f.txtTransId.Text = "07AAGCS1111B1Z4" : f.txtTransDocNo.Text = "5513" : f.txtVehicleNo.Text = "DL1LAB1234"
+                 Answers.Enqueue(DialogResult.Yes)
+                 f.btnSave.PerformClick()
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ListsFindsAndTagsThePendingInvoices()
+        Dim f = Open()
+        Try
+            Assert.Equal({"DT/0001", "DT/0005", "DT/0003", "DT/0004", "DT/0007", "DT/0006"}, Listed(f))
+            OnUi(Sub()
+                     f.gbFind.Visible = True : f.txtFind.Text = "C103" : f.btnFindOk.PerformClick()
+                     Assert.Equal(2, f.GridInv.CurrentRow.Index)
+                     f.gbFind.Visible = True : f.txtFind.Text = "NOBODY" : f.btnFindOk.PerformClick()
+                     f.chkTagAll.Checked = True
+                 End Sub)
+            Assert.Equal({" Not Found"}, Messages)
+            Assert.Equal(6, f.GridInv.Rows.Cast(Of DataGridViewRow).Count(Function(r) True.Equals(r.Cells("Tag").Value)))
+            OnUi(Sub()
+                     f.txtRegUnreg.Text = "R"
+                     f.btnOk.PerformClick()
+                 End Sub)
+            Assert.Equal({"DT/0001", "DT/0006"}, Listed(f))
+        Finally
+            OnUi(Sub() Forms.MainScreen.Close())
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub UploadFillsTheSettingsFromControlAndDirections()
+        Dim f = Open()
+        Try
+            OnUi(Sub()
+                     f.GridInv.Rows(0).Cells("Tag").Value = True
+                     f.rdOnline.Checked = True
+                     f.btnUpload.PerformClick()
+                 End Sub)
+            Assert.True(f.gbEwaySettings.Visible)
+            Assert.Equal({"Dorre Demo Traders", "07AABCD1234E1ZA", "Delhi", "Outward", "Road"}, {f.txtPartyName.Text, f.txtGSTIN.Text, f.cmbState.Text, f.cmbSupplyType.Text, f.cmbTransMode.Text})
+            Assert.True(Val(f.txtDistance.Text) > 0)
+        Finally
+            OnUi(Sub() Forms.MainScreen.Close())
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SaveOfflineWritesOneFilePerTaggedInvoice()
+        Dim folder = IO.Path.Combine(IO.Path.GetTempPath(), "eway-json-" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(folder)
+        Dim f = Open()
+        Try
+            OnUi(Sub() f.txtFolderPath.Text = folder)
+            Save(f, "DT/0001", "DT/0004")
+            Dim bills = IO.Directory.GetFiles(folder).Select(Function(p) Newtonsoft.Json.Linq.JObject.Parse(IO.File.ReadAllText(p))("billLists")(0)).OrderBy(Function(b) CStr(b("docNo"))).ToList()
+            Assert.Equal({"DT/0001", "DT/0004"}, bills.Select(Function(b) CStr(b("docNo"))))
+            Assert.Equal({"30069200", "30049099"}, bills(0)("itemList").Select(Function(i) CStr(i("hsnCode"))).OrderByDescending(Function(h) h))
+            Assert.Equal("SPEED ROADWAYS", CStr(bills(1)("transporterName")))
+        Finally
+            OnUi(Sub() Forms.MainScreen.Close())
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SaveOnlineStoresTheAnswersAndTheBillsLeaveTheList()
+        Dim f = Open()
+        Try
+            OnUi(Sub() f.rdOnline.Checked = True)
+            Save(f, "DT/0001", "DT/0007")
+            Assert.Equal("P", Run("select IdResult from eWayBillDet where DocNo = 'DT/0001'"))
+            Assert.Contains("PIN", CStr(Run("select IdResult + ' ' + UploadMsg from eWayBillDet where DocNo = 'DT/0007'")))
+            Assert.Equal("SPEED ROADWAYS", Run("select TransName from eWayBillSumm where TrnNo = 2"))
+            OnUi(Sub() f.btnOk.PerformClick())
+            Assert.Equal({"DT/0005", "DT/0003", "DT/0004", "DT/0006"}, Listed(f))
+        Finally
+            OnUi(Sub() Forms.MainScreen.Close())
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ExcelExportsTheListAndExitSavesTheDefaults()
+        Dim excel = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Excel")
+        If IO.Directory.Exists(excel) Then IO.Directory.Delete(excel, True)
+        Dim f = Open()
+        Try
+            OnUi(Sub()
+                     f.txtRegUnreg.Text = "U" : f.dtpFrom.Value = #11/8/2026# : f.dtpTo.Value = #11/8/2026# : f.btnOk.PerformClick()
+                     f.btnCreateExcel.PerformClick()
+                     f.btnExit.PerformClick()
+                     f.btnExit.PerformClick()
+                 End Sub)
+            Assert.Contains("DT/0003", IO.File.ReadAllText(IO.Directory.GetFiles(excel).Single()))
+            Assert.False(f.Visible)
+            Assert.Equal("U", Run("select DValue from Defaults where FormName = 'frmEWAYBILLS' and Taxt = 'txtRegUnreg'"))
+        Finally
+            OnUi(Sub() Forms.MainScreen.Close())
+        End Try
+    End Sub
+End Class
