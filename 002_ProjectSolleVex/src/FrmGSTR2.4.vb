@@ -60,14 +60,14 @@ Partial Public Class frmGSTR2
                 ' Both sides are compared as text. When acno is -1, the name comes from
                 ' Narr1.
                 mStrsql = "select iif(isnull(a.altercode),'',a.altercode) as altercode,iif(s1.acno = -1,s1.Narr1,a.Name) as customerName,a.statecode,a.GSTNo as customerGSTIN " & _
-                " ,iif(isnull(s1.GSTvno),'',s1.GSTvno) as invoiceNo,format(GS.vdt,'dd/mm/yyyy') as invoiceDate,GS.BillAmt as invoiceValue,GS.UploadMsg as Reason,GS.Vno as [Vno],GS.Vtype as [Vtype] " & _
+                " ,iif(isnull(s1.GSTVnoParty),'',s1.GSTVnoParty) as invoiceNo,format(GS.vdt,'dd/mm/yyyy') as invoiceDate,GS.BillAmt as invoiceValue,GS.UploadMsg as Reason,GS.Vno as [Vno],GS.Vtype as [Vtype] " & _
                 " from (SP1GstSumm GS inner join Salepurchase1 s1 on (s1.Vdt = GS.Vdt and S1.vtyp = GS.Vtype and S1.Vno = GS.vno)) " & _
                 " inner join Acm a on iif(s1.Trfac is null or s1.TrfAc = '',cstr(s1.acno),s1.TrfAc) = cstr(a.code) and " & _
                 " iif(s1.trfac ='' or s1.TrfAc is null or LEFT(s1.trfac,1)='#'  or s1.localcent = 'C',s1.slcd,a.slcd)  = a.slcd " & _
                 " where " & strWhere & "  a.lorc <> 'I' and (S1.trntype = 'PB' or (S1.trntype='BR' and GS.Lorc = 'C')) and GS.IdResult = 'F' and GS.vdt between #" & Format(dtpFrom.Value, "dd-MMM-yyyy") & "# and #" & Format(dtpTo.Value, "dd-MMM-yyyy") & "# order by a.Name,GS.Vdt,GS.Vtype,GS.vno"
 
             ElseIf lFlag = "CDN" Then
-                mStrsql = "select iif(isnull(a.altercode),'',a.altercode) as altercode,iif(s1.acno = -1,s1.Narr1,a.Name) as customerName, a.statecode,a.GSTNo as customerGSTIN,iif(isnull(s1.GSTvno),'',s1.GSTvno) as invoiceNo, " & _
+                mStrsql = "select iif(isnull(a.altercode),'',a.altercode) as altercode,iif(s1.acno = -1,s1.Narr1,a.Name) as customerName, a.statecode,a.GSTNo as customerGSTIN,iif(isnull(s1.GSTVnoParty),'',s1.GSTVnoParty) as invoiceNo, " & _
                 " format(GS.vdt,'dd/mm/yyyy') as invoiceDate,GS.BillAmt as invoiceValue,GS.UploadMsg as Reason,s1.Vno as [Vno],GS.Vtype as Vtype " & _
                 " from (SP1GstSumm GS inner join Salepurchase1 s1 on (s1.Vdt = GS.Vdt and S1.vtyp = GS.Vtype and S1.Vno = GS.vno)) " & _
                 " inner join Acm a on iif(s1.Trfac is null or s1.TrfAc = '',cstr(s1.acno),s1.TrfAc) = cstr(a.code) and a.slcd = s1.slcd" & _

@@ -51,7 +51,7 @@ Partial Public Class frmGSTR
                 End If
                 ' The leading apostrophe makes Excel keep the value as text, so leading zeros and
                 ' date formats are not converted.
-                ExcelArray(R, 0) = "'" & grid_SaleInvoice.Item("altercode", T).Value
+                ExcelArray(R, 0) = "'" & grid_SaleInvoice.Item("Altercode", T).Value
                 ExcelArray(R, 1) = grid_SaleInvoice.Item("customerName", T).Value
                 ExcelArray(R, 2) = grid_SaleInvoice.Item("statecode", T).Value
                 ExcelArray(R, 3) = grid_SaleInvoice.Item("customerGSTIN", T).Value

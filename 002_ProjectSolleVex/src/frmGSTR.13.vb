@@ -33,7 +33,7 @@ Partial Public Class frmGSTR
                 ' invoice number, status, GSTIN and date. It also matches when the text is a
                 ' nonzero number equal to the invoice value. For example, "1500" matches a value
                 ' of 1500.00, while "0" or "ABC" match on text only.
-                mFound = InStr(GridInvoice("altercode", lin).Value + " " + GridInvoice("customerName", lin).Value + " " + GridInvoice("invoiceNo", lin).Value + " " + GridInvoice("Status", lin).Value + " " + GridInvoice("customerGSTIN", lin).Value + " " + GridInvoice("invoiceDate", lin).Value, mFindText) <> 0 Or IIf(Val(mFindText) = 0, False, Val(GridInvoice("invoiceValue", lin).Value) = Val(mFindText))
+                mFound = InStr(GridInvoice("Altercode", lin).Value + " " + GridInvoice("CustomerName", lin).Value + " " + GridInvoice("invoiceNo", lin).Value + " " + GridInvoice("Status", lin).Value + " " + GridInvoice("CustomerGSTIN", lin).Value + " " + GridInvoice("invoiceDate", lin).Value, mFindText) <> 0 Or IIf(Val(mFindText) = 0, False, Val(GridInvoice("invoiceValue", lin).Value.ToString) = Val(mFindText))
                 If mFound = True Then
                     mFoundRow = lin
                     mFindNext = True

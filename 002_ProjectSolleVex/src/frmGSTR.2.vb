@@ -155,8 +155,8 @@ Partial Public Class frmGSTR
         Dim lVtyp As String = ""
 
         Try
-            If IsDBNull(GridInvoice.Item("Vno", GridInvoice.CurrentRow.Index).Value) = False Then
-                lVno = GridInvoice.Item("Vno", GridInvoice.CurrentRow.Index).Value
+            If IsDBNull(GridInvoice.Item("vno", GridInvoice.CurrentRow.Index).Value) = False Then
+                lVno = GridInvoice.Item("vno", GridInvoice.CurrentRow.Index).Value
                 lVtyp = GridInvoice.Item("Vtype", GridInvoice.CurrentRow.Index).Value.ToString
                 lDate = Format(CDate(GridInvoice.Item("invoiceDate", GridInvoice.CurrentRow.Index).Value.ToString), "dd-MMM-yyyy")
             End If
@@ -220,7 +220,7 @@ Partial Public Class frmGSTR
                  & " and s.vtyp=sp1.vtype and s.vno=sp1.vno)  " _
                  & " inner join Acm a on s.acno=a.code and S.slcd = a.slcd) left join acmextra ae on a.code=ae.code and a.slcd=ae.slcd) " _
                  & " where s.vdt >= #" & Format(dtpFrom.Value, "dd-MMM-yyyy") & "# and s.vdt <= #" & Format(dtpTo.Value, "dd-MMM-yyyy") & "#" _
-                 & " and  (s.status is null or s.status <> 'C') and s.vtyp  in ('SE') and sp1.rcm = 'N'"
+                 & " and  (s.status is null or s.status <> 'C') and s.vtyp  in ('SE') and sp1.rcm = 'N'" & lAmended
 
             gda.InsertUpdateDeleteRecord(lquery, 0)
 

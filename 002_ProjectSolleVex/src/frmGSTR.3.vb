@@ -269,32 +269,32 @@ Partial Public Class frmGSTR
         With GridInvoice
             .ColumnHeadersDefaultCellStyle.Font = New Font("Palatino Linotype", 11, FontStyle.Bold)
             .DefaultCellStyle.Font = New Font("Microsoft Sans Serif", 9)
-            .Columns("altercode").Width = 90
-            .Columns("customerName").Width = 330
+            .Columns("Altercode").Width = 90
+            .Columns("CustomerName").Width = 330
             .Columns("statecode").Width = 90
-            .Columns("customerGSTIN").Width = 130
+            .Columns("CustomerGSTIN").Width = 130
             .Columns("invoiceNo").Width = 103
             .Columns("invoiceDate").Width = 80
             .Columns("invoiceValue").Width = 85
 
             .Columns("Status").Width = 70
-            .Columns("Vno").Width = 0
-            .Columns("Vtype").Width = 0
+            .Columns("vno").Width = 5
+            .Columns("Vtype").Width = 5
 
             .Columns("invoiceValue").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
 
-            .Columns("altercode").HeaderText = "Altercode"
-            .Columns("customerName").HeaderText = "Customer Name"
+            .Columns("Altercode").HeaderText = "Altercode"
+            .Columns("CustomerName").HeaderText = "Customer Name"
             .Columns("statecode").HeaderText = "State Code"
-            .Columns("customerGSTIN").HeaderText = "GSTIN"
+            .Columns("CustomerGSTIN").HeaderText = "GSTIN"
             .Columns("invoiceNo").HeaderText = "Invoice"
             .Columns("invoiceDate").HeaderText = "Date"
             .Columns("invoiceValue").HeaderText = "Amount"
 
-            .Columns("altercode").SortMode = DataGridViewColumnSortMode.NotSortable
-            .Columns("customerName").SortMode = DataGridViewColumnSortMode.NotSortable
+            .Columns("Altercode").SortMode = DataGridViewColumnSortMode.NotSortable
+            .Columns("CustomerName").SortMode = DataGridViewColumnSortMode.NotSortable
             .Columns("statecode").SortMode = DataGridViewColumnSortMode.NotSortable
-            .Columns("customerGSTIN").SortMode = DataGridViewColumnSortMode.NotSortable
+            .Columns("CustomerGSTIN").SortMode = DataGridViewColumnSortMode.NotSortable
             .Columns("invoiceNo").SortMode = DataGridViewColumnSortMode.NotSortable
             .Columns("invoiceDate").SortMode = DataGridViewColumnSortMode.NotSortable
             .Columns("invoiceValue").SortMode = DataGridViewColumnSortMode.NotSortable

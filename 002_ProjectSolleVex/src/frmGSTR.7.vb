@@ -87,8 +87,8 @@ Partial Public Class frmGSTR
         Dim lTAB As System.Data.DataTable
         Try
             ' On a padding row the defaults are kept: number 0, an empty type and 01-Jan-2000.
-            If Not IsDBNull(grid_SaleInvoice.Item("Vno", grid_SaleInvoice.CurrentRow.Index).Value) Then
-                lInvoiceNo = grid_SaleInvoice.Item("Vno", grid_SaleInvoice.CurrentRow.Index).Value
+            If Not IsDBNull(grid_SaleInvoice.CurrentRow.Cells("Vno").Value) Then
+                lInvoiceNo = grid_SaleInvoice.CurrentRow.Cells("Vno").Value
                 lVType = grid_SaleInvoice.Item("Vtype", grid_SaleInvoice.CurrentRow.Index).Value
                 ' The date is rebuilt as dd-MMM-yyyy so it can be placed between # marks as a date
                 ' literal in the query below.
@@ -245,7 +245,7 @@ Partial Public Class frmGSTR
         ' The loop ends at the first padding row or at the first tagged row. lTagCount therefore
         ' never exceeds 1, and only lFlag decides whether an upload happens.
         For lII = 0 To grid_SaleInvoice.RowCount - 1
-            If IsDBNull(grid_SaleInvoice.Item("vno", lII).Value) = True Then
+            If IsDBNull(grid_SaleInvoice.Rows(lII).Cells("vno").Value) = True Then
                 Exit For
             ElseIf grid_SaleInvoice.Item("Tag", lII).Value = True Then
                 lTagCount = lTagCount + 1

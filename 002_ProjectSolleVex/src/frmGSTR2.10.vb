@@ -45,8 +45,8 @@ Partial Public Class frmGSTR2
                     ' A row matches if the search text occurs in the joined text columns, or if
                     ' the text reads as a nonzero number equal to invoiceValue. Val("1500")
                     ' matches a value of 1500, and Val("12AB") = 12 matches 12.
-                    lFind = Not (InStr(GridInvoice.Item("altercode", I).Value + " " + GridInvoice.Item("customerName", I).Value + " " + GridInvoice.Item("invoiceNo", I).Value + " " + GridInvoice.Item("Status", I).Value + " " + GridInvoice.Item("customerGSTIN", I).Value + " " + GridInvoice.Item("invoiceDate", I).Value, lastfind) = 0) _
-                    Or (IIf(Val(lastfind) = 0, False, Val(GridInvoice.Item("invoiceValue", I).Value) = Val(lastfind)))
+                    lFind = Not (InStr(GridInvoice.Item("Altercode", I).Value + " " + GridInvoice.Item("CustomerName", I).Value + " " + GridInvoice.Item("invoiceNo", I).Value + " " + GridInvoice.Item("Status", I).Value + " " + GridInvoice.Item("CustomerGSTIN", I).Value + " " + GridInvoice.Item("invoiceDate", I).Value, lastfind) = 0) _
+                    Or (IIf(Val(lastfind) = 0, False, Val(GridInvoice.Item("invoiceValue", I).Value.ToString) = Val(lastfind)))
                     If lFind Then
                         nrow = I
                         mFindNext = True
@@ -112,7 +112,7 @@ Partial Public Class frmGSTR2
         ' The scan stops at the first row with no vno, so tags after it are not seen. One tagged
         ' row is enough to proceed.
         For I = 0 To grid_SaleInvoice.RowCount - 1
-            If IsDBNull(grid_SaleInvoice.Item("vno", I).Value) Then Exit For
+            If IsDBNull(grid_SaleInvoice.Item("Vno", I).Value) Then Exit For
             If grid_SaleInvoice.Item("Tag", I).Value = True Then
                 mCount = mCount + 1
                 SearchPending = True

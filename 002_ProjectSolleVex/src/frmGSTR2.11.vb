@@ -30,7 +30,7 @@ Partial Public Class frmGSTR2
 
         ' The voucher is identified by date, type and number taken from the selected row. Every
         ' update below filters on these three values.
-        VNo = GridInvoice.Item("Vno", GridInvoice.CurrentRow.Index).Value
+        VNo = GridInvoice.Item("vno", GridInvoice.CurrentRow.Index).Value
         vType = GridInvoice.Item("Vtype", GridInvoice.CurrentRow.Index).Value
         ' Formatting and then assigning back to a DateTime drops any time of day, so the #date#
         ' comparisons below match on the calendar day only.

@@ -108,8 +108,8 @@ Partial Public Class frmGSTR2
         Dim mLocalVnoType As String = ""
         Dim mVnoDt As String = "01-Jan-2000"
         Try
-            If IsDBNull(GridInvoice("Vno", GridInvoice.CurrentRow.Index).Value) = False Then
-                mLocalVno = GridInvoice("Vno", GridInvoice.CurrentRow.Index).Value
+            If IsDBNull(GridInvoice("vno", GridInvoice.CurrentRow.Index).Value) = False Then
+                mLocalVno = GridInvoice("vno", GridInvoice.CurrentRow.Index).Value
                 mLocalVnoType = GridInvoice("Vtype", GridInvoice.CurrentRow.Index).Value
                 mVnoDt = Format(CDate(GridInvoice("invoiceDate", GridInvoice.CurrentRow.Index).Value), "dd-MMM-yyyy")
             End If
@@ -140,30 +140,30 @@ Partial Public Class frmGSTR2
             .ColumnHeadersDefaultCellStyle.Font = New Font("Palatino Linotype", 11, FontStyle.Bold)
             .DefaultCellStyle.Font = New Font("Microsoft Sans Serif", 9)
 
-            .Columns("altercode").Width = 80
-            .Columns("customerName").Width = 340
+            .Columns("Altercode").Width = 80
+            .Columns("CustomerName").Width = 340
             .Columns("statecode").Width = 90
-            .Columns("customerGSTIN").Width = 120
+            .Columns("CustomerGSTIN").Width = 120
             .Columns("invoiceNo").Width = 113
             .Columns("invoiceDate").Width = 85
             .Columns("invoiceValue").Width = 90
             .Columns("Status").Width = 60
-            .Columns("Vno").Visible = False
+            .Columns("vno").Visible = False
             .Columns("Vtype").Visible = False
             .Columns("invoiceValue").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
 
-            .Columns("altercode").HeaderText = "Altercode"
-            .Columns("customerName").HeaderText = "Customer Name"
+            .Columns("Altercode").HeaderText = "Altercode"
+            .Columns("CustomerName").HeaderText = "Customer Name"
             .Columns("statecode").HeaderText = "State Code"
-            .Columns("customerGSTIN").HeaderText = "GSTIN"
+            .Columns("CustomerGSTIN").HeaderText = "GSTIN"
             .Columns("invoiceNo").HeaderText = "Invoice"
             .Columns("invoiceDate").HeaderText = "Date"
             .Columns("invoiceValue").HeaderText = "Amount"
 
-            .Columns("altercode").SortMode = DataGridViewColumnSortMode.NotSortable
-            .Columns("customerName").SortMode = DataGridViewColumnSortMode.NotSortable
+            .Columns("Altercode").SortMode = DataGridViewColumnSortMode.NotSortable
+            .Columns("CustomerName").SortMode = DataGridViewColumnSortMode.NotSortable
             .Columns("statecode").SortMode = DataGridViewColumnSortMode.NotSortable
-            .Columns("customerGSTIN").SortMode = DataGridViewColumnSortMode.NotSortable
+            .Columns("CustomerGSTIN").SortMode = DataGridViewColumnSortMode.NotSortable
             .Columns("invoiceNo").SortMode = DataGridViewColumnSortMode.NotSortable
             .Columns("invoiceDate").SortMode = DataGridViewColumnSortMode.NotSortable
             .Columns("invoiceValue").SortMode = DataGridViewColumnSortMode.NotSortable
