@@ -1,38 +1,11 @@
 ' The e-way bill screen of DorreTra: its jobs from MainScreen's EWAY BILLS menu on the SQL Server and web stand-ins.
 Public Class EWayBillTests
-    Private Shared sql As SqlServerStandIn.TdsServer
-    Private Shared sqlPort As Integer
-    Private Shared ReadOnly Property Forms As Global.ProjectDorreTraGSTRGartaRix.My.MyProject.MyForms
-        Get
-            Return Global.ProjectDorreTraGSTRGartaRix.My.MyProject.Forms
-        End Get
-    End Property
 
-    ''' <summary>Starts the stand-ins once; each test starts with e-way credentials registered, no saved defaults and no e-way bills but the sample's.</summary>
+    ''' <summary>Each test starts on a new database with e-way credentials registered.</summary>
     Public Sub New()
-        If sql Is Nothing Then
-            sqlPort = FreePort()
-            sql = New SqlServerStandIn.TdsServer(sqlPort, IO.Path.Combine(IO.Path.GetTempPath(), "dorre-eway-" & sqlPort))
-            sql.Start()
-            StartWeb()
-        End If
-        IO.File.WriteAllLines(IO.Path.Combine(Application.StartupPath, "ServerDetail.txt"), {"127.0.0.1," & sqlPort, "EWAYTEST", "sa", "any"})
-        If db.State = ConnectionState.Open AndAlso Not db.ConnectionString.Contains("EWAYTEST") Then db.Close()
-        Run("delete from tpsettings")
+        NewDatabase()
         Run("insert into tpsettings (TPName, UserID, Pword, Token, WebSync) values ('EWAYBILL', 'ewayuser', 'ewaypw', 'ewaytoken', 'https://ewb.example/api')")
-        Run("delete from eWayBillDet where TrnNo > 1")
-        Run("delete from eWayBillSumm where TrnNo > 1")
-        Run("delete from Defaults where FormName = 'frmEWAYBILLS'")
-        Messages.Clear()
-        Answers.Clear()
     End Sub
-
-    Private Shared Function Run(lSql As String) As Object
-        If db.State = ConnectionState.Closed Then Connect()
-        Using cmd As New SqlClient.SqlCommand(lSql, db)
-            Return cmd.ExecuteScalar()
-        End Using
-    End Function
 
     ''' <summary>Opens the screen from the menu and lists November's outward invoices of any amount.</summary>
     Private Shared Function Open() As frmEWAYBILLS

@@ -1,28 +1,12 @@
 ' The GSTR-2 screen of DorreTra: its jobs from MainScreen's GSTR2 menu on the SQL Server and web stand-ins.
 Public Class GSTR2Tests
     Implements IDisposable
-    Private Shared sql As SqlServerStandIn.TdsServer
-    Private Shared sqlPort, dbNo As Integer
     Private f As frmGSTR2
-    Private Shared ReadOnly Property Forms As Global.ProjectDorreTraGSTRGartaRix.My.MyProject.MyForms
-        Get
-            Return Global.ProjectDorreTraGSTRGartaRix.My.MyProject.Forms
-        End Get
-    End Property
 
     ''' <summary>Each test gets a new database from the sample, registered, with the screen open on November 2026.</summary>
     Public Sub New()
-        If sql Is Nothing Then
-            sqlPort = FreePort()
-            sql = New SqlServerStandIn.TdsServer(sqlPort, IO.Path.Combine(IO.Path.GetTempPath(), "dorre-gstr2-" & sqlPort))
-            sql.Start()
-            StartWeb()
-        End If
-        dbNo += 1
-        IO.File.WriteAllLines(IO.Path.Combine(Application.StartupPath, "ServerDetail.txt"), {"127.0.0.1," & sqlPort, "GSTR2TEST" & dbNo, "sa", "any"})
-        If db.State = ConnectionState.Open Then db.Close()
+        NewDatabase()
         Run("insert into tpsettings (TPName, UserID, Pword, Token, WebSync, [Interval]) values ('KARVY', 'user@dorre.in', 'secret', '', '', 500)")
-        Messages.Clear()
         OnUi(Sub()
                  Forms.MainScreen.Show()
                  Forms.MainScreen.MenuItemGSTR2.PerformClick()
@@ -34,13 +18,6 @@ Public Class GSTR2Tests
     Public Sub Dispose() Implements IDisposable.Dispose
         OnUi(Sub() Forms.MainScreen.Close())
     End Sub
-
-    Private Shared Function Run(lSql As String) As Object
-        If db.State = ConnectionState.Closed Then Connect()
-        Using cmd As New SqlClient.SqlCommand(lSql, db)
-            Return cmd.ExecuteScalar()
-        End Using
-    End Function
 
     Private Shared Function Listed(g As DataGridView) As String()
         Return g.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells("invoiceNo").Value).OfType(Of String).ToArray()
@@ -137,8 +114,8 @@ Public Class GSTR2Tests
              End Sub)
         Dim books = IO.Directory.GetFiles(folder).OrderBy(Function(p) p).Select(Function(p) IO.File.ReadAllLines(p)).ToArray()
         Assert.StartsWith("GSTIN of the supplier,Name of the supplier,Type,Note/Voucher No,", books(0)(0))
-        Assert.Equal("07AAFFM2244D1ZP,Mehta Drug House,Credit,MDH/CN/12,16/11/2026,2240,Change in POS,MDH/778,03/11/2026,Taxable,30049099,40,PAC,2000,0,0,6,120,6,120,0,07AABCD1234E1ZA,,07", books(0)(2))
-        Assert.Equal("S202,Kumar Pharmaceuticals,27,27BADGSTIN,KP-2026-115,06-Nov-2026,17700,supplierGSTIN is not a valid GSTIN", books(1)(1))
+        Assert.Equal("07AAFFM2244D1ZP,Mehta Drug House,Credit,MDH/CN/12,16/11/2026,2240.00,Change in POS,MDH/778,03/11/2026,Taxable,30049099,40.000,PAC,2000.00,0.00,0.00,6.00,120.00,6.00,120.00,0.00,07AABCD1234E1ZA,,07", books(0)(2))
+        Assert.Equal("S202,Kumar Pharmaceuticals,27,27BADGSTIN,KP-2026-115,06-Nov-2026,17700.00,supplierGSTIN is not a valid GSTIN", books(1)(1))
     End Sub
 
     <Fact>

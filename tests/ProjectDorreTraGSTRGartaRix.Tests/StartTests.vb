@@ -1,47 +1,24 @@
 ' The start of DorreTra: the server dialog, MainScreen_Load on the SQL Server stand-in, and registration.
 Public Class StartTests
-    Private Shared sql As SqlServerStandIn.TdsServer
-    Private Shared sqlPort As Integer
-    ''' <summary>The default instances; they belong to the thread that uses them, so use them inside OnUi.</summary>
-    Private Shared ReadOnly Property Forms As Global.ProjectDorreTraGSTRGartaRix.My.MyProject.MyForms
-        Get
-            Return Global.ProjectDorreTraGSTRGartaRix.My.MyProject.Forms
-        End Get
-    End Property
-    Private Shared ReadOnly detailFile As String = IO.Path.Combine(Application.StartupPath, "ServerDetail.txt")
 
-    ''' <summary>Starts the SQL Server stand-in once, on a new data folder, and points ServerDetail.txt at it.</summary>
+    ''' <summary>Each test starts on a new database.</summary>
     Public Sub New()
-        If sql Is Nothing Then
-            sqlPort = FreePort()
-            Dim dataDir = IO.Path.Combine(IO.Path.GetTempPath(), "dorre-start-" & sqlPort)
-            sql = New SqlServerStandIn.TdsServer(sqlPort, dataDir)
-            sql.Start()
-        End If
-        IO.File.WriteAllLines(detailFile, {"127.0.0.1," & sqlPort, "STARTTEST", "sa", "any"})
-        Messages.Clear()
+        NewDatabase()
     End Sub
-
-    Private Shared Function Scalar(lSql As String) As Object
-        If db.State = ConnectionState.Closed Then Connect()
-        Using cmd As New SqlClient.SqlCommand(lSql, db)
-            Return cmd.ExecuteScalar()
-        End Using
-    End Function
 
     <Fact>
     Public Sub ServerDialogRefusesEmptyFieldsThenWritesTheFile()
-        IO.File.Delete(detailFile)
+        IO.File.Delete(DetailFile)
         WhenOpen(Of ServerDetails)(Sub(f) f.BeginInvoke(New MethodInvoker(Sub()
-                                                                                f.txtServer.Text = "127.0.0.1," & sqlPort
+                                                                                f.txtServer.Text = Server
                                                                                 f.btnSave.PerformClick()
-                                                                                f.txtDatabase.Text = "STARTTEST" : f.txtUserID.Text = "sa" : f.txtPassword.Text = "pw"
+                                                                                f.txtDatabase.Text = Database : f.txtUserID.Text = "sa" : f.txtPassword.Text = "pw"
                                                                                 f.btnSave.PerformClick()
                                                                             End Sub)))
         OnUi(Sub() Forms.MainScreen.Show())
         Try
             Assert.Contains("Kindly enter the Server and the Database !!!", Messages)
-            Assert.Equal({"127.0.0.1," & sqlPort, "STARTTEST", "sa", "pw"}, IO.File.ReadAllLines(detailFile))
+            Assert.Equal({Server, Database, "sa", "pw"}, IO.File.ReadAllLines(DetailFile))
             Assert.Equal(ConnectionState.Open, db.State)
         Finally
             OnUi(Sub() Forms.MainScreen.Close())
@@ -50,9 +27,9 @@ Public Class StartTests
 
     <Fact>
     Public Sub StartAddsMissingColumnAndRemovesDuplicateHSN()
-        Scalar("drop table tpsettings")
-        Scalar("create table tpsettings (TPName nvarchar(50), UserID nvarchar(50), Pword nvarchar(50), Token nvarchar(max), WebSync nvarchar(250), [Interval] int)")
-        Scalar("insert into master (code, slcd, altercode, name, cgst, sgst, igst) select 9, slcd, altercode, name, cgst, sgst, igst from master where slcd = 'HC' and code = 1")
+        Run("drop table tpsettings")
+        Run("create table tpsettings (TPName nvarchar(50), UserID nvarchar(50), Pword nvarchar(50), Token nvarchar(max), WebSync nvarchar(250), [Interval] int)")
+        Run("insert into master (code, slcd, altercode, name, cgst, sgst, igst) select 9, slcd, altercode, name, cgst, sgst, igst from master where slcd = 'HC' and code = 1")
         db.Close()
         OnUi(Sub() Forms.MainScreen.Show())
         Try
@@ -60,9 +37,9 @@ Public Class StartTests
             Dim title As String = Nothing
             OnUi(Sub() title = Forms.MainScreen.Text)
             Assert.Equal("Dorre Demo Traders (Delhi)  -  Fin Year : 01-04-2026  To : 31-03-2027", title)
-            Assert.Equal(1, CInt(Scalar("select count(*) from INFORMATION_SCHEMA.COLUMNS where table_name = 'tpsettings' and column_name = 'Group_Org'")))
-            Assert.Equal(1, CInt(Scalar("select count(*) from master where slcd = 'HC' and altercode = '30049099'")))
-            Assert.Equal(5, CInt(Scalar("select count(*) from master where slcd = 'HC'")))
+            Assert.Equal(1, CInt(Run("select count(*) from INFORMATION_SCHEMA.COLUMNS where table_name = 'tpsettings' and column_name = 'Group_Org'")))
+            Assert.Equal(1, CInt(Run("select count(*) from master where slcd = 'HC' and altercode = '30049099'")))
+            Assert.Equal(5, CInt(Run("select count(*) from master where slcd = 'HC'")))
         Finally
             OnUi(Sub() Forms.MainScreen.Close())
         End Try
@@ -81,14 +58,14 @@ Public Class StartTests
 
     <Fact>
     Public Sub RegisteringOpensTheGSTR1Menu()
-        Scalar("delete from tpsettings")
+        Run("delete from tpsettings")
         gUserID = "" : gPassword = ""
         OnUi(Sub() Forms.MainScreen.Show())
         Try
             Register("user@dorre.in", "")
             OnUi(Sub() Forms.MainScreen.MenuItemGSTR1.PerformClick())
             Assert.Equal({"Kindly enter the User ID and Password !!!", "Kindly do the Registraion to upload GSTR1 !!!"}, Messages)
-            Assert.Equal(0, CInt(Scalar("select count(*) from tpsettings")))
+            Assert.Equal(0, CInt(Run("select count(*) from tpsettings")))
 
             Register("user@dorre.in", "secret")
             Assert.Equal(500, gBatch)
