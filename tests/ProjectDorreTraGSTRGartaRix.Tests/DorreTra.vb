@@ -36,6 +36,11 @@ Friend Module DorreTra
         Answers.Clear()
     End Sub
 
+    ''' <summary>The invoice numbers a grid lists.</summary>
+    Friend Function Listed(g As DataGridView) As String()
+        Return g.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells("invoiceNo").Value).OfType(Of String).ToArray()
+    End Function
+
     Friend Function Run(lSql As String) As Object
         If db.State = ConnectionState.Closed Then Connect()
         Using cmd As New SqlClient.SqlCommand(lSql, db)

@@ -19,10 +19,6 @@ Public Class GSTR2Tests
         OnUi(Sub() Forms.MainScreen.Close())
     End Sub
 
-    Private Shared Function Listed(g As DataGridView) As String()
-        Return g.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells("invoiceNo").Value).OfType(Of String).ToArray()
-    End Function
-
     ''' <summary>A key pressed in the invoice grid.</summary>
     Private Sub Key(k As Keys)
         GetType(frmGSTR2).GetMethod("GridInvoice_KeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {f.GridInvoice, New KeyEventArgs(k)})
