@@ -249,7 +249,6 @@ Partial Class frmGSTR
         'txtAddInvoice
         '
         Me.txtAddInvoice.CharacterCasing = System.Windows.Forms.CharacterCasing.Upper
-        Me.txtAddInvoice.Enabled = False
         Me.txtAddInvoice.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtAddInvoice.Location = New System.Drawing.Point(320, 43)
         Me.txtAddInvoice.MaxLength = 16
@@ -271,7 +270,6 @@ Partial Class frmGSTR
         '
         Me.btnAddInvoice.BackColor = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(192, Byte), Integer), CType(CType(192, Byte), Integer))
         Me.btnAddInvoice.DialogResult = System.Windows.Forms.DialogResult.Cancel
-        Me.btnAddInvoice.Enabled = False
         Me.btnAddInvoice.Font = New System.Drawing.Font("Palatino Linotype", 9.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.btnAddInvoice.ForeColor = System.Drawing.Color.Black
         Me.btnAddInvoice.Location = New System.Drawing.Point(455, 40)
@@ -955,7 +953,6 @@ Partial Class frmGSTR
         'btnFormat3
         '
         Me.btnFormat3.BackColor = System.Drawing.Color.FromArgb(CType(CType(64, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer))
-        Me.btnFormat3.Enabled = False
         Me.btnFormat3.Font = New System.Drawing.Font("Palatino Linotype", 9.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.btnFormat3.ForeColor = System.Drawing.Color.White
         Me.btnFormat3.Location = New System.Drawing.Point(163, 492)
@@ -968,7 +965,6 @@ Partial Class frmGSTR
         'btnFormat2
         '
         Me.btnFormat2.BackColor = System.Drawing.Color.FromArgb(CType(CType(64, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer))
-        Me.btnFormat2.Enabled = False
         Me.btnFormat2.Font = New System.Drawing.Font("Palatino Linotype", 9.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.btnFormat2.ForeColor = System.Drawing.Color.White
         Me.btnFormat2.Location = New System.Drawing.Point(124, 492)

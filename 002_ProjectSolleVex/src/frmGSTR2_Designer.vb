@@ -161,7 +161,6 @@ Partial Class frmGSTR2
         'txtAddInvoice
         '
         Me.txtAddInvoice.CharacterCasing = System.Windows.Forms.CharacterCasing.Upper
-        Me.txtAddInvoice.Enabled = False
         Me.txtAddInvoice.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtAddInvoice.Location = New System.Drawing.Point(271, 40)
         Me.txtAddInvoice.MaxLength = 16
@@ -185,7 +184,6 @@ Partial Class frmGSTR2
         '
         Me.btnAddInvoice.BackColor = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(224, Byte), Integer), CType(CType(192, Byte), Integer))
         Me.btnAddInvoice.DialogResult = System.Windows.Forms.DialogResult.Cancel
-        Me.btnAddInvoice.Enabled = False
         Me.btnAddInvoice.Font = New System.Drawing.Font("Palatino Linotype", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.btnAddInvoice.ForeColor = System.Drawing.Color.Black
         Me.btnAddInvoice.Location = New System.Drawing.Point(392, 38)
@@ -1082,7 +1080,6 @@ Partial Class frmGSTR2
         'btnFormat2
         '
         Me.btnFormat2.BackColor = System.Drawing.Color.FromArgb(CType(CType(56, Byte), Integer), CType(CType(33, Byte), Integer), CType(CType(1, Byte), Integer))
-        Me.btnFormat2.Enabled = False
         Me.btnFormat2.Font = New System.Drawing.Font("Palatino Linotype", 9.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.btnFormat2.ForeColor = System.Drawing.Color.White
         Me.btnFormat2.Location = New System.Drawing.Point(117, 491)
@@ -1095,7 +1092,6 @@ Partial Class frmGSTR2
         'btnFormat3
         '
         Me.btnFormat3.BackColor = System.Drawing.Color.FromArgb(CType(CType(56, Byte), Integer), CType(CType(33, Byte), Integer), CType(CType(1, Byte), Integer))
-        Me.btnFormat3.Enabled = False
         Me.btnFormat3.Font = New System.Drawing.Font("Palatino Linotype", 9.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.btnFormat3.ForeColor = System.Drawing.Color.White
         Me.btnFormat3.Location = New System.Drawing.Point(152, 491)

@@ -62,8 +62,6 @@ Public Class Gstr1Tests
         OnGstr1(Sub(f)
                     f.rdB2B.Checked = True
                     Assert.Empty(Column(f.GridInvoice))
-                    ' The add box and its button are disabled in the designer and nothing enables them.
-                    f.txtAddInvoice.Enabled = True : f.btnAddInvoice.Enabled = True
                     f.txtAddInvoice.Text = "SV/2627/0101" : f.btnAddInvoice.PerformClick()
                     Assert.Equal({"SV/2627/0101"}, Column(f.GridInvoice))
                     f.txtAddInvoice.Text = "C102" : f.btnAddInvoice.PerformClick()
@@ -135,8 +133,6 @@ Public Class Gstr1Tests
         Exec("update Acm set GSTNo = '29BADGSTIN' where code = 102")
         OnGstr1(Sub(f)
                     f.rdB2B.Checked = True
-                    ' F-2 and F-3 are disabled in the designer and nothing enables them.
-                    f.btnFormat2.Enabled = True : f.btnFormat3.Enabled = True
                     For Each b In {f.btnCreateExcel, f.btnFormat2, f.btnFormat3}
                         b.PerformClick()
                     Next

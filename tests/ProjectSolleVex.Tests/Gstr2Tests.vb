@@ -37,8 +37,6 @@ Public Class Gstr2Tests
         OnGstr2(Sub(f)
                     f.rdB2BR.Checked = True
                     Assert.Empty(Column(f.GridInvoice))
-                    ' The add box and its button are disabled in the designer and nothing enables them.
-                    f.txtAddInvoice.Enabled = True : f.btnAddInvoice.Enabled = True
                     f.txtAddInvoice.Text = "MDD/5501" : f.btnAddInvoice.PerformClick()
                     Assert.Equal({"MDD/5501"}, Column(f.GridInvoice))
                     f.txtAddInvoice.Text = "PLS/1203" : f.btnAddInvoice.PerformClick()
@@ -100,8 +98,7 @@ Public Class Gstr2Tests
         Exec("update SP1GstSumm set IDResult = 'F', UploadMsg = 'not filed' where GSTVnoParty in ('MDD/5501', 'GL/2627/889')")
         OnGstr2(Sub(f)
                     f.rdB2BR.Checked = True
-                    ' F-2 and F-3 are disabled in the designer and nothing enables them.
-                    f.btnFormat2.Enabled = True : f.btnFormat3.Enabled = True : f.ChkShowAllSale.Checked = True
+                    f.ChkShowAllSale.Checked = True
                     For Each b In {f.btnCreateExcel, f.btnFormat2, f.btnFormat3}
                         b.PerformClick()
                     Next
