@@ -167,4 +167,23 @@ err1:
         End Try
     End Function
 
+    ''' <summary>
+    ''' Runs lSql on db with lValues bound in order as @p0, @p1, ...; a select fills the returned table.
+    ''' </summary>
+    Function RunSql(ByVal lSql As String, ByVal ParamArray lValues() As Object) As DataTable
+        Dim dt As New DataTable
+        If db.State = ConnectionState.Closed Then Connect()
+        Using cmd As New SqlClient.SqlCommand(lSql, db)
+            cmd.CommandTimeout = 600
+            For i As Integer = 0 To lValues.Length - 1
+                ' Nothing goes as empty text, as it did when such values were joined into the SQL.
+                cmd.Parameters.AddWithValue("@p" & i, If(lValues(i), ""))
+            Next
+            Using da As New SqlClient.SqlDataAdapter(cmd)
+                da.Fill(dt)
+            End Using
+        End Using
+        Return dt
+    End Function
+
 End Module

@@ -7,24 +7,6 @@ Partial Public Class frmGSTR
     ''' </summary>
     Private mOldEvent As String = ""
 
-    ''' <summary>
-    ''' Runs lSql on db with lValues bound in order as @p0, @p1, ...; a select fills the returned table.
-    ''' </summary>
-    Private Function RunSql(ByVal lSql As String, ByVal ParamArray lValues() As Object) As DataTable
-        Dim dt As New DataTable
-        If db.State = ConnectionState.Closed Then Connect()
-        Using cmd As New SqlClient.SqlCommand(lSql, db)
-            cmd.CommandTimeout = 600
-            For i As Integer = 0 To lValues.Length - 1
-                cmd.Parameters.AddWithValue("@p" & i, lValues(i))
-            Next
-            Using da As New SqlClient.SqlDataAdapter(cmd)
-                da.Fill(dt)
-            End Using
-        End Using
-        Return dt
-    End Function
-
     Private Sub frmGSTR_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         If db.State = ConnectionState.Closed Then
             If Connect() = False Then

@@ -1,25 +1,6 @@
 Partial Public Class frmGSTR2
     Inherits System.Windows.Forms.Form
 
-    ''' <summary>
-    ''' Runs lSql on db with lValues bound in order as @p0, @p1, ...; a select fills the returned table.
-    ''' </summary>
-    Private Function RunSql(ByVal lSql As String, ByVal ParamArray lValues() As Object) As DataTable
-        Dim dt As New DataTable
-        If db.State = ConnectionState.Closed Then Connect()
-        Using cmd As New SqlClient.SqlCommand(lSql, db)
-            cmd.CommandTimeout = 600
-            For i As Integer = 0 To lValues.Length - 1
-                ' Nothing goes as empty text, as it did when such values were joined into the SQL.
-                cmd.Parameters.AddWithValue("@p" & i, If(lValues(i), ""))
-            Next
-            Using da As New SqlClient.SqlDataAdapter(cmd)
-                da.Fill(dt)
-            End Using
-        End Using
-        Return dt
-    End Function
-
     Private Sub btnExit_Click(sender As Object, e As EventArgs) Handles btnExit.Click
         If iFocus = 0 Then
             If gbGetSaleInvoice.Visible = True Then
