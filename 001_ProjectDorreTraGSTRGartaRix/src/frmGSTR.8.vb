@@ -117,7 +117,7 @@ Partial Public Class frmGSTR
                 dims(nId, 0) = rsExcel("gstin")
                 dims(nId, 1) = rsExcel("Partyname")
                 dims(nId, 2) = IIf(rsExcel("vtyp") = "DN", "Debit", "Credit")
-                dims(nId, 3) = "'" & rsExcel("Gstvnoparty")
+                dims(nId, 3) = "'" & rsExcel("GSTvno")
                 dims(nId, 4) = "'" & rsExcel("vdt")
                 dims(nId, 5) = rsExcel("Amt")
                 dims(nId, 6) = IIf(rsExcel("vtyp") = "DN", "Correction in Invoice", IIf(rsExcel("vtyp") = "CN", "Change in POS", "Sales Return"))

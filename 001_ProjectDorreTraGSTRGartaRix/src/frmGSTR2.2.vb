@@ -172,7 +172,9 @@ Partial Public Class frmGSTR2
             TxtInvoice.Text = Microsoft.VisualBasic.Left(TxtInvoice.Text, 16)
             TxtInvoice.Focus()
         ElseIf e.KeyCode = Keys.F3 And rdCdnView.Checked = True Then
-
+            If IsDBNull(GridInvoice.Item("invoiceDate", GridInvoice.CurrentRow.Index).Value) = True Then
+                Exit Sub
+            End If
             gBMonthInput.Enabled = False
             GBInvoiceDetails.Enabled = False
             Me.CancelButton = BtnExitRef
@@ -180,6 +182,8 @@ Partial Public Class frmGSTR2
             FraUpdateRef.Height = 58
             FraUpdateRef.Location = New Point(213, 180)
             FraUpdateRef.Visible = True
+            ' The supplier invoice is looked up on or before the note's date.
+            DTFromRef.Value = CDate(GridInvoice.Item("invoiceDate", GridInvoice.CurrentRow.Index).Value)
             TxtInvoiceRef.Focus()
         End If
     End Sub

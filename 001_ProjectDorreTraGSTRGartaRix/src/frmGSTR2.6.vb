@@ -231,7 +231,7 @@ Partial Public Class frmGSTR2
                    "from Salepurchase1 s inner join Sp1Gst sg on s.vdt=sg.vdt and s.vtyp=sg.vtype and s.vno=sg.vno " &
                    "inner join Sp1GstSumm sp1 on s.vdt=sp1.vdt and s.vtyp=sp1.vtype and s.vno=sp1.vno " &
                    "inner join Acm a on s.acno = a.code and s.slcd = a.slcd left join acmextra ae on a.code=ae.code and a.slcd=ae.slcd " &
-                   "where s.vdt >= @p3 and s.vdt <= @p4 and (s.status is null or s.status <> 'C') and s.vtyp ='PB' and sp1.Rcm = 'N' and s.GSTvno <> ''" &
+                   "where s.vdt >= @p3 and s.vdt <= @p4 and (s.status is null or s.status <> 'C') and s.vtyp ='PB' and sp1.Rcm = 'N' and sp1.Lorc = 'I' and s.GSTvno <> ''" &
                    " and s.vno > 0" & PendingCondition(chkShowAllExp.Checked, "sp1.IdResult = ''"),
                    gGSTNo, gBranch, CInt(Val(cmbHSN.Text)), dtpFrom.Value.Date, dtpTo.Value.Date)
         Catch ex As Exception
@@ -432,7 +432,7 @@ Partial Public Class frmGSTR2
         Dim lVno As Long = GridInvoice("Vno", GridInvoice.CurrentRow.Index).Value
         Dim lVtype As String = GridInvoice("Vtype", GridInvoice.CurrentRow.Index).Value
         Dim lVdt As Date = CDate(GridInvoice("invoiceDate", GridInvoice.CurrentRow.Index).Value)
-        dt = RunSql("select top 1 vdt,vtyp,vno from Salepurchase1 where gstvnoparty=@p0 and vdt<=@p1 and amt > @p2 order by vdt desc",
+        dt = RunSql("select top 1 vdt,vtyp,vno,gstvnoparty from Salepurchase1 where gstvnoparty=@p0 and vdt<=@p1 and amt > @p2 order by vdt desc",
                     TxtInvoiceRef.Text.Trim, DTFromRef.Value.Date, GridInvoice("invoiceValue", GridInvoice.CurrentRow.Index).Value)
         If dt.Rows.Count = 0 Then
             MsgBox("Invoice Not Found", MsgBoxStyle.Information)
@@ -442,7 +442,7 @@ Partial Public Class frmGSTR2
         RunSql("update salepurchase1 set mrefvdt=@p0,mrefvtype=@p1,mrefvno=@p2 where vdt=@p3 and vtyp=@p4 and vno=@p5",
                dt.Rows(0)("vdt"), dt.Rows(0)("vtyp"), dt.Rows(0)("vno"), lVdt, lVtype, lVno)
         RunSql("update zzTmpUploadGSTR2 set RefGstVno=@p0,RefGstVdt=@p1 where vdt=@p2 and vtyp=@p3 and vno=@p4",
-               TxtInvoiceRef.Text.Trim, dt.Rows(0)("vdt"), lVdt, lVtype, lVno)
+               dt.Rows(0)("gstvnoparty"), dt.Rows(0)("vdt"), lVdt, lVtype, lVno)
         ShowPurList(3)
         BtnExitRef_Click(Nothing, Nothing)
     End Sub

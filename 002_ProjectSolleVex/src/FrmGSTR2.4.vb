@@ -56,6 +56,7 @@ Partial Public Class frmGSTR2
 
         Try
             If lFlag = "INVOICE" Then
+                FillB2BR()
                 ' The account is joined through TrfAc when it is filled, otherwise through acno.
                 ' Both sides are compared as text. When acno is -1, the name comes from
                 ' Narr1.
@@ -67,6 +68,7 @@ Partial Public Class frmGSTR2
                 " where " & strWhere & "  a.lorc <> 'I' and (S1.trntype = 'PB' or (S1.trntype='BR' and GS.Lorc = 'C')) and GS.IdResult = 'F' and GS.vdt between #" & Format(dtpFrom.Value, "dd-MMM-yyyy") & "# and #" & Format(dtpTo.Value, "dd-MMM-yyyy") & "# order by a.Name,GS.Vdt,GS.Vtype,GS.vno"
 
             ElseIf lFlag = "CDN" Then
+                FillDNCN()
                 mStrsql = "select iif(isnull(a.altercode),'',a.altercode) as altercode,iif(s1.acno = -1,s1.Narr1,a.Name) as customerName, a.statecode,a.GSTNo as customerGSTIN,iif(isnull(s1.GSTVnoParty),'',s1.GSTVnoParty) as invoiceNo, " & _
                 " format(GS.vdt,'dd/mm/yyyy') as invoiceDate,GS.BillAmt as invoiceValue,GS.UploadMsg as Reason,s1.Vno as [Vno],GS.Vtype as Vtype " & _
                 " from (SP1GstSumm GS inner join Salepurchase1 s1 on (s1.Vdt = GS.Vdt and S1.vtyp = GS.Vtype and S1.Vno = GS.vno)) " & _
@@ -123,8 +125,6 @@ Partial Public Class frmGSTR2
             .Columns("Reason").Width = 160
             ' Vno and Vtype are hidden but kept. The detail lookup reads them from the current
             ' row.
-            .Columns("Vno").Width = 0
-            .Columns("Vtype").Width = 0
             .Columns("Vno").Visible = False
             .Columns("Vtype").Visible = False
             .Columns("invoiceValue").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
@@ -148,12 +148,12 @@ Partial Public Class frmGSTR2
     Private Sub FillInvalidPurInvSummary()
         Dim dtGet As DataTable
         Dim i As Integer
-        Dim invoiceDate As String
+        Dim invoiceDate As String = "01-Jan-2000"
         Dim vno As Integer
         Dim Vtype As String
         Try
-            ' Padding rows have a DBNull Vno. For those rows vno stays 0 and Vtype and invoiceDate
-            ' stay unset, so the query below still runs with those values.
+            ' Padding rows have a DBNull Vno. For those rows vno stays 0, Vtype unset and invoiceDate
+            ' 01-Jan-2000, so the query below still runs with those values.
             If Not IsDBNull(grid_SaleInvoice.Item("Vno", grid_SaleInvoice.CurrentRow.Index).Value) Then
                 vno = CInt(grid_SaleInvoice.Item("Vno", grid_SaleInvoice.CurrentRow.Index).Value)
                 Vtype = CStr(grid_SaleInvoice.Item("Vtype", grid_SaleInvoice.CurrentRow.Index).Value)

@@ -104,8 +104,10 @@ Partial Public Class frmGSTR
                       "iif(s.acno = -1,s.Narr1,a.Name) as PartyName,  a.statecode,"
             If rdB2B.Checked = True Then
                 lstrsql = lstrsql & " a.gstno, "
-            ElseIf rdB2C.Checked = True Or rdSaleStatus.Checked = True Then
+            ElseIf rdB2C.Checked = True Then
                 lstrsql = lstrsql & " iif(a.gstno <> '', '' , a.GSTNo ) as GSTNo , "
+            ElseIf rdSaleStatus.Checked = True Then
+                lstrsql = lstrsql & " iif(S.vdt < ae.appdt, '' , a.GSTNo ) as GSTNo , "
             End If
 
 

@@ -269,7 +269,7 @@ Partial Public Class frmGSTR
                 dims(nId, 1) = rsExcel("Partyname")
                 ' Only "DN" gives Debit, and every other vtyp is reported as Credit.
                 dims(nId, 2) = IIf(rsExcel("vtyp") = "DN", "Debit", "Credit") 'vtype
-                dims(nId, 3) = "'" & rsExcel("Gstvnoparty")
+                dims(nId, 3) = "'" & rsExcel("GstVno")
                 dims(nId, 4) = "'" & rsExcel("vdt")
                 dims(nId, 5) = rsExcel("Amt")
                 ' DN maps to "Correction in Invoice", CN to "Change in POS", and any other vtyp to
@@ -351,7 +351,7 @@ Partial Public Class frmGSTR
         With grid_SaleInvoice
             .ColumnHeadersDefaultCellStyle.Font = New Font("Palatino Linotype", 11, FontStyle.Bold)
             .DefaultCellStyle.Font = New Font("Microsoft Sans Serif", 9)
-            .Columns("altercode").Width = 80
+            .Columns("Altercode").Width = 80
             .Columns("customerName").Width = 225
             .Columns("statecode").Width = 90
             .Columns("customerGSTIN").Width = 120
@@ -359,14 +359,12 @@ Partial Public Class frmGSTR
             .Columns("invoiceDate").Width = 85
             .Columns("invoiceValue").Width = 90
             .Columns("Reason").Width = 160
-            ' Vno and Vtype stay in the grid's data but are neither shown nor given any width.
-            .Columns("Vno").Width = 0
-            .Columns("Vtype").Width = 0
+            ' Vno and Vtype stay in the grid's data but are not shown.
             .Columns("Vno").Visible = False
             .Columns("Vtype").Visible = False
 
             .Columns("invoiceValue").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
-            .Columns("altercode").HeaderText = "Altercode"
+            .Columns("Altercode").HeaderText = "Altercode"
             .Columns("customerName").HeaderText = "Customer Name"
             .Columns("statecode").HeaderText = "State Code"
             .Columns("customerGSTIN").HeaderText = "GSTIN"
@@ -375,7 +373,7 @@ Partial Public Class frmGSTR
             .Columns("invoiceValue").HeaderText = "Amount"
             ' Sorting is turned off for the visible columns except Reason, so rows keep the order
             ' of their source.
-            .Columns("altercode").SortMode = DataGridViewColumnSortMode.NotSortable
+            .Columns("Altercode").SortMode = DataGridViewColumnSortMode.NotSortable
             .Columns("customerName").SortMode = DataGridViewColumnSortMode.NotSortable
             .Columns("statecode").SortMode = DataGridViewColumnSortMode.NotSortable
             .Columns("customerGSTIN").SortMode = DataGridViewColumnSortMode.NotSortable

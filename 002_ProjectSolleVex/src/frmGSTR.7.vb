@@ -17,15 +17,15 @@ Partial Public Class frmGSTR
         Try
             If lFlag = "INVOICE" Then
                 FillB2bSale()
-                mStrsql = "select iif(isnull(altercode),'',altercode) as Altercode, PartyName as customerName, statecode, GSTNo as customerGSTIN, GSTvno as invoiceNo,Format(vdt,'dd/mm/yyyy') as invoiceDate,Amt as invoiceValue,UploadMsg as Reason, Vno,Vtyp as Vtype,transid from zzTmpUploadGSTR1 where TransID <> 0  order by Vdt, Vtyp,vno"
+                mStrsql = "select iif(isnull(altercode),'',altercode) as Altercode, PartyName as customerName, statecode, GSTNo as customerGSTIN, GSTvno as invoiceNo,Format(vdt,'dd/mm/yyyy') as invoiceDate,Amt as invoiceValue,UploadMsg as Reason, Vno as Vno,Vtyp as Vtype,transid from zzTmpUploadGSTR1 where TransID <> 0 group by altercode,PartyName,statecode,GSTNo,GSTvno,vdt,Amt,UploadMsg,Vno,Vtyp,transid order by Vdt, Vtyp,vno"
             ElseIf lFlag = "CDN" Then
                 FillDNCN()
                 ' The nested iif returns GSTNo only when it is non-empty and appdt is before vdt.
                 ' Every other case, including both amount checks, yields an empty GSTIN.
-                mStrsql = "select  altercode , PartyName as customerName, statecode, iif(GSTNo = '' and Localcent = 'C' and Amt >= 250000,'',iif(GSTNo = '' and Localcent = 'L' and Amt < 250000,'',iif(gstno <> '' and (appdt < vdt),gstno,''))) as customerGSTIN, GSTvno as invoiceNo,format(vdt,'dd-mmm-yyyy') as invoiceDate,Amt as invoiceValue,UploadMsg as Reason, Vno as Vno,Vtyp as Vtype,transid from zzTmpUploadGSTR1 where TransID <> 0  order by Vdt,Vtyp,vno"
+                mStrsql = "select  altercode , PartyName as customerName, statecode, iif(GSTNo = '' and Localcent = 'C' and Amt >= 250000,'',iif(GSTNo = '' and Localcent = 'L' and Amt < 250000,'',iif(gstno <> '' and (appdt < vdt),gstno,''))) as customerGSTIN, GSTvno as invoiceNo,format(vdt,'dd-mmm-yyyy') as invoiceDate,Amt as invoiceValue,UploadMsg as Reason, Vno as Vno,Vtyp as Vtype,transid from zzTmpUploadGSTR1 where TransID <> 0 group by altercode,PartyName,statecode,GSTNo,Localcent,appdt,GSTvno,vdt,Amt,UploadMsg,Vno,Vtyp,transid order by Vdt,Vtyp,vno"
             ElseIf lFlag = "EXPORT" Then
                 FillExport()
-                mStrsql = "select altercode,PartyName as customerName, statecode,GSTNo as customerGSTIN, iif(isnull(GSTvno),'',GSTvno) as invoiceNo,format(vdt,'dd-mmm-yyyy') as invoiceDate,Amt as invoiceValue,UploadMsg as Reason, Vno,Vtyp as Vtype,transid from zzTmpUploadGSTR1 where TransID <> 0 order by  Vdt, Vtyp , vno"
+                mStrsql = "select altercode,PartyName as customerName, statecode,GSTNo as customerGSTIN, iif(isnull(GSTvno),'',GSTvno) as invoiceNo,format(vdt,'dd-mmm-yyyy') as invoiceDate,Amt as invoiceValue,UploadMsg as Reason, Vno as Vno,Vtyp as Vtype,transid from zzTmpUploadGSTR1 where TransID <> 0 group by altercode,PartyName,statecode,GSTNo,GSTvno,vdt,Amt,UploadMsg,Vno,Vtyp,transid order by  Vdt, Vtyp , vno"
             End If
 
             lTAB = gda.GetDataTable(mStrsql)

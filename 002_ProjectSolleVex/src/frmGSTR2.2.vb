@@ -162,6 +162,9 @@ Partial Public Class frmGSTR2
     Private Sub FillB2BR()
         Dim lSqlstr As String = ""
         Dim lSql2 As String = ""
+        ' In the status view the B2BR / B2BUR choice is made with rdStatusB2BR / rdStatusB2BUR.
+        Dim lB2BR As Boolean = rdB2BR.Checked Or (rdPurchaseStatus.Checked And rdStatusB2BR.Checked)
+        Dim lB2BUR As Boolean = rdB2BUR.Checked Or (rdPurchaseStatus.Checked And rdStatusB2BUR.Checked)
 
         Try
             gda.InsertUpdateDeleteRecord("drop table zzTmpUploadGSTR2", 0)
@@ -190,19 +193,19 @@ Partial Public Class frmGSTR2
                 " where s.vdt >= #" & Format(dtpFrom.Value, "dd-MMM-yyyy") & "# and s.vdt <= #" & Format(dtpTo.Value, "dd-MMM-yyyy") &
                 "#  and s.vno > 0 " &
                 "and ((S.trntype = 'PB' and S.vtyp <> 'PX' ) or (S.trntype='BR' and Sp1.Lorc = 'C' )) " & lSql2
-            If rdB2BR.Checked = True Then
+            If lB2BR = True Then
                 lSqlstr = lSqlstr & " and a.GSTno <> ''"
-            ElseIf rdB2BUR.Checked = True Then
+            ElseIf lB2BUR = True Then
                 lSqlstr = lSqlstr & " and (a.GSTno = '' or a.GSTno is null) "
             End If
 
             gda.InsertUpdateDeleteRecord(lSqlstr, 0)
 
 
-            If rdB2BR.Checked = True Then
+            If lB2BR = True Then
                 gda.InsertUpdateDeleteRecord("insert into zzTmpUploadGSTR2(vdt,vtyp,vno,Altercode,PartyName,statecode,GSTNo,GstVno,amt,IdResult,processgstin,branchcode,hsncode,cgstper,sgstper,igstper,gston,cgstamt,sgstamt,igstamt,taxamt,gstcessper,gstcessamt,TotQty,VNO1,TransId,UploadMsg,gstvnoparty,pbilldt)  select s.vdt,s.vtype,s.vno,'',s.suppname,  s.statecode,s.GSTNo,sp1.GSTvno,S.dramt,Sp1.IdResult,  '" & Replace(gGSTNo, "'", "''") & "'  as processgstin,'" & Replace(gBranch, "'", "''") & "' as branchcode, left(sg.hsncode," & CInt(Val(cmbHSN.Text)) & "),sg.cgstper,sg.sgstper,sg.igstper,sg.gston,sg.cgstamt,sg.sgstamt,sg.igstamt,sg.cgstamt+sg.sgstamt+sg.igstamt,0,0,SG.TotQty,1,Sp1.TransId,sp1.UploadMsg,s.pbillno,s.pbilldt from ((SP1GstSumm sp1  inner join trndet s   on s.Vdt = sp1.Vdt and S.vtype = sp1.Vtype and S.Vno = sp1.vno)  inner join Sp1gst sg  on (s.Vdt = sg.Vdt and S.vtype = sg.Vtype and S.Vno = sg.vno))   where s.GSTno <> '' and  S.vtype = 'VP' and s.vdt between #" & Format(dtpFrom.Value, "dd-MMM-yyyy") & "# and #" & Format(dtpTo.Value, "dd-MMM-yyyy") & "# " & Replace(Replace(lSql2, "s.GSTvnoParty", "sp1.GSTvnoParty"), "a.altercode in (" & mGSTvno & ") or a.", "s."), 0)
                 gda.InsertUpdateDeleteRecord("Update zzTmpUploadGSTR2 set vno1=1", 0)
-            ElseIf rdB2BUR.Checked = True Then
+            ElseIf lB2BUR = True Then
                 gda.InsertUpdateDeleteRecord("Update zzTmpUploadGSTR2 set vno1=2", 0)
             End If
 

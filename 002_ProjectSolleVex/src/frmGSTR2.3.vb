@@ -93,7 +93,7 @@ Partial Public Class frmGSTR2
                         " and s.vtyp=sp1.vtype and s.vno=sp1.vno ) " & _
                         " inner join Acm a on s.acno = a.code and s.slcd = a.slcd ) left join acmextra ae on a.code=ae.code and a.slcd=ae.slcd) " & _
                         " where s.vdt >= #" & Format(dtpFrom.Value, "dd-MMM-yyyy") & "# and s.vdt <= #" & Format(dtpTo.Value, "dd-MMM-yyyy") & "#" & _
-                        " and  (s.status is null or s.status <> 'C') and s.vtyp ='PB' and sp1.Rcm = 'N' and S.GSTvno <> ''" & _
+                        " and  (s.status is null or s.status <> 'C') and s.vtyp ='PB' and sp1.Rcm = 'N' and sp1.lorc = 'I' and S.GSTvno <> ''" & _
                         " and s.vno > 0 " & lAddCondition
             gda.InsertUpdateDeleteRecord(lAddinvQry, 0)
         Catch ex As Exception

@@ -144,7 +144,7 @@ Public Class GSTR1Tests
                  Assert.Contains(Sheets(), Function(l) l.StartsWith("10-11-2026,DT/0004,City Care Clinic,336000"))
                  f.rdCdnView.Checked = True
                  f.btnCreateExcel.PerformClick()
-                 Assert.StartsWith("06AACCG4321M1ZP,Gupta Pharma Distributors,Debit,,22-11-2026,2240.00,Correction in Invoice,B2B,DT/0002", Sheets()(2))
+                 Assert.StartsWith("06AACCG4321M1ZP,Gupta Pharma Distributors,Debit,DN/0001,22-11-2026,2240.00,Correction in Invoice,B2B,DT/0002", Sheets()(2))
                  f.btnFormat3.PerformClick()
                  Assert.Contains("24-11-2026,SR/0001,Anita Chemist,,30039090,525.00,500.00,2.50,12.50,2.50,12.50,0.00,0.00", Sheets())
              End Sub)

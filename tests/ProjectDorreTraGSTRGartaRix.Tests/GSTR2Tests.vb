@@ -31,6 +31,7 @@ Public Class GSTR2Tests
     <Fact>
     Public Sub ListsPendingPurchasesOfEachKindWithTotalsAndHsnLines()
         Run("update SP1GstSumm set IDResult = 'P' where vtype = 'PB' and vno = 1")
+        Run("update Salepurchase1 set GSTvno = 'PV/0002' where vtyp = 'PB' and vno = 2")
         OnUi(Sub()
                  f.cmbHSN.SelectedItem = "4"
                  f.rdB2BR.Checked = True
@@ -129,10 +130,13 @@ Public Class GSTR2Tests
                  f.rdCdnView.Checked = True
                  f.GridInvoice.CurrentCell = f.GridInvoice.Item(0, 1)
                  Key(Keys.F3)
-                 f.TxtInvoiceRef.Text = "NO-SUCH" : f.DTFromRef.Value = #11/30/2026# : f.btnUpdateRef.PerformClick()
-                 f.TxtInvoiceRef.Text = "MDH/778-A" : f.btnUpdateRef.PerformClick()
+                 f.TxtInvoiceRef.Text = "NO-SUCH" : f.btnUpdateRef.PerformClick()
+                 f.TxtInvoiceRef.Text = "mdh/778-a" : f.btnUpdateRef.PerformClick()
                  Assert.True(f.gBMonthInput.Enabled And Not f.FraUpdateRef.Visible)
+                 Assert.Equal("MDH/778-A", Run("select RefGstVno from zzTmpUploadGSTR2 where vtyp = 'CN'"))
+                 f.btnUpload.PerformClick()
              End Sub)
+        Assert.Equal("P ", Status("CN", 2))
         Assert.Equal({"Invoice Not Found"}, Messages)
         Assert.Equal("MDH/778-A", Run("select GSTVnoParty from SP1GstSumm where vtype = 'PB' and vno = 1"))
         Assert.Equal("MDH/778-A", Run("select PBillNo from Salepurchase1 where vtyp = 'PB' and vno = 1"))

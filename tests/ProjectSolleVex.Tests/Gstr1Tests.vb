@@ -111,13 +111,16 @@ Public Class Gstr1Tests
                 End Sub)
         Exec("update Acm set GSTNo = '29AADCK5678L1ZS' where code = 102")
         Exec("update SP1GstSumm set IDResult = 'F', UploadMsg = 'shipping bill not found' where vtype = 'SE'")
+        ' A second HSN line on each failed voucher: the status views list a voucher once.
+        Exec("insert into SP1Gst select g.* from SP1GstSumm s inner join SP1Gst g on s.vdt = g.vdt and s.vtype = g.vtype and s.vno = g.vno where s.IDResult = 'F'")
         Dim before = {TransId("SV/2627/0102"), TransId("SR/2627/0001"), TransId("EX/2627/0001")}
         OnGstr1(Sub(f)
                     For Each v In {New With {.rd = f.rdSaleStatus, .no = "SV/2627/0102", .why = "customergstin is not a valid GSTIN"},
                                    New With {.rd = f.rdCdnStatus, .no = "SR/2627/0001", .why = "gstin is not a valid GSTIN"},
                                    New With {.rd = f.rdExportStatus, .no = "EX/2627/0001", .why = "shipping bill not found"}}
                         f.rdB2B.Checked = True : f.rdB2B.Checked = False : v.rd.Checked = True
-                        Assert.Contains(v.no, Column(f.grid_SaleInvoice))
+                        Assert.Single(Column(f.grid_SaleInvoice), v.no)
+                        Assert.Equal("Customer Name", f.grid_SaleInvoice.Columns("customerName").HeaderText)
                         Assert.Contains(v.why, Column(f.grid_SaleInvoice, "Reason"))
                         Assert.Equal({"30049099"}, Column(f.grid_InvalidSaleInvSummary, "hsnsac").Distinct())
                         f.grid_SaleInvoice.Rows(Array.IndexOf(Column(f.grid_SaleInvoice), v.no)).Cells("Tag").Value = True
@@ -126,6 +129,7 @@ Public Class Gstr1Tests
                 End Sub)
         Assert.Equal({"P", "P", "P"}, {"SV/2627/0102", "SR/2627/0001", "EX/2627/0001"}.Select(Function(n) Mark(n).Split("|"c)(0)))
         Assert.True(TransId("SV/2627/0102") > before(0) AndAlso TransId("SR/2627/0001") > before(1) AndAlso TransId("EX/2627/0001") > before(2))
+        Assert.Contains("""customergstin"":""29AADCK5678L1ZS"",""invoiceno"":""SV/2627/0102""", Posted())
     End Sub
 
     <Fact>
@@ -139,12 +143,15 @@ Public Class Gstr1Tests
                     f.btnUpload.PerformClick()
                     f.rdSaleStatus.Checked = True
                     f.btnExcel.PerformClick()
+                    f.rdCdnView.Checked = True
+                    f.btnCreateExcel.PerformClick()
                 End Sub)
         Dim sheets = ExcelText()
         Assert.Contains("29BADGSTIN,KARNATAKA PHARMA TRADERS,SV/2627/0102,04-12-2026,R,7840,29,29", sheets)
         Assert.Contains("04-12-2026,SV/2627/0102,KARNATAKA PHARMA TRADERS,7840,7000,0,0,840,29", sheets)
         Assert.Contains("04-Dec-2026,SV/2627/0102,KARNATAKA PHARMA TRADERS,29BADGSTIN,30039090,7840,2000,0,0,0,0,12,240", sheets)
-        Assert.Contains("Altercode,Customer Name,State Code,GSTIN,Invoice,Date,Amount,Reason" & vbLf & "C101,SHREE GANESH MEDICALS,27,,SV/2627/0101,02/12/2026,11200," & vbLf & "C102,KARNATAKA PHARMA TRADERS,29,,SV/2627/0102,04/12/2026,7840,customergstin is not a valid GSTIN", sheets.Replace(vbCrLf, vbLf))
+        Assert.Contains("27AAPFS1234K1ZW,SHREE GANESH MEDICALS,Credit,CN/2627/0001,11-12-2026,1120,Change in POS,B2B,SV/2627/0091", sheets)
+        Assert.Contains("Altercode,Customer Name,State Code,GSTIN,Invoice,Date,Amount,Reason" & vbLf & "C101,SHREE GANESH MEDICALS,27,27AAPFS1234K1ZW,SV/2627/0101,02/12/2026,11200," & vbLf & "C102,KARNATAKA PHARMA TRADERS,29,29BADGSTIN,SV/2627/0102,04/12/2026,7840,customergstin is not a valid GSTIN", sheets.Replace(vbCrLf, vbLf))
     End Sub
 
     <Fact>

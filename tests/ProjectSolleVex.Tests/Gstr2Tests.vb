@@ -25,7 +25,7 @@ Public Class Gstr2Tests
                     f.rdCdnView.Checked = True
                     Assert.Equal({"PR/2627/0001", "MDD/CN/77"}, Column(f.GridInvoice))
                     f.rdIMPGView.Checked = True
-                    Assert.Contains("SAPI-7781", Column(f.GridInvoice))
+                    Assert.Equal({"SAPI-7781"}, Column(f.GridInvoice))
                     f.cmbMonth.SelectedItem = "Nov" : f.rdB2BR.Checked = True
                     Assert.Empty(Column(f.GridInvoice))
                 End Sub)
@@ -74,23 +74,26 @@ Public Class Gstr2Tests
     Public Sub StatusViewsShowTheReasonsAndReuploadTheTagged()
         Exec("update Acm set GSTNo = '24BADGSTIN' where code = 202")
         OnGstr2(Sub(f)
-                    f.rdCdnView.Checked = True : f.btnUpload.PerformClick()
                     f.rdB2BR.Checked = True : f.btnUpload.PerformClick()
+                    f.rdCdnView.Checked = True : f.btnUpload.PerformClick()
                 End Sub)
         Exec("update Acm set GSTNo = '24AABCG8765Q1ZW' where code = 202")
-        Dim before = TransId("GL/2627/889")
+        Dim before = {TransId("GL/2627/889"), TransId("PR/2627/0001")}
         OnGstr2(Sub(f)
-                    f.btnOk.PerformClick()
                     f.rdPurchaseStatus.Checked = True
                     Assert.Equal({"GL/2627/889"}, Column(f.grid_SaleInvoice))
                     Assert.Equal({"supplierGSTIN is not a valid GSTIN"}, Column(f.grid_SaleInvoice, "Reason"))
+                    Assert.Equal("Customer Name", f.grid_SaleInvoice.Columns("customerName").HeaderText)
                     Assert.Equal({"30049099"}, Column(f.grid_InvalidSaleInvSummary, "hsnsac"))
                     f.chkTagAll.Checked = True
                     f.btnInvoiceUpload.PerformClick()
                     f.rdCdnStatus.Checked = True
                     Assert.Equal({"gstin is not a valid GSTIN"}, Column(f.grid_SaleInvoice, "Reason"))
+                    f.grid_SaleInvoice.Item("Tag", 0).Value = True
+                    f.btnInvoiceUpload.PerformClick()
                 End Sub)
-        Assert.Equal("P|" & before + 1 & "|supplierGSTIN is not a valid GSTIN", Mark("GL/2627/889"))
+        Assert.Equal("P|" & before(0) + 2 & "|supplierGSTIN is not a valid GSTIN", Mark("GL/2627/889"))
+        Assert.Equal("P|" & before(0) + 3 & "|gstin is not a valid GSTIN", Mark("PR/2627/0001"))
     End Sub
 
     <Fact>
