@@ -8,7 +8,7 @@ bash scripts/setup.sh
 for p in stubs/SqlServerStandIn/SqlServerStandIn.vbproj stubs/WebStandIn/WebStandIn.vbproj 001_ProjectDorreTraGSTRGartaRix/src/ProjectDorreTraGSTRGartaRix.vbproj; do
     dotnet build "$p" -nologo -v:q
 done
-export LANG=en_IN.UTF-8 MONO_IOMAP=all
+export LANG=en_IN.UTF-8 MONO_IOMAP=all FONTCONFIG_FILE="$PWD/scripts/fonts.conf"
 mkdir -p run/001
 mono stubs/SqlServerStandIn/bin/Debug/net48/SqlServerStandIn.exe 14330 run/001/db & sql=$!
 mono stubs/WebStandIn/bin/Debug/net48/WebStandIn.exe 18080 run/001/web & web=$!

@@ -7,7 +7,7 @@ bash scripts/setup.sh
 for p in stubs/WebStandIn/WebStandIn.vbproj 002_ProjectSolleVex/src/ProjectSolleVex.vbproj; do
     dotnet build "$p" -nologo -v:q
 done
-export LANG=en_IN.UTF-8 MONO_IOMAP=all
+export LANG=en_IN.UTF-8 MONO_IOMAP=all FONTCONFIG_FILE="$PWD/scripts/fonts.conf"
 mkdir -p run/002
 mono stubs/WebStandIn/bin/Debug/net48/WebStandIn.exe 18081 run/002/web & web=$!
 trap 'kill $web 2>/dev/null' EXIT
