@@ -12,7 +12,9 @@ export LANG=en_IN.UTF-8 MONO_IOMAP=all FONTCONFIG_FILE="$PWD/scripts/fonts.conf"
 mkdir -p run/001
 mono stubs/SqlServerStandIn/bin/Debug/net48/SqlServerStandIn.exe 14330 run/001/db & sql=$!
 mono stubs/WebStandIn/bin/Debug/net48/WebStandIn.exe 18080 run/001/web & web=$!
-trap 'kill $sql $web 2>/dev/null' EXIT
+# A window manager maximizes the main window; evilwm leaves at once where the display has one.
+evilwm 2>/dev/null & wm=$!
+trap 'kill $wm $sql $web 2>/dev/null' EXIT
 for port in 14330 18080; do
     until (exec 3<>/dev/tcp/127.0.0.1/$port) 2>/dev/null; do sleep 0.2; done
 done
