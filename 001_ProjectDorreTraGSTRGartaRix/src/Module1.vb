@@ -168,6 +168,16 @@ err1:
     End Function
 
     ''' <summary>
+    ''' Runs a drop statement; an object that is not there is no error.
+    ''' </summary>
+    Sub DropIfThere(ByVal lDropSql As String)
+        Try
+            gda.InsertUpdateDeleteRecord(lDropSql, 0)
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Runs lSql on db with lValues bound in order as @p0, @p1, ...; a select fills the returned table.
     ''' </summary>
     Function RunSql(ByVal lSql As String, ByVal ParamArray lValues() As Object) As DataTable

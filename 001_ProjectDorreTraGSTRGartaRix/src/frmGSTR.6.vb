@@ -57,26 +57,11 @@ Partial Public Class frmGSTR
     End Sub
 
     Private Sub DropTempTables()
-        Try
-            gda.InsertUpdateDeleteRecord("drop procedure [ResultGSTR1]", 0)
-        Catch ex As Exception
-        End Try
-        Try
-            gda.InsertUpdateDeleteRecord("drop type [TableType]", 0)
-        Catch ex As Exception
-        End Try
-        Try
-            gda.InsertUpdateDeleteRecord("drop table zzTmpGSTR1Result", 0)
-        Catch ex As Exception
-        End Try
-        Try
-            gda.InsertUpdateDeleteRecord("drop table zzTmpUploadGSTR", 0)
-        Catch ex As Exception
-        End Try
-        Try
-            gda.InsertUpdateDeleteRecord("drop table zzTmpUploadItemsGSTR", 0)
-        Catch ex As Exception
-        End Try
+        DropIfThere("drop procedure [ResultGSTR1]")
+        DropIfThere("drop type [TableType]")
+        DropIfThere("drop table zzTmpGSTR1Result")
+        DropIfThere("drop table zzTmpUploadGSTR")
+        DropIfThere("drop table zzTmpUploadItemsGSTR")
     End Sub
 
     ''' <summary>
@@ -345,10 +330,7 @@ Partial Public Class frmGSTR
         Dim lSCheck As String = ""
         Dim lSCheck1 As String = ""
 
-        Try
-            gda.InsertUpdateDeleteRecord("drop table zzTmpUploadGSTR1", 0)
-        Catch ex As Exception
-        End Try
+        DropIfThere("drop table zzTmpUploadGSTR1")
 
         Try
             If ChkEsAdd.Checked = True Then
@@ -416,10 +398,7 @@ Partial Public Class frmGSTR
         Dim lSCheck As String = ""
         Dim lSCheck1 As String = ""
 
-        Try
-            gda.InsertUpdateDeleteRecord("drop table zzTmpUploadGSTR1", 0)
-        Catch ex As Exception
-        End Try
+        DropIfThere("drop table zzTmpUploadGSTR1")
 
         Try
             If ChkAddExpiry.Checked = True Then
@@ -455,10 +434,7 @@ Partial Public Class frmGSTR
     Private Sub FillExport()
         Dim lAmended As String = ""
 
-        Try
-            gda.InsertUpdateDeleteRecord("drop table zzTmpUploadGSTR1", 0)
-        Catch ex As Exception
-        End Try
+        DropIfThere("drop table zzTmpUploadGSTR1")
 
         Try
             If chkShowExpAmend.Checked = True Then

@@ -68,17 +68,7 @@ Partial Public Class frmGSTR
             Loop
             rsExcel.Close()
 
-            If nId > 0 Then
-                With wssheet
-                    .range("A1:" & cCol & "1").HorizontalAlignment = -4108
-                    .range("A1:" & cCol & "1").Font.Size = 12
-                    .range("A1:" & cCol & "1").Font.Bold = True
-                    .range("A1:" & cCol & "1").Value = headers
-                    .range("A2").Resize(nId + 1, 38).Value = dims
-                    .range("A1:" & cCol & nId + 1).Font.Name = "Calibri"
-                    .Range("A:" & cCol).entirecolumn.autofit
-                End With
-            End If
+            WriteSheet(wssheet, headers, dims, nId, cCol, 38)
             slvSheet.visible = True
             wb = Nothing
             slvSheet = Nothing
@@ -152,23 +142,31 @@ Partial Public Class frmGSTR
             Loop
             rsExcel.Close()
 
-            If nId > 0 Then
-                With wssheet
-                    .range("A1:" & cCol & "1").HorizontalAlignment = -4108
-                    .range("A1:" & cCol & "1").Font.Size = 12
-                    .range("A1:" & cCol & "1").Font.Bold = True
-                    .range("A1:" & cCol & "1").Value = headers
-                    .range("A2").Resize(nId + 1, 34).Value = dims
-                    .range("A1:" & cCol & nId + 1).Font.Name = "Calibri"
-                    .Range("A:" & cCol).entirecolumn.autofit
-                End With
-            End If
+            WriteSheet(wssheet, headers, dims, nId, cCol, 34)
             slvSheet.visible = True
             wb = Nothing
             slvSheet = Nothing
         Catch ex As Exception
             CreateTextFile("GSTR1CNDN.txt", ex.Message, "ErrLog")
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Writes the bold, centred header row through column cCol and the nId rows of dims (nCols
+    ''' columns) under it.
+    ''' </summary>
+    Private Sub WriteSheet(ByVal wssheet As Object, ByVal headers() As String, ByVal dims(,) As Object, ByVal nId As Long, ByVal cCol As String, ByVal nCols As Integer)
+        If nId > 0 Then
+            With wssheet
+                .range("A1:" & cCol & "1").HorizontalAlignment = -4108
+                .range("A1:" & cCol & "1").Font.Size = 12
+                .range("A1:" & cCol & "1").Font.Bold = True
+                .range("A1:" & cCol & "1").Value = headers
+                .range("A2").Resize(nId + 1, nCols).Value = dims
+                .range("A1:" & cCol & nId + 1).Font.Name = "Calibri"
+                .Range("A:" & cCol).entirecolumn.autofit
+            End With
+        End If
     End Sub
 
 End Class

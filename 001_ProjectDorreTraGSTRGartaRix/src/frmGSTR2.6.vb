@@ -143,10 +143,7 @@ Partial Public Class frmGSTR2
         Dim lB2BUR As Boolean = rdB2BUR.Checked Or (rdPurchaseStatus.Checked And rdStatusB2BUR.Checked)
         Dim lHsnLen As Integer = CInt(Val(cmbHSN.Text))
 
-        Try
-            gda.InsertUpdateDeleteRecord("drop table zzTmpUploadGSTR2", 0)
-        Catch ex As Exception
-        End Try
+        DropIfThere("drop table zzTmpUploadGSTR2")
         Try
             lSql2 = PendingCondition(ChkShowAllSale.Checked)
             lSqlstr = "select s.vdt,s.vtyp,s.vno as Vno,a.altercode as altercode,case when a.code=-1 then s.Narr1 else a.name end as PartyName,a.statecode,a.GSTNo," &
@@ -190,10 +187,7 @@ Partial Public Class frmGSTR2
     End Sub
 
     Private Sub FillDNCN()
-        Try
-            gda.InsertUpdateDeleteRecord("drop table zzTmpUploadGSTR2", 0)
-        Catch ex As Exception
-        End Try
+        DropIfThere("drop table zzTmpUploadGSTR2")
         Try
             RunSql("select s.vdt,s.vtyp,s.vno as Vno,a.altercode as altercode,case when a.code=-1 then s.Narr1 else a.name end as PartyName," &
                    "a.statecode,a.GSTNo,s.GSTvno as GstVno,s.amt,s.amt01,s.taxamt,sp1.IdResult,@p0 as processgstin,@p1 as branchcode," &
@@ -216,10 +210,7 @@ Partial Public Class frmGSTR2
     End Sub
 
     Private Sub FillIMPG()
-        Try
-            gda.InsertUpdateDeleteRecord("drop table zzTmpUploadGSTR2", 0)
-        Catch ex As Exception
-        End Try
+        DropIfThere("drop table zzTmpUploadGSTR2")
         Try
             RunSql("select s.vdt,s.vtyp,s.vno as Vno,isnull(a.altercode,'') as altercode,case when s.acno = -1 then s.Narr1 else a.Name end as PartyName," &
                    "a.statecode,a.GSTNo,isnull(s.GSTvno,'') as GstVno,s.amt,s.amt01,s.taxamt,sp1.IdResult,@p0 as processgstin,@p1 as branchcode," &
