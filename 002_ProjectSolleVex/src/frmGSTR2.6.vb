@@ -167,17 +167,7 @@ Partial Public Class frmGSTR2
             xlApp = CreateObject("Excel.Application")
             xlWorkBook = xlApp.Workbooks.Add
             xlWorkSheet = xlApp.Sheets(1)
-            If nId > 0 Then
-                With xlWorkSheet
-                    .range("A1:" & cCol & "1").HorizontalAlignment = -4108
-                    .range("A1:" & cCol & "1").Font.Size = 12
-                    .range("A1:" & cCol & "1").Font.Bold = True
-                    .range("A1:" & cCol & "1").Value = headers
-                    .range("A2").Resize(nId, 22).Value = dims
-                    .range("A1:" & cCol & nId + 1).Font.Name = "Calibri"
-                    .Range("A:" & cCol).entirecolumn.autofit
-                End With
-            End If
+            WriteSheet(xlWorkSheet, headers, dims, nId, cCol, 22)
             xlApp.visible = True
             xlWorkBook = Nothing
             xlApp = Nothing
@@ -235,23 +225,31 @@ Partial Public Class frmGSTR2
             xlApp = CreateObject("Excel.Application")
             xlWorkBook = xlApp.Workbooks.Add
             xlWorkSheet = xlApp.Sheets(1)
-            If nId > 0 Then
-                With xlWorkSheet
-                    .range("A1:" & cCol & "1").HorizontalAlignment = -4108
-                    .range("A1:" & cCol & "1").Font.Size = 12
-                    .range("A1:" & cCol & "1").Font.Bold = True
-                    .range("A1:" & cCol & "1").Value = headers
-                    .range("A2").Resize(nId, 24).Value = dims
-                    .range("A1:" & cCol & nId + 1).Font.Name = "Calibri"
-                    .Range("A:" & cCol).entirecolumn.autofit
-                End With
-            End If
+            WriteSheet(xlWorkSheet, headers, dims, nId, cCol, 24)
             xlApp.visible = True
             xlWorkBook = Nothing
             xlApp = Nothing
         Catch ex As Exception
             CreateTextFile("GSTR2CDNExcel.txt", ex.Message, "ErrLog")
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Writes the bold, centred header row through column cCol and the nId rows of dims (nCols
+    ''' columns) under it.
+    ''' </summary>
+    Private Sub WriteSheet(ByVal xlWorkSheet As Object, ByVal headers() As String, ByVal dims(,) As Object, ByVal nId As Long, ByVal cCol As String, ByVal nCols As Integer)
+        If nId > 0 Then
+            With xlWorkSheet
+                .range("A1:" & cCol & "1").HorizontalAlignment = -4108
+                .range("A1:" & cCol & "1").Font.Size = 12
+                .range("A1:" & cCol & "1").Font.Bold = True
+                .range("A1:" & cCol & "1").Value = headers
+                .range("A2").Resize(nId, nCols).Value = dims
+                .range("A1:" & cCol & nId + 1).Font.Name = "Calibri"
+                .Range("A:" & cCol).entirecolumn.autofit
+            End With
+        End If
     End Sub
 
 End Class
