@@ -104,6 +104,12 @@ Partial Public Class frmGSTR2
         GetPUR_INVOICES_STATUS("INVOICE")
     End Sub
 
+    Private Sub btnExitgbSaleInvoice_Click(sender As Object, e As EventArgs) Handles btnExitgbSaleInvoice.Click
+        gbGetSaleInvoice.Visible = False
+        gBMonthInput.Enabled = True
+        GridInvoice.Enabled = True
+    End Sub
+
     Private Sub btnCreateExcel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCreateExcel.Click
 
         btnCreateExcel.Cursor = Cursors.WaitCursor

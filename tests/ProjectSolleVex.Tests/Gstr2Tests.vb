@@ -91,6 +91,8 @@ Public Class Gstr2Tests
                     Assert.Equal({"gstin is not a valid GSTIN"}, Column(f.grid_SaleInvoice, "Reason"))
                     f.grid_SaleInvoice.Item("Tag", 0).Value = True
                     f.btnInvoiceUpload.PerformClick()
+                    f.btnExitgbSaleInvoice.PerformClick()
+                    Assert.False(f.gbGetSaleInvoice.Visible)
                 End Sub)
         Assert.Equal("P|" & before(0) + 2 & "|supplierGSTIN is not a valid GSTIN", Mark("GL/2627/889"))
         Assert.Equal("P|" & before(0) + 3 & "|gstin is not a valid GSTIN", Mark("PR/2627/0001"))
