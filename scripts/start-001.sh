@@ -13,7 +13,7 @@ mkdir -p run/001
 mono stubs/SqlServerStandIn/bin/Debug/net48/SqlServerStandIn.exe 14330 run/001/db & sql=$!
 mono stubs/WebStandIn/bin/Debug/net48/WebStandIn.exe 18080 run/001/web & web=$!
 # A window manager maximizes the main window; evilwm leaves at once where the display has one.
-evilwm 2>/dev/null & wm=$!
+evilwm -fn fixed 2>/dev/null & wm=$!
 trap 'kill $wm $sql $web 2>/dev/null' EXIT
 for port in 14330 18080; do
     until (exec 3<>/dev/tcp/127.0.0.1/$port) 2>/dev/null; do sleep 0.2; done

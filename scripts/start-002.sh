@@ -11,7 +11,7 @@ export LANG=en_IN.UTF-8 MONO_IOMAP=all FONTCONFIG_FILE="$PWD/scripts/fonts.conf"
 mkdir -p run/002
 mono stubs/WebStandIn/bin/Debug/net48/WebStandIn.exe 18081 run/002/web & web=$!
 # A window manager maximizes the main window; evilwm leaves at once where the display has one.
-evilwm 2>/dev/null & wm=$!
+evilwm -fn fixed 2>/dev/null & wm=$!
 trap 'kill $wm $web 2>/dev/null' EXIT
 until (exec 3<>/dev/tcp/127.0.0.1/18081) 2>/dev/null; do sleep 0.2; done
 export http_proxy=http://127.0.0.1:18081 https_proxy=http://127.0.0.1:18081
