@@ -30,7 +30,7 @@ Public Class MainScreen
     End Sub
 
     Private Sub MainScreen_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        Dim dr As SqlDataReader
+        Dim dr As SqlDataReader = Nothing
         Try
             If Not IO.File.Exists(Application.StartupPath & "\ServerDetail.txt") Then
                 ' The dialog reopens until it has created ServerDetail.txt, so closing it without
@@ -58,7 +58,7 @@ Public Class MainScreen
                 dr.Read()
                 ' Only the first row of control is read; an empty branch leaves out the
                 ' parentheses.
-                Me.Text = dr("compname1") & IIf(dr("branch") = "", "", " (" & dr("branch") & ")") & "  -  Fin Year : " & dr("fyearfrom") & "  To : " & dr("fyearto")
+                Me.Text = dr("compname1") & IIf(dr("branch").ToString() = "", "", " (" & dr("branch") & ")") & "  -  Fin Year : " & dr("fyearfrom") & "  To : " & dr("fyearto")
             End If
             dr.Close()
             ' Each column is added only when the schema lookup finds no row, so repeated loads do
@@ -94,6 +94,7 @@ Public Class MainScreen
 
         Catch ex As Exception
             ' Any failure in these steps only shows its message, and the window still opens.
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
             MessageBox.Show(ex.Message)
         End Try
 
