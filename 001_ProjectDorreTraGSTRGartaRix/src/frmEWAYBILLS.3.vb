@@ -125,7 +125,7 @@ Partial Public Class frmEWAYBILLS
             If chkAmtInvWise.Checked Then
                 ' An empty or zero amount means no minimum.
                 If Val(txtBillAmt.Text) <> 0 Then
-                    strBillamt = " and GS.BillAmt >=" & CDec(txtBillAmt.Text.Trim())
+                    strBillamt = " and GS.BillAmt >=" & CDec(Val(txtBillAmt.Text))
                 End If
             End If
 
@@ -162,10 +162,10 @@ Partial Public Class frmEWAYBILLS
                     gda.InsertUpdateDeleteRecord("update z set amt =(select sum(invoiceValue) from zzTmpEWayBill z1 with (nolock) where z.acno=z1.acno group by acno) from zzTmpEWayBill z")
                     ' This must run after the table is filled and before the final select. Every
                     ' invoice of an account whose total is below the minimum is dropped together.
-                    gda.InsertUpdateDeleteRecord("Delete from zzTmpEWayBill where amt <" & CDec(txtBillAmt.Text.Trim()))
+                    gda.InsertUpdateDeleteRecord("Delete from zzTmpEWayBill where amt <" & CDec(Val(txtBillAmt.Text)))
                 End If
 
-                mStrsql = "select * from zzTmpEWayBill order by invoicedate,vno,customername,altercode"
+                mStrsql = "select * from zzTmpEWayBill order by convert(datetime,invoicedate,103),vno,customername,altercode"
             End If
 
             dt = gda.GetDataTable(mStrsql)
@@ -494,9 +494,9 @@ Partial Public Class frmEWAYBILLS
                 result = FolderDlg.ShowDialog()
                 If result = Windows.Forms.DialogResult.OK Then
                     txtFolderPath.Text = FolderDlg.SelectedPath
+                    ' This is assigned only when a folder is chosen.
+                    mFolderPath = FolderDlg.SelectedPath
                 End If
-                ' This is assigned even when the dialog is cancelled.
-                mFolderPath = FolderDlg.SelectedPath
             End If
         Catch ex As Exception
             MessageBox.Show(ex.Message, "DorreTra", MessageBoxButtons.OK)
