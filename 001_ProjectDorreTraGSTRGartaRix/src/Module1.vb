@@ -81,19 +81,20 @@ Module Module1
             gda.InsertUpdateDeleteRecord("delete from master where slcd = 'HC' and code not in (select min(code) from master where slcd = 'HC' group by cgst,sgst,igst,altercode,name)")
         End If
     End Sub
+    ' A date in the file name may hold slashes, which would name folders; they become dashes.
     Sub CreateTextFile(ByVal lFileName As String, ByVal lErrMessage As String, Optional lFlag As String = "ErrLog")
         If Not System.IO.Directory.Exists(My.Application.Info.DirectoryPath & "\" & lFlag) Then
             System.IO.Directory.CreateDirectory(My.Application.Info.DirectoryPath & "\" & lFlag)
         End If
-        System.IO.File.WriteAllText(My.Application.Info.DirectoryPath & "\" & lFlag & "\" & lFileName, lErrMessage)
+        System.IO.File.WriteAllText(My.Application.Info.DirectoryPath & "\" & lFlag & "\" & lFileName.Replace("/", "-"), lErrMessage)
     End Sub
     Sub CreateTextFile1(ByVal lFileName As String, ByVal lErrMessage As String, Optional lFlag As String = "ErrLog")
         System.IO.Directory.CreateDirectory(My.Application.Info.DirectoryPath & "\" & "SaleDetails")
-        System.IO.File.WriteAllText(My.Application.Info.DirectoryPath & "\" & "SaleDetails" & "\" & lFileName, lErrMessage)
+        System.IO.File.WriteAllText(My.Application.Info.DirectoryPath & "\" & "SaleDetails" & "\" & lFileName.Replace("/", "-"), lErrMessage)
     End Sub
     Sub CreateTextFile2(ByVal lFileName As String, ByVal lErrMessage As String, Optional lFlag As String = "ErrLog")
         System.IO.Directory.CreateDirectory(My.Application.Info.DirectoryPath & "\" & "PurchaseDetails")
-        System.IO.File.WriteAllText(My.Application.Info.DirectoryPath & "\" & "PurchaseDetails" & "\" & lFileName, lErrMessage)
+        System.IO.File.WriteAllText(My.Application.Info.DirectoryPath & "\" & "PurchaseDetails" & "\" & lFileName.Replace("/", "-"), lErrMessage)
     End Sub
 
     Sub PickDefaults(ByVal mFrm As Form, ByVal Txt As Object, Optional ByVal LField As String = "")

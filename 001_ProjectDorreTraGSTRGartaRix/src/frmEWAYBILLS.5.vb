@@ -127,7 +127,6 @@ Partial Public Class frmEWAYBILLS
                             ' methodRequest also sets mStatusCode, which CheckStatusErr reads
                             ' next. Keep these two calls together.
                             mStrResponse = methodRequest(mUrl_EwayBills, lInvoiceDetails, "POST", gEWAYToken)
-                            lInvoiceDetails = String.Empty
 
                             If CheckStatusErr() Then
                                 ' Colons in the time are replaced because Windows file names
@@ -195,11 +194,14 @@ Partial Public Class frmEWAYBILLS
 
                                 End If
                             End If
+                            lInvoiceDetails = String.Empty
                         End If
                     End If
 
                     lGSTvNos = ""
                     ' This moves the next flush point one batch on, e.g. from 100 to 200.
+                    lBcnt = lBcnt + gEWAYBatch
+                ElseIf lBcnt = i + 1 Then
                     lBcnt = lBcnt + gEWAYBatch
                 End If
             Next
@@ -340,6 +342,11 @@ Partial Public Class frmEWAYBILLS
             End Using
         Catch exp As WebException
 
+            If exp.Response Is Nothing Then
+                mStatusCode = HttpStatusCode.ServiceUnavailable
+                mStrResponse = exp.Status.ToString() & ": " & exp.Message
+                Return mStrResponse
+            End If
             mStatusCode = DirectCast(exp.Response, Net.HttpWebResponse).StatusCode
             Using sr As New System.IO.StreamReader(exp.Response.GetResponseStream())
                 Try

@@ -627,11 +627,12 @@ err1:
         End Try
 
     End Sub
+    ' A date in the file name may hold slashes, which would name folders; they become dashes.
     Sub CreateTextFile(ByVal lFileName As String, ByVal lErrMessage As String, Optional lFlag As String = "ErrLog")
         If Not System.IO.Directory.Exists(My.Application.Info.DirectoryPath & "\" & lFlag) Then
             System.IO.Directory.CreateDirectory(My.Application.Info.DirectoryPath & "\" & lFlag)
         End If
-        System.IO.File.WriteAllText(My.Application.Info.DirectoryPath & "\" & lFlag & "\" & lFileName, lErrMessage)
+        System.IO.File.WriteAllText(My.Application.Info.DirectoryPath & "\" & lFlag & "\" & lFileName.Replace("/", "-"), lErrMessage)
     End Sub
 
 
@@ -664,7 +665,7 @@ err1:
     End Sub
     Sub CreateTextFile1(ByVal lFileName As String, ByVal lErrMessage As String, Optional lFlag As String = "ErrLog")
         System.IO.Directory.CreateDirectory(My.Application.Info.DirectoryPath & "\" & "PurchaseDetails")
-        System.IO.File.WriteAllText(My.Application.Info.DirectoryPath & "\" & "PurchaseDetails" & "\" & lFileName, lErrMessage)
+        System.IO.File.WriteAllText(My.Application.Info.DirectoryPath & "\" & "PurchaseDetails" & "\" & lFileName.Replace("/", "-"), lErrMessage)
     End Sub
     Function CheckForInternetConnection() As Boolean
         Try

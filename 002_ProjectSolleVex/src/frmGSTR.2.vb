@@ -105,13 +105,14 @@ Partial Public Class frmGSTR
 
     End Sub
 
+    ' A date in the file name may hold slashes, which would name folders; they become dashes.
     Private Sub CreateTextFile(ByVal lFileName As String, ByVal lErrMessage As String, Optional ByVal lFlag As String = "ErrLog")
         If Directory.Exists(My.Application.Info.DirectoryPath & "\" & lFlag) = False Then
             Directory.CreateDirectory(My.Application.Info.DirectoryPath & "\" & lFlag)
         End If
 
         'Create a new file 
-        File.WriteAllText(My.Application.Info.DirectoryPath & "\" & lFlag & "\" & lFileName, lErrMessage)
+        File.WriteAllText(My.Application.Info.DirectoryPath & "\" & lFlag & "\" & lFileName.Replace("/", "-"), lErrMessage)
     End Sub
     Public Function CheckForInternetConnection() As Boolean
 
