@@ -4,7 +4,7 @@ Partial Public Class frmEWAYBILLS
     Private Sub ExcelRep()
 
         ' Indices run 0 to 200000 and 0 to 7, so at most 200001 rows fit; a larger grid throws,
-        ' and the Catch only logs it.
+        ' and the Catch logs and reports it.
         Dim exlArr(200000, 7)
 
         Dim str As String = ""
@@ -89,7 +89,7 @@ Partial Public Class frmEWAYBILLS
                 ' the first rows of exlArr.
                 xlSht.range("A5").Resize(cnt + 1, 8).Value = exlArr
 
-                xlSht.range("A1:" & rngtxt & cnt + 1).Font.Name = "Rockwell"
+                xlSht.range("A1:" & rngtxt & cnt + 4).Font.Name = "Rockwell"
 
                 xlSht.range("A4:" & rngtxt & "4").Interior.Colorindex = 34
                 xlSht.range("A4:" & rngtxt & "4").Font.Color = 1
@@ -107,6 +107,13 @@ Partial Public Class frmEWAYBILLS
 
         Catch ex As Exception
             CreateTextFile("eWayBillExcelF1.txt", ex.Message, "ErrLog")
+            If xlapp IsNot Nothing Then
+                xlapp.DisplayAlerts = False
+                xlapp.Quit()
+                xlwb = Nothing
+                xlapp = Nothing
+            End If
+            MessageBox.Show("Excel export failed: " & ex.Message)
         End Try
 
 

@@ -2,6 +2,7 @@
 <ProgId("Excel.Application"), ComVisible(True)>
 Public Class Application
     Public ReadOnly Property Workbooks As New Workbooks
+    Public Property DisplayAlerts As Boolean = True
 
     ' Sheets of the active (last added) workbook.
     Public Function Sheets(index As Object) As Worksheet
@@ -26,6 +27,11 @@ Public Class Application
             Next
         End Set
     End Property
+
+    ' Quitting closes every workbook unshown, so nothing is written.
+    Public Sub Quit()
+        Workbooks.Items.Clear()
+    End Sub
 End Class
 
 Public Class Workbooks
