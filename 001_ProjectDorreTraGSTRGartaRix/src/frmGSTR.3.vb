@@ -131,7 +131,7 @@ Partial Public Class frmGSTR
                     ' Data starts at row 5 under the header in row 4. Only var1 + 1 rows and 9
                     ' columns are copied, and array row var1 is still empty.
                     .Range("A5").Resize(var1 + 1, 9).Value = Data2 ' resize(no. of rows, no. of col)
-                    .Range("A1:" & trnstype & var1 + 1).Font.Name = "Rockwell"  'global font
+                    .Range("A1:" & trnstype & var1 + 4).Font.Name = "Rockwell"  'global font
                     .Range("A4:" & trnstype & "4").Interior.Colorindex = 34
                     .Range("A4:" & trnstype & "4").Font.Color = 1
                     .Range("A4:" & trnstype & "4").Font.Bold = True
@@ -151,9 +151,16 @@ Partial Public Class frmGSTR
 
 
         Catch ex As Exception
-            ' Any failure, including a row overflow, is only written to this log file; no message
-            ' is shown.
+            ' Any failure, including a row overflow, is written to this log file and shown to the
+            ' user.
             CreateTextFile("GSTR1F2.txt", ex.Message, "ErrLog")
+            If rs IsNot Nothing AndAlso Not rs.IsClosed Then rs.Close()
+            If XcelApp IsNot Nothing Then
+                XcelApp.DisplayAlerts = False
+                XcelApp.Quit()
+                XcelApp = Nothing
+            End If
+            MsgBox(ex.Message)
         End Try
 
     End Sub
