@@ -6,7 +6,7 @@ Partial Public Class frmGSTR
 
     Private Sub btnFormat3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFormat3.Click
         ' g holds at most 300001 rows (0 to 300000); a larger result overflows the array, and the
-        ' Catch only logs the error. Column 13 is never filled, and only columns 0 to 12 are
+        ' Catch logs the error and shows it. Column 13 is never filled, and only columns 0 to 12 are
         ' written to the sheet.
         Dim g(0 To 300000, 0 To 13)
         Dim rsTmp As SqlDataReader
@@ -70,7 +70,7 @@ Partial Public Class frmGSTR
                         "from SP1Gst G with (nolock) inner join SP1GstSumm GS with (nolock) on (G.Vdt =GS.Vdt and G.vtype = GS.Vtype and G.Vno = GS.vno) " & _
                         "inner join Salepurchase1 s1 with (nolock) on (s1.Vdt = GS.Vdt and S1.vtyp = GS.Vtype and S1.Vno = GS.vno)  " & _
                         "inner join Acm a with (nolock) on (a.code = s1.Acno and a.slcd = s1.slcd) " & _
-                        "where GS.vtype in ('SE') and GS.Rcm = 'N' and GS.vdt between '" & _
+                        "where GS.vtype in ('SE') and (s1.status is null or s1.status <> 'C') and GS.Rcm = 'N' and GS.vdt between '" & _
                         Format(dtpFrom.Value, "dd-MMM-yyyy") & "' and '" & Format(dtpTo.Value, "dd-MMM-yyyy") & "' order by s1.vdt,s1.gstvno,a.name"
             Else
                 Query = "select s1.vdt,s1.gstvno as InvoiceNo,a.name,a.GSTNo,G.hsncode,G.GSTOn as taxable, g.CGSTPer,G.CGSTAmt,g.SGSTPer,G.SGSTAmt,G.IGSTPer,G.IGSTAmt,GS.BillAmt as Amount " & _
@@ -78,7 +78,7 @@ Partial Public Class frmGSTR
                         "inner join Salepurchase1 s1 with (nolock) on (s1.Vdt = GS.Vdt and S1.vtyp = GS.Vtype and S1.Vno = GS.vno) " & _
                         "inner join Acm a with (nolock) on case when (s1.Trfac is null or s1.TrfAc = '' or left(s1.TrfAc,1) = '#' or s1.localcent = 'C') then Convert(nvarchar(10),s1.acno) else s1.TrfAc end = Convert(nvarchar(10),a.code) and case when s1.trfac ='' or s1.TrfAc is null or LEFT(s1.trfac,1)='#' " & _
                         " or s1.localcent = 'C' then s1.slcd else a.slcd end  = a.slcd " & _
-                        "left join acmextra ae with (nolock) on s1.acno=ae.code where" & ss3 & " s1.GSTvno <> '' and (GS.Vtype like 'S[0-9B]' or GS.vtype like 'Z[1-9]' or GS.vtype like 'ES' or (GS.vtype like 'BT' and GS.Lorc = 'C')) and GS.vdt between '" & _
+                        "left join acmextra ae with (nolock) on s1.acno=ae.code where" & ss3 & " s1.GSTvno <> '' and (s1.status is null or s1.status <> 'C') and (GS.Vtype like 'S[0-9B]' or GS.vtype like 'Z[1-9]' or GS.vtype like 'ES' or (GS.vtype like 'BT' and GS.Lorc = 'C')) and GS.vdt between '" & _
                         Format(dtpFrom.Value, "dd-MMM-yyyy") & "' and '" & Format(dtpTo.Value, "dd-MMM-yyyy") & "' order by s1.vdt,s1.gstvno,a.name"
             End If
             rsTmp = gda.GetRecords(Query)
@@ -119,7 +119,7 @@ Partial Public Class frmGSTR
                     ' The data starts under the row 4 headers. It covers cnt + 1 rows, so one
                     ' blank row of g follows the last record.
                     .Range("A5").Resize(cnt + 1, 13).Value = g
-                    .Range("A1:" & nEndRow & cnt + 1).Font.Name = "Rockwell"
+                    .Range("A1:" & nEndRow & cnt + 4).Font.Name = "Rockwell"
                     .Range("A4:" & nEndRow & "4").Interior.Colorindex = 34
                     .Range("A4:" & nEndRow & "4").Font.Color = 1
                     .Range("A4:" & nEndRow & "4").Font.Bold = True
@@ -134,6 +134,14 @@ Partial Public Class frmGSTR
             xlapp = Nothing
         Catch ex
             CreateTextFile("GSTR1.txt", ex.Message, "ErrLog")
+            If rsTmp IsNot Nothing AndAlso Not rsTmp.IsClosed Then rsTmp.Close()
+            If xlapp IsNot Nothing Then
+                xlapp.DisplayAlerts = False
+                xlapp.Quit()
+                xlsBook = Nothing
+                xlapp = Nothing
+            End If
+            MsgBox(ex.Message, MsgBoxStyle.Critical)
         End Try
     End Sub
 
@@ -168,12 +176,15 @@ Partial Public Class frmGSTR
     ''' </summary>
     Public Sub SearchGrid()
         Dim i As Integer
+        Dim nStart As Integer
         Dim found As Boolean
         If gFindString <> Trim(txtFind.Text) Then mFindNext = False
         If Not mFindNext Then gFindString = Trim(txtFind.Text)
         If Not mFindNext Then gFound = -1
         If Trim(gFindString) <> "" Then
-            For i = gFound + 1 To GridInvoice.Rows.Count - 1
+            nStart = gFound
+            gFound = -1
+            For i = nStart + 1 To GridInvoice.Rows.Count - 1
                 ' The blank rows that pad the list end the search.
                 If IsDBNull(GridInvoice.Item("invoiceNo", i).Value) Then Exit For
                 ' A numeric search also matches rows whose invoiceValue equals that number. Text
