@@ -192,8 +192,9 @@ Partial Public Class frmGSTR
                 End If
 
                 ' A batch is flushed when the row count reaches mBatch or the last row. mBatch is
-                ' a running threshold that grows by gBatch after each flush. With gBatch = 50 and
+                ' a running threshold that grows by gBatch at each boundary. With gBatch = 50 and
                 ' 120 rows, batches end at rows 50, 100 and 120.
+                If mVnos = "" And mBatch = K + 1 Then mBatch = mBatch + Module1.gBatch
                 If mVnos <> "" And (mBatch = K + 1 OrElse mTotalCount = K + 1) Then
                     Try
                         ' A failed drop is ignored so that a missing table does not stop the
@@ -245,11 +246,11 @@ Partial Public Class frmGSTR
                                 Get_SaleInvoice(msg, lSaleType)
                             End If
                         End If
-                        mVnos = ""
-
-                        ' The threshold only advances after a batch the data step accepted.
-                        mBatch = mBatch + Module1.gBatch
                     End If
+                    mVnos = ""
+
+                    ' The threshold advances after every flushed batch.
+                    mBatch = mBatch + Module1.gBatch
                 End If
 
             Next
@@ -424,12 +425,11 @@ Partial Public Class frmGSTR
                             ' used elsewhere, and no nolock hint.
                             gda.InsertUpdateDeleteRecord("update s set s.IDResult =z.IDResult, s.TransId = z.TransId,s.uploadmsg=z.uploadmsg from SP1GstSumm S  inner join zzTmpUploadGSTR1 Z  on (s.Vdt = z.Vdt and S.vtype = z.Vtyp and S.Vno = z.vno)  where s.vdt >= '" & Format(dtpFrom.Value, "dd-MMM-yyyy") & "' and s.vdt <= '" & Format(dtpTo.Value, "dd-MMM-yyyy") & "'  and (z.RefGstVno ='' or z.RefGstVno is null)", 0)
                         End If
-                        mVnos = ""
-
-                        ' The threshold advances by gBatch after every flushed batch the data step
-                        ' accepted.
-                        mBatch = mBatch + Module1.gBatch
                     End If
+                    mVnos = ""
+
+                    ' The threshold advances by gBatch after every flushed batch.
+                    mBatch = mBatch + Module1.gBatch
                 End If
 
             Next
