@@ -60,6 +60,7 @@ Partial Public Class frmGSTR2
                     Try
                         mStrResponse = sr.ReadToEnd()
                     Catch ex As Exception
+                        Throw
                     Finally
                         sr.Close()
                     End Try
@@ -68,12 +69,13 @@ Partial Public Class frmGSTR2
         Catch ex As WebException
             ' Non-success status codes arrive as a WebException. The status code and the body are
             ' read from its response so the caller sees the server's error text.
+            If ex.Response Is Nothing Then Throw
             Me.mStatusCode = CType(DirectCast(ex.Response, HttpWebResponse).StatusCode, Integer)
             Using sr As New StreamReader(ex.Response.GetResponseStream)
                 Try
                     mStrResponse = sr.ReadToEnd()
                 Catch ex1 As Exception
-
+                    Throw
                 Finally
                     sr.Close()
                 End Try
