@@ -79,6 +79,7 @@ Public Class frmMasterSearch
             Next
             ' Row 0 always exists because of the padding, even when nothing matched.
             grdMasterDetails.CurrentCell = grdMasterDetails.Item(1, 0)
+            mCurrentRow = 0
         Catch ex As Exception
             ' A failed fill is only logged, so the grid can stay blank or half filled.
             CreateTextFile("MasterSearch.txt", ex.Message, "ErrLog")
@@ -99,11 +100,13 @@ Public Class frmMasterSearch
     Private Sub txtSearch_KeyDown(sender As Object, e As KeyEventArgs) Handles grdMasterDetails.KeyDown, txtSearch.KeyDown
         Try
             If e.KeyCode = Keys.Up Then
+                e.Handled = True
                 If Me.grdMasterDetails.CurrentRow.Index > 0 Then
                     mCurrentRow = Me.grdMasterDetails.CurrentRow.Index - 1
                     Me.grdMasterDetails.CurrentCell = Me.grdMasterDetails.Item("grName", Me.grdMasterDetails.CurrentRow.Index - 1)
                 End If
             ElseIf e.KeyCode = Keys.Down Then
+                e.Handled = True
                 If Me.grdMasterDetails.CurrentRow.Index < Me.grdMasterDetails.RowCount - 1 Then
                     mCurrentRow = Me.grdMasterDetails.CurrentRow.Index + 1
                     Me.grdMasterDetails.CurrentCell = Me.grdMasterDetails.Item("grName", Me.grdMasterDetails.CurrentRow.Index + 1)
@@ -130,7 +133,7 @@ Public Class frmMasterSearch
 
     Private Sub FillDetails(ByVal lCode As String)
         Dim lQry As String = ""
-        Dim lRsNew As SqlDataReader
+        Dim lRsNew As SqlDataReader = Nothing
         Dim lAlterCode As String = ""
         Dim lName As String = ""
         Try
@@ -176,6 +179,8 @@ Public Class frmMasterSearch
             lRsNew.Close()
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Sample Distributors", MessageBoxButtons.OK)
+        Finally
+            If lRsNew IsNot Nothing Then lRsNew.Close()
         End Try
     End Sub
 End Class
