@@ -34,7 +34,7 @@ Public Class MainScreen
     End Sub
     Private Sub MainScreen_Load(sender As Object, e As EventArgs) Handles Me.Load
         Dim str As String = String.Empty
-        Dim dr As OleDbDataReader
+        Dim dr As OleDbDataReader = Nothing
         Dim dtdup As DataTable
         Try
             If db.State = ConnectionState.Closed Then
@@ -55,7 +55,7 @@ Public Class MainScreen
                 dr.Read()
                 ' Only the first control row is used, e.g. "Name (Branch)  -  Fin Year : from  To
                 ' : to".
-                Me.Text = dr("compname1") & IIf(dr("branch") = "", "", " (" & dr("branch") & ")") & "  -  Fin Year : " & dr("fyearfrom") & "  To : " & dr("fyearto")
+                Me.Text = dr("compname1") & IIf(dr("branch").ToString() = "", "", " (" & dr("branch") & ")") & "  -  Fin Year : " & dr("fyearfrom") & "  To : " & dr("fyearto")
             End If
             dr.Close()
 
@@ -91,6 +91,7 @@ Public Class MainScreen
             GetUserIdPass()
             RemoveDuplicateHSN()
         Catch ex As Exception
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
             MessageBox.Show(ex.Message)
         End Try
 

@@ -2,8 +2,10 @@
 Namespace Global.System.Data.OleDb
 
     Public Class OleDbDataReader
+        Implements IDisposable
         Private ReadOnly mRows As DataTable
         Private mRow As Integer = -1
+        Private mClosed As Boolean
 
         Friend Sub New(rows As DataTable)
             mRows = rows
@@ -26,8 +28,19 @@ Namespace Global.System.Data.OleDb
             End Get
         End Property
 
-        ' The rows were read whole when the command ran, so nothing stays open to close.
+        Public ReadOnly Property IsClosed As Boolean
+            Get
+                Return mClosed
+            End Get
+        End Property
+
+        ' The rows were read whole when the command ran, so closing only marks the reader closed.
         Public Sub Close()
+            mClosed = True
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Close()
         End Sub
     End Class
 
