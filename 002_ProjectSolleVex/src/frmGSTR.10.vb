@@ -86,6 +86,12 @@ Partial Public Class frmGSTR
 
         Catch excError As Exception
             CreateTextFile("GSTR1Excel.txt", excError.Message, "ErrLog")
+            If ex IsNot Nothing Then
+                ex.DisplayAlerts = False
+                ex.Quit()
+                ex = Nothing
+            End If
+            MsgBox("Excel export failed: " & excError.Message, MsgBoxStyle.Exclamation)
 
         End Try
 
