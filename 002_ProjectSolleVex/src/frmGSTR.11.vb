@@ -172,7 +172,7 @@ Partial Public Class frmGSTR
                     ' The i+1 rows include one blank row past the data. For 3 invoices, A5:I8 is
                     ' filled and row 8 stays empty. The tenth array column is dropped.
                     .range("A5").Resize(i + 1, 9).Value = arr
-                    .range("A1:" & lsaf & (i + 1)).Font.Name = "Rockwell"
+                    .range("A1:" & lsaf & (i + 4)).Font.Name = "Rockwell"
                     .range("A4:" & lsaf & "4").Interior.Colorindex = 34
                     .range("A4:" & lsaf & "4").Font.Color = 1
                     .range("A4:" & lsaf & "4").Font.Bold = True
@@ -193,6 +193,12 @@ Partial Public Class frmGSTR
         Catch ex As Exception
             ' Errors are written to the log file and are not shown to the user.
             CreateTextFile("GSTR1F2.txt", ex.Message, "ErrLog")
+            If Dtr IsNot Nothing AndAlso Not Dtr.IsClosed Then Dtr.Close()
+            If excel IsNot Nothing Then
+                excel.DisplayAlerts = False
+                excel.Quit()
+                excel = Nothing
+            End If
         End Try
 
     End Sub
