@@ -180,7 +180,7 @@ Partial Public Class frmGSTR
                     ' array's top-left and drops the rest. Data begins at row 5, leaving row 3
                     ' blank under the two title rows.
                     .range("A5").Resize(cntrow + 1, 13).Value = bGrid
-                    .range("A1:" & mHeaderRowStart & cntrow + 1).Font.Name = "Rockwell"
+                    .range("A1:" & mHeaderRowStart & cntrow + 4).Font.Name = "Rockwell"
                     .range("A4:" & mHeaderRowStart & "4").Interior.Colorindex = 34
                     .range("A4:" & mHeaderRowStart & "4").Font.Color = 1
                     .range("A4:" & mHeaderRowStart & "4").Font.Bold = True
