@@ -86,12 +86,13 @@ Partial Public Class frmGSTR
         mUrl_SaleExportAmended = "https://api.karvygst.com/Save/GSTR1SalesExportInvoiceAmended"
 
         Try
-            Dim dRead As OleDbDataReader = gda.GetRecords("select gstno from control")
-            If dRead.HasRows Then
-                dRead.Read()
-                gGSTNo = dRead.Item("gstno")
-            End If
-            dRead.Close()
+            Using dRead As OleDbDataReader = gda.GetRecords("select gstno from control")
+                If dRead.HasRows Then
+                    dRead.Read()
+                    gGSTNo = dRead.Item("gstno")
+                End If
+                dRead.Close()
+            End Using
         Catch ex As Exception
             CreateTextFile("GSTR1Errlog_Connection.txt", "No Database Connectivity !!! Try later !")
         End Try
