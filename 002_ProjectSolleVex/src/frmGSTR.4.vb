@@ -282,8 +282,8 @@ Partial Public Class frmGSTR
                 End If
 
                 ' A batch closes every 2000 grid rows or at the last row. Unticked rows still
-                ' count toward the 2000, and StartIndex only advances when a batch with ticked
-                ' invoices is sent.
+                ' count toward the 2000, and a window with no ticked invoices is skipped.
+                If lInvoiceNo = "" And StartIndex = k + 1 Then StartIndex = StartIndex + EndIndex
                 If lInvoiceNo <> "" And (StartIndex = k + 1 Or llblTotalRecCount = k + 1) Then
 
                     Try
@@ -337,8 +337,6 @@ Partial Public Class frmGSTR
 
                             mStrResponse = methodRequest(mUrl_SaleInvoice, strFinal, "POST", "")
 
-                            strFinal = ""
-
                             If CheckStatusErr() Then
                                 CreateTextFile("GSTR1SaleFailedInv_Errlog_" & mStatusCode.ToString & "_" & Replace(System.DateTime.Now, ":", ".") & ".txt", mStrResponse & vbCrLf & strFinal, "ErrLog")
                             Else
@@ -366,6 +364,7 @@ Partial Public Class frmGSTR
                                 End If
 
                             End If
+                            strFinal = ""
                         End If
                     End If
                     lInvoiceNo = ""
