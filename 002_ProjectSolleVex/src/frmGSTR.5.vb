@@ -32,6 +32,7 @@ Partial Public Class frmGSTR
         Dim lDtHeading As DataTable = New DataTable()
 
         Dim J As Integer
+        Dim K As Integer
         Dim lBatch As Integer
         lBatch = gBatch
 
@@ -79,9 +80,6 @@ Partial Public Class frmGSTR
                 ProgressBar1.Value = ProgressBar1.Value + 1
                 If grid_SaleInvoice.Item("Tag", J).Value = True Then
 
-                    grid_SaleInvoice.Rows(J).DefaultCellStyle.ForeColor = Color.Green
-                    grid_SaleInvoice.Rows(J).DefaultCellStyle.SelectionForeColor = Color.Green
-
                     lVno = lVno & "'" & Replace(grid_SaleInvoice.Item("invoiceNo", J).Value.ToString, "'", "''") & "',"
 
                 End If
@@ -118,6 +116,13 @@ Partial Public Class frmGSTR
                                 Exit Sub
                             End If
 
+                            For K = lBatch - gBatch To J
+                                If grid_SaleInvoice.Item("Tag", K).Value = True Then
+                                    grid_SaleInvoice.Rows(K).DefaultCellStyle.ForeColor = Color.Green
+                                    grid_SaleInvoice.Rows(K).DefaultCellStyle.SelectionForeColor = Color.Green
+                                End If
+                            Next
+
                             lReqObject = JObject.Parse(mStrResponse)
                             lTransid = lReqObject.GetValue("transid")
 
@@ -132,11 +137,10 @@ Partial Public Class frmGSTR
                                 Get_SaleInvoice(lTransid, lSaleType)
                             End If
                         End If
-                        lVno = ""
-
-                        lBatch = lBatch + gBatch
                     End If
+                    lVno = ""
                 End If
+                If lBatch = J + 1 Then lBatch = lBatch + gBatch
             Next
 
         Catch ex As SqlException
@@ -198,7 +202,7 @@ Partial Public Class frmGSTR
         Dim bytes As Byte() = Encoding.UTF8.GetBytes(reqString)
         request.ContentLength = bytes.Length
 
-        ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls
+        ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12
 
         Using requestStream = request.GetRequestStream
             requestStream.Write(bytes, 0, bytes.Length)
@@ -214,17 +218,20 @@ Partial Public Class frmGSTR
                 Try
                     mStrResponse = reader.ReadToEnd
                 Catch ex As Exception
+                    Throw
                 Finally
                     reader.Close()
                 End Try
             End Using
         Catch ex As WebException
+            If ex.Response Is Nothing Then Throw
             mStatusCode = DirectCast(ex.Response, HttpWebResponse).StatusCode
 
             Dim reader As New StreamReader(ex.Response.GetResponseStream)
             Try
                 mStrResponse = reader.ReadToEnd
             Catch exx As Exception
+                Throw
             Finally
                 reader.Close()
             End Try
@@ -302,6 +309,7 @@ Partial Public Class frmGSTR
 
     Private Sub btnUpload_Click(sender As Object, e As EventArgs) Handles btnUpload.Click
 
+        If GridInvoice.CurrentRow Is Nothing Then Exit Sub
         If IsDBNull(GridInvoice.Item("invoiceNo", GridInvoice.CurrentRow.Index).Value) Then Exit Sub
 
         btnUpload.Cursor = Cursors.WaitCursor
@@ -331,7 +339,7 @@ Partial Public Class frmGSTR
     Private Sub btnCreateExcel_Click(sender As Object, e As EventArgs) Handles btnCreateExcel.Click
         btnCreateExcel.Cursor = Cursors.WaitCursor
 
-        If Not IsDBNull(GridInvoice.Item(1, 1).Value) Then
+        If GridInvoice.RowCount > 0 AndAlso Not IsDBNull(GridInvoice.Item(1, 0).Value) Then
 
             ShowHideMessage(True, "Generating Data Please wait...")
             If rdB2B.Checked = True Or rdB2C.Checked = True Then
