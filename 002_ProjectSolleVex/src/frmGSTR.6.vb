@@ -42,6 +42,8 @@ Partial Public Class frmGSTR
         dtProdHelp = New DataTable
         Dim strQ As String
         Dim nId As Long
+        rsExcel = Nothing
+        slvSheet = Nothing
         Try
             Dim headers(36) As String
             headers(0) = "GSTIN/ UIN of the customer" & vbTab & "Name of the customer"
@@ -191,6 +193,11 @@ Partial Public Class frmGSTR
         Catch ex As Exception
             ' Failures are only logged to the ErrLog file, and the user gets no message.
             CreateTextFile("GSTR1B2BorB2C.txt", ex.Message, "ErrLog")
+            If rsExcel IsNot Nothing AndAlso Not rsExcel.IsClosed Then rsExcel.Close()
+            If slvSheet IsNot Nothing Then
+                slvSheet.DisplayAlerts = False
+                slvSheet.Quit()
+            End If
         End Try
     End Sub
     ''' <summary>
