@@ -89,7 +89,7 @@ Partial Public Class frmGSTR
                     .range("A4:" & iRowIndx & "4").Value = arrColhead
                     ' The array goes in from its top-left, filling rows 5 to RowCnt + 5.
                     .range("A5").Resize(RowCnt + 1, 8).Value = ArrDtl
-                    .range("A1:" & iRowIndx & RowCnt + 1).Font.Name = "Rockwell"
+                    .range("A1:" & iRowIndx & RowCnt + 4).Font.Name = "Rockwell"
 
                     .range("A4:" & iRowIndx & "4").Interior.Colorindex = 34
                     .range("A4:" & iRowIndx & "4").Font.Color = 1
