@@ -398,14 +398,14 @@ Partial Public Class frmGSTR2
             ' refreshes even at the first or last row, where the selection stays put.
             e.SuppressKeyPress = True
 
-            If grid_SaleInvoice.CurrentRow.Index < grid_SaleInvoice.RowCount - 1 Then
+            If grid_SaleInvoice.CurrentRow IsNot Nothing AndAlso grid_SaleInvoice.CurrentRow.Index < grid_SaleInvoice.RowCount - 1 Then
                 grid_SaleInvoice.CurrentCell = grid_SaleInvoice(0, grid_SaleInvoice.CurrentRow.Index + 1)
             End If
             Call grid_SaleInvoice_CellContentClick(Nothing, Nothing)
         ElseIf e.KeyCode = Keys.Up Then
             e.SuppressKeyPress = True
 
-            If grid_SaleInvoice.CurrentRow.Index > 0 Then
+            If grid_SaleInvoice.CurrentRow IsNot Nothing AndAlso grid_SaleInvoice.CurrentRow.Index > 0 Then
                 grid_SaleInvoice.CurrentCell = grid_SaleInvoice(0, grid_SaleInvoice.CurrentRow.Index - 1)
             End If
             Call grid_SaleInvoice_CellContentClick(Nothing, Nothing)
