@@ -87,7 +87,7 @@ Partial Public Class frmGSTR2
 
                 ' Only the top-left block of arr that fits the resized range is written.
                 sRange.range("A5").Resize(longTot + 1, 8).Value = arr
-                sRange.range("A1:" & sMyHead & longTot + 1).Font.Name = "Rockwell"
+                sRange.range("A1:" & sMyHead & longTot + 4).Font.Name = "Rockwell"
 
                 sRange.range("A4:" & sMyHead & "4").Interior.Colorindex = 34
                 sRange.range("A4:" & sMyHead & "4").Font.Color = 1
