@@ -122,7 +122,7 @@ Partial Public Class frmGSTR2
                         ' lolol; with r = 3 it fills A5:I8 and row 8 stays blank. Only the first 9
                         ' of lolol's 10 columns fit the range, so index 9 is never shown.
                         .range("A5").Resize((r) + 1, 9).Value = lolol
-                        .range("A1:" & lastcol & ((r) + 1)).Font.Name = "Rockwell"
+                        .range("A1:" & lastcol & ((r) + 4)).Font.Name = "Rockwell"
                         .range("A4:" & lastcol & "4").Interior.Colorindex = 34
                         .range("A4:" & lastcol & "4").Font.Color = 1
                         .range("A4:" & lastcol & "4").Font.Bold = True
@@ -154,6 +154,13 @@ Partial Public Class frmGSTR2
         Catch ex As Exception
             ' Errors are only written to the log file. The user gets no message.
             CreateTextFile("GSTR2F2.txt", ex.Message, "ErrLog")
+            If tDR IsNot Nothing AndAlso Not tDR.IsClosed Then tDR.Close()
+            If objXLS IsNot Nothing Then
+                objXLS.DisplayAlerts = False
+                objXLS.Quit()
+                objbook = Nothing
+                objXLS = Nothing
+            End If
         End Try
 
     End Sub
