@@ -116,7 +116,7 @@ Partial Public Class frmGSTR2
                     ' Excel fills the range from the top-left of the array. The extra row receives
                     ' the unfilled array row rowcntr, which is blank.
                     Ncn.Range("A5").Resize(rowcntr + 1, 13).Value = myarray
-                    Ncn.Range("A1:" & Columnsstring & rowcntr + 1).Font.Name = "Rockwell"
+                    Ncn.Range("A1:" & Columnsstring & rowcntr + 4).Font.Name = "Rockwell"
                     Ncn.Range("A4:" & Columnsstring & "4").Interior.Colorindex = 34
                     Ncn.Range("A4:" & Columnsstring & "4").Font.Color = 1
                     Ncn.Range("A4:" & Columnsstring & "4").Font.Bold = True
@@ -152,9 +152,16 @@ Partial Public Class frmGSTR2
                 Exit Sub
             End If
         Catch ex As Exception
-            ' Only the message is written, so the stack trace is lost and the user is not told of
-            ' the failure.
+            ' Only the message is written, so the stack trace is lost; the user is shown the
+            ' message.
+            If drSG IsNot Nothing AndAlso Not drSG.IsClosed Then drSG.Close()
+            If xlApp IsNot Nothing Then
+                xlApp.DisplayAlerts = False
+                xlApp.Quit()
+                xlApp = Nothing
+            End If
             CreateTextFile("GSTR2" & "F" & "3.txt", ex.Message, "ErrLog")
+            MsgBox(ex.Message)
         End Try
     End Sub
 
