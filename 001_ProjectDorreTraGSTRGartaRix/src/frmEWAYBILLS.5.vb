@@ -334,7 +334,7 @@ Partial Public Class frmEWAYBILLS
                     Try
                         mStrResponse = sr.ReadToEnd()
                     Catch ex As Exception
-
+                        Throw
                     Finally
                         sr.Close()
                     End Try
@@ -352,7 +352,7 @@ Partial Public Class frmEWAYBILLS
                 Try
                     mStrResponse = sr.ReadToEnd()
                 Catch ex As Exception
-
+                    Throw
                 Finally
                     sr.Close()
                 End Try

@@ -213,6 +213,7 @@ Partial Public Class frmGSTR
             End Using
             Return lresult
         Catch webex As WebException
+            If webex.Response Is Nothing Then Throw
             ' An error status still carries the service's answer, which the caller parses.
             Dim reader As New StreamReader(webex.Response.GetResponseStream())
             lresult = reader.ReadToEnd()
@@ -254,6 +255,7 @@ Partial Public Class frmGSTR
                 End Using
             End Using
         Catch ex As WebException
+            If ex.Response Is Nothing Then Throw
             mStatusCode = DirectCast(ex.Response, HttpWebResponse).StatusCode
             Using reader As New StreamReader(ex.Response.GetResponseStream)
                 mStrResponse = reader.ReadToEnd

@@ -225,6 +225,7 @@ Partial Public Class frmGSTR2
             End Using
             Return lresult.Trim
         Catch webex As WebException
+            If webex.Response Is Nothing Then Throw
 
             ' On an HTTP error the service's response body is returned, so the caller can still
             ' parse it.

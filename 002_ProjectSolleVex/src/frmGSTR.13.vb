@@ -388,6 +388,7 @@ Partial Public Class frmGSTR
             Return result.Trim
 
         Catch ex As WebException
+            If ex.Response Is Nothing Then Throw
             'fetch the content which may have some info in case of error
             Dim str As String
             Dim strreader As StreamReader

@@ -289,7 +289,7 @@ Partial Public Class frmGSTR2
         Dim buffer As Byte() = System.Text.Encoding.UTF8.GetBytes(reqString)
         request.ContentLength = buffer.Length
 
-        ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls
+        ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12
         Using requestStream As IO.Stream = request.GetRequestStream
             requestStream.Write(buffer, 0, buffer.Length)
         End Using
@@ -305,17 +305,20 @@ Partial Public Class frmGSTR2
                     Try
                         mStrResponse = sr.ReadToEnd()
                     Catch ex As Exception
+                        Throw
                     Finally
                         sr.Close()
                     End Try
                 End Using
             End Using
         Catch exception As WebException
+            If exception.Response Is Nothing Then Throw
             mStatusCode = DirectCast(exception.Response, HttpWebResponse).StatusCode
             Using sr As New StreamReader(exception.Response.GetResponseStream)
                 Try
                     mStrResponse = sr.ReadToEnd()
                 Catch ex As Exception
+                    Throw
                 Finally
                     sr.Close()
                 End Try
@@ -346,6 +349,7 @@ Partial Public Class frmGSTR2
             Return contents.Trim
 
         Catch wex As WebException
+            If wex.Response Is Nothing Then Throw
             Dim httpResponse As HttpWebResponse = TryCast(wex.Response, HttpWebResponse)
             Dim btReader As IO.StreamReader
             btReader = New IO.StreamReader(wex.Response.GetResponseStream)
