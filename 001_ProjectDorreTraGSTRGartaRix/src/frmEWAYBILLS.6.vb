@@ -299,7 +299,9 @@ Partial Public Class frmEWAYBILLS
         If mFindNext = False Then f = Trim(txtFind.Text)
         If mFindNext = False Then d = -1 : 'find first row
         If Trim(f) <> "" Then
-            For k = d + 1 To GridInv.Rows.Count - 1
+            Dim nStart As Integer = d
+            d = -1
+            For k = nStart + 1 To GridInv.Rows.Count - 1
                 If IsDBNull(GridInv.Item("invoiceNo", k).Value) Then Exit For
                 ' A row matches if the text occurs anywhere in the joined fields, or if the text
                 ' is a nonzero number equal to the invoice value. A search for "0" or other
@@ -313,8 +315,8 @@ Partial Public Class frmEWAYBILLS
         End If
 
         gbFind.Visible = False
-        ' d stays -1 only when nothing has matched since the last restart, and in that case the
-        ' next search starts from the top again.
+        ' d is -1 when nothing matched after the last hit, and in that case the next search starts
+        ' from the top again.
         If d = -1 Then
             MsgBox(" Not Found", MsgBoxStyle.Information)
             GridInv.Focus()

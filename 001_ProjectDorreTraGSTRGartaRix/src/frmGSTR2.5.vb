@@ -28,7 +28,9 @@ Partial Public Class frmGSTR2
         If mFindNext = False Then n = Trim(txtFind.Text)
         If mFindNext = False Then m = -1
         If Trim(n) <> "" Then
-            For G = m + 1 To GridInvoice.Rows.Count - 1
+            Dim nStart As Integer = m
+            m = -1
+            For G = nStart + 1 To GridInvoice.Rows.Count - 1
                 ' The blank rows that pad the list end the search.
                 If IsDBNull(GridInvoice.Item("invoiceNo", G).Value) Then Exit For
                 ' A row matches when the text appears in the joined columns, or when the text is a

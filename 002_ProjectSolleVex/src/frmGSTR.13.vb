@@ -27,6 +27,7 @@ Partial Public Class frmGSTR
             ' A repeated search resumes one row below the last match. After the last match, the
             ' next call reports Not Found and resets.
             mStartfrom = mFoundRow + 1
+            mFoundRow = -1
             mTill = GridInvoice.Rows.Count - 1
             For lin = mStartfrom To mTill
                 ' A row matches when the search text occurs anywhere in the joined code, name,

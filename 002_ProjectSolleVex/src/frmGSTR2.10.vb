@@ -40,8 +40,9 @@ Partial Public Class frmGSTR2
         Select Case Trim(lastfind)
             Case ""
             Case Else
-
-                For I = nrow + 1 To GridInvoice.Rows.Count - 1
+                Dim nStart As Integer = nrow
+                nrow = -1
+                For I = nStart + 1 To GridInvoice.Rows.Count - 1
                     ' A row matches if the search text occurs in the joined text columns, or if
                     ' the text reads as a nonzero number equal to invoiceValue. Val("1500")
                     ' matches a value of 1500, and Val("12AB") = 12 matches 12.
@@ -57,8 +58,7 @@ Partial Public Class frmGSTR2
 
         gbFind.Visible = False
         Select Case True
-            ' When a Find Next finds nothing further, nrow stays at the previous hit. "Not Found"
-            ' is therefore only shown when nothing matched from the top.
+            ' When a Find Next finds nothing further, nrow is -1 and "Not Found" is shown.
             Case nrow = -1
                 MsgBox(" Not Found", MsgBoxStyle.Information)
                 GridInvoice.Focus()
