@@ -155,10 +155,9 @@ Partial Public Class frmGSTR2
                             gda.InsertUpdateDeleteRecord("update zzTmpUploadGSTR2 set IDResult ='F', TransId=0,uploadmsg='Invoice Reff Mandatory' where (RefGstVno ='' or RefGstVno is null)")
                             gda.InsertUpdateDeleteRecord("update s set s.IDResult =z.IDResult, s.TransId = z.TransId,s.uploadmsg=z.uploadmsg from SP1GstSumm S  inner join zzTmpUploadGSTR2 Z  on (s.Vdt = z.Vdt and S.vtype = z.Vtyp and S.Vno = z.vno)  where s.vdt >= '" & Format(dtpFrom.Value, "dd-MMM-yyyy") & "' and s.vdt <= '" & Format(dtpTo.Value, "dd-MMM-yyyy") & "'  and (z.RefGstVno ='' or z.RefGstVno is null)")
                         End If
-
-                        lDocIDs = ""
-                        lBatchCounter += gBatch
                     End If
+                    lDocIDs = ""
+                    lBatchCounter += gBatch
                 End If
 
             Next

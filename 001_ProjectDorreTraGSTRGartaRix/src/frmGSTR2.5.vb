@@ -140,9 +140,9 @@ Label1:
                 If grid_SaleInvoice.Item("Tag", lVno).Value = True Then grid_SaleInvoice.Rows(lVno).DefaultCellStyle.ForeColor = Color.Green : grid_SaleInvoice.Rows(lVno).DefaultCellStyle.SelectionForeColor = Color.Green : mRetVno = mRetVno + "'" + Replace(grid_SaleInvoice.Item("invoiceNo", lVno).Value.ToString, "'", "''") + "',"
                 ' A batch is sent when the row count reaches mLastBatch or at the last row. With
                 ' gBatch = 50 and lCnt = 120, requests go after rows 50, 100 and 120. The boundary
-                ' moves on only at 193, after GSTR2InvoiceData_Prisavo returned True. If a
-                ' boundary passes with no tagged rows, every later tagged row goes in the final
-                ' request. With gBatch = 0 there is a single request at the end.
+                ' moves on at every boundary, also one that passes with no tagged rows. With
+                ' gBatch = 0 there is a single request at the end.
+                If mRetVno = "" And mLastBatch = lVno + 1 Then mLastBatch = mLastBatch + gBatch
                 If mRetVno <> "" And (mLastBatch = lVno + 1 OrElse lCnt = lVno + 1) Then
                     Try
                         ' Clears the previous temp table. Any error, such as the table not
@@ -189,10 +189,9 @@ Label1:
                                 Get_SaleInvoice(CInt(jIsInvoiceDeleted1), lSaleType)
                             End If
                         End If
-                        ' The list is emptied and the next boundary is set gBatch rows further on.
-                        mRetVno = "" : mLastBatch = mLastBatch + gBatch
                     End If
-
+                    ' The list is emptied and the next boundary is set gBatch rows further on.
+                    mRetVno = "" : mLastBatch = mLastBatch + gBatch
                 End If
             Next
         Catch ex As System.Data.SqlClient.SqlException

@@ -259,10 +259,10 @@ Partial Public Class frmGSTR
                             gda.InsertUpdateDeleteRecord("update zzTmpUploadGSTR1 set IDResult ='F', TransId=0,uploadmsg='Invoice Reff Mandatory' where (RefGstVno ='' or RefGstVno is null)")
                             gda.InsertUpdateDeleteRecord("update  SP1GstSumm s inner join zzTmpUploadGSTR1 Z  on (s.Vdt = z.Vdt and S.vtype = z.Vtyp and S.Vno = z.vno)  set s.IDResult =z.IDResult, s.TransId = z.TransId,s.uploadmsg=z.uploadmsg  where s.vdt >= #" + Format(dtpFrom.Value, "dd-MMM-yyyy") + "# and s.vdt <= #" + Format(dtpTo.Value, "dd-MMM-yyyy") + "#  and (z.RefGstVno ='' or z.RefGstVno is null)")
                         End If
-                        ' Clears the list so the next batch starts empty.
-                        mGSTvno = ""
-                        lBatch = lBatch + gBatch
                     End If
+                    ' Clears the list so the next batch starts empty.
+                    mGSTvno = ""
+                    lBatch = lBatch + gBatch
                 End If
 
             Next

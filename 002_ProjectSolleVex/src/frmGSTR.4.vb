@@ -140,8 +140,6 @@ Partial Public Class frmGSTR
                             ' Colons in the time are replaced because Windows file names cannot
                             ' contain them.
                             CreateTextFile1("SaleDet_" & Replace(System.DateTime.Now, ":", ".") & ".txt", mStrResponse & vbCrLf & strFinal, "ErrLog")
-                            strFinal = ""
-
                             ' Sleeps ten seconds after each posted batch, on the UI thread, so the
                             ' form does not respond during the pause.
                             Threading.Thread.Sleep(10000)
@@ -181,6 +179,7 @@ Partial Public Class frmGSTR
                                     Next
                                 End If
                             End If
+                            strFinal = ""
                         End If
                     End If
                     lInvoiceNo = ""

@@ -193,6 +193,7 @@ Partial Public Class frmGSTR2
                 ' A batch is sent when the row count reaches mBatchSize or at the last row, and
                 ' only if something is tagged. With gBatch = 50 that is after rows 50, 100 and so
                 ' on.
+                If str = "" And mBatchSize = I + 1 Then mBatchSize = mBatchSize + gBatch
                 If (str <> "") And (mBatchSize = I + 1 Or lCount = I + 1) Then
                     Try
                         ' The table is dropped before each batch so the rows read below come from
@@ -264,10 +265,9 @@ Partial Public Class frmGSTR2
 
                             End If
                         End If
-
-                        str = ""
-                        mBatchSize = mBatchSize + gBatch
                     End If
+                    str = ""
+                    mBatchSize = mBatchSize + gBatch
                 End If
             Next
 

@@ -128,10 +128,10 @@ Partial Public Class frmGSTR2
                                 gda.InsertUpdateDeleteRecord("update zzTmpUploadGSTR2 set IDResult ='F', TransId=0,uploadmsg='Invoice Reff Mandatory' where (RefGstVno ='' or RefGstVno is null)")
                                 gda.InsertUpdateDeleteRecord("update  SP1GstSumm s inner join zzTmpUploadGSTR2 Z  on (s.Vdt = z.Vdt and S.vtype = z.Vtyp and S.Vno = z.vno)  set s.IDResult =z.IDResult, s.TransId = z.TransId,s.uploadmsg=z.uploadmsg  where s.vdt >= #" & Format(dtpFrom.Value, "dd-MMM-yyyy") & "# and s.vdt <= #" & Format(dtpTo.Value, "dd-MMM-yyyy") & "#  and (z.RefGstVno ='' or z.RefGstVno is null)")
                             End If
-                            InvNoStr = ""
-                            ' Moves the flush point one batch further, e.g. 50 to 100.
-                            lBatchCntr = lBatchCntr + gBatch
                         End If
+                        InvNoStr = ""
+                        ' Moves the flush point one batch further, e.g. 50 to 100.
+                        lBatchCntr = lBatchCntr + gBatch
                     End If
                 Next
             Catch ex As SqlClient.SqlException
@@ -263,9 +263,6 @@ Partial Public Class frmGSTR2
                             Thread.Sleep(30000)
                             mStrResponse = methodRequest(mUrl_PurInvoice, lAllDataJson, "POST", "")
                             CreateTextFile1("PurDet_" & Replace(Date.Now, ":", ".") & ".txt", mStrResponse & vbNewLine & lAllDataJson, "ErrLog")
-                            ' The payload is cleared here, so the error log below holds only the
-                            ' response.
-                            lAllDataJson = ""
 
                             If CheckStatusErr() = True Then
                                 CreateTextFile("GSTR2SaleInv_Errlog_" & mStatusCode.ToString & "_" & Replace(Date.Now, ":", ".") & ".txt", mStrResponse & vbNewLine & lAllDataJson, "ErrLog")
@@ -290,6 +287,7 @@ Partial Public Class frmGSTR2
                                     Next
                                 End If
                             End If
+                            lAllDataJson = ""
                         End If
                     End If
                     InvNoStr = ""
