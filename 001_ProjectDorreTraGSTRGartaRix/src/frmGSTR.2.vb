@@ -93,6 +93,11 @@ Partial Public Class frmGSTR
 
 
             CreateTextFile("GSTR1Excel.txt", ex.Message, "ErrLog")
+            If x IsNot Nothing Then
+                x.DisplayAlerts = False
+                x.Quit()
+            End If
+            MsgBox(ex.Message)
 
         End Try
     End Sub

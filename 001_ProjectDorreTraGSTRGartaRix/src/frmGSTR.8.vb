@@ -74,6 +74,12 @@ Partial Public Class frmGSTR
             slvSheet = Nothing
         Catch ex As Exception
             CreateTextFile("GSTR1B2BorB2C.txt", ex.Message, "ErrLog")
+            If rsExcel IsNot Nothing AndAlso Not rsExcel.IsClosed Then rsExcel.Close()
+            If slvSheet IsNot Nothing Then
+                slvSheet.DisplayAlerts = False
+                slvSheet.Quit()
+            End If
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -148,6 +154,12 @@ Partial Public Class frmGSTR
             slvSheet = Nothing
         Catch ex As Exception
             CreateTextFile("GSTR1CNDN.txt", ex.Message, "ErrLog")
+            If rsExcel IsNot Nothing AndAlso Not rsExcel.IsClosed Then rsExcel.Close()
+            If slvSheet IsNot Nothing Then
+                slvSheet.DisplayAlerts = False
+                slvSheet.Quit()
+            End If
+            MsgBox(ex.Message)
         End Try
     End Sub
 

@@ -32,8 +32,8 @@ Partial Public Class frmGSTR2
                 myXlsArr(RowCntr, 2) = grid_SaleInvoice.Item("statecode", i).Value
                 myXlsArr(RowCntr, 3) = grid_SaleInvoice.Item("customerGSTIN", i).Value
                 myXlsArr(RowCntr, 4) = grid_SaleInvoice.Item("invoiceNo", i).Value
-                ' Dates go to Excel as dd-MMM-yyyy text. A DBNull date throws here and is only
-                ' logged by the Catch.
+                ' Dates go to Excel as dd-MMM-yyyy text. A DBNull date throws here and is logged
+                ' and shown by the Catch.
                 myXlsArr(RowCntr, 5) = Convert.ToDateTime(grid_SaleInvoice.Item("invoiceDate", i).Value).ToString("dd-MMM-yyyy")
                 myXlsArr(RowCntr, 6) = grid_SaleInvoice.Item("invoiceValue", i).Value
                 myXlsArr(RowCntr, 7) = grid_SaleInvoice.Item("Reason", i).Value
@@ -70,6 +70,11 @@ Partial Public Class frmGSTR2
             End If
         Catch ex As Exception
             CreateTextFile("GSTR1SaleFailedInv_Errlog_.txt", ex.Message, "ErrLog")
+            If xlapp IsNot Nothing Then
+                xlapp.DisplayAlerts = False
+                xlapp.Quit()
+            End If
+            MsgBox(ex.Message)
         End Try
     End Sub
     Private Sub CmbYear_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbYear.SelectedIndexChanged

@@ -9,7 +9,7 @@ Partial Public Class frmGSTR
         Dim lsParty As String, lsINVH As String
         Dim lsSQL As String
         Dim i As Long
-        ' Holds at most 300,001 rows. One more raises an index error, which the Catch only logs,
+        ' Holds at most 300,001 rows. One more raises an index error, which the Catch logs and shows,
         ' and Excel is then never made visible.
         Dim arr(300000, 9)
         Dim Dtr As OleDbDataReader
@@ -191,7 +191,7 @@ Partial Public Class frmGSTR
 
 
         Catch ex As Exception
-            ' Errors are written to the log file and are not shown to the user.
+            ' Errors are written to the log file and shown to the user.
             CreateTextFile("GSTR1F2.txt", ex.Message, "ErrLog")
             If Dtr IsNot Nothing AndAlso Not Dtr.IsClosed Then Dtr.Close()
             If excel IsNot Nothing Then
@@ -199,6 +199,7 @@ Partial Public Class frmGSTR
                 excel.Quit()
                 excel = Nothing
             End If
+            MsgBox(ex.Message)
         End Try
 
     End Sub

@@ -154,7 +154,7 @@ Partial Public Class frmGSTR
                 bGrid(cntrow, 11) = rsTmp.Item("IGSTPer")
                 bGrid(cntrow, 12) = rsTmp.Item("IGSTAmt")
                 ' The array holds at most 300,001 rows. One more raises an index error, which the
-                ' Catch only writes to the log.
+                ' Catch logs and shows.
                 cntrow = cntrow + 1
             End While
             rsTmp.Close()
@@ -198,8 +198,14 @@ Partial Public Class frmGSTR
             xlWkBk = Nothing
             xlapp = Nothing
         Catch ex As Exception
-            ' Errors reach only the log file. No message is shown.
+            ' Errors are written to the log file and shown.
             CreateTextFile("GSTR1F3.txt", ex.Message, "ErrLog")
+            If rsTmp IsNot Nothing AndAlso Not rsTmp.IsClosed Then rsTmp.Close()
+            If xlapp IsNot Nothing Then
+                xlapp.DisplayAlerts = False
+                xlapp.Quit()
+            End If
+            MsgBox(ex.Message)
         End Try
     End Sub
 

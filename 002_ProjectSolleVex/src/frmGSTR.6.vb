@@ -191,13 +191,14 @@ Partial Public Class frmGSTR
             slvSheet = Nothing
 
         Catch ex As Exception
-            ' Failures are only logged to the ErrLog file, and the user gets no message.
+            ' Failures are logged to the ErrLog file and shown.
             CreateTextFile("GSTR1B2BorB2C.txt", ex.Message, "ErrLog")
             If rsExcel IsNot Nothing AndAlso Not rsExcel.IsClosed Then rsExcel.Close()
             If slvSheet IsNot Nothing Then
                 slvSheet.DisplayAlerts = False
                 slvSheet.Quit()
             End If
+            MsgBox(ex.Message)
         End Try
     End Sub
     ''' <summary>
@@ -337,6 +338,12 @@ Partial Public Class frmGSTR
 
         Catch ex As Exception
             CreateTextFile("GSTR2.txt", ex.Message, "ErrLog")
+            If rsExcel IsNot Nothing AndAlso Not rsExcel.IsClosed Then rsExcel.Close()
+            If slvSheet IsNot Nothing Then
+                slvSheet.DisplayAlerts = False
+                slvSheet.Quit()
+            End If
+            MsgBox(ex.Message)
         End Try
 
     End Sub

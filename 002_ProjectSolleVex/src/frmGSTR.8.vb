@@ -105,8 +105,13 @@ Partial Public Class frmGSTR
             ExlApp = Nothing
 
         Catch ex As Exception
-            ' Failures are only written to the log file; the user gets no message.
+            ' Failures are written to the log file and shown.
             CreateTextFile("GSTR1Excel.txt", ex.Message, "ErrLog")
+            If ExlApp IsNot Nothing Then
+                ExlApp.DisplayAlerts = False
+                ExlApp.Quit()
+            End If
+            MsgBox(ex.Message)
         End Try
 
     End Sub

@@ -79,6 +79,11 @@ Partial Public Class frmGSTR2
             End If
         Catch ex As Exception
             CreateTextFile("GSTR1SaleFailedInv_Errlog_.txt", ex.Message, "ErrLog")
+            If xlApp IsNot Nothing Then
+                xlApp.DisplayAlerts = False
+                xlApp.Quit()
+            End If
+            MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -179,6 +184,12 @@ Partial Public Class frmGSTR2
             xlApp = Nothing
         Catch ex As Exception
             CreateTextFile("GSTR2B2BExcel.txt", ex.Message, "ErrLog")
+            If rsExcel IsNot Nothing AndAlso Not rsExcel.IsClosed Then rsExcel.Close()
+            If xlApp IsNot Nothing Then
+                xlApp.DisplayAlerts = False
+                xlApp.Quit()
+            End If
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -237,6 +248,12 @@ Partial Public Class frmGSTR2
             xlApp = Nothing
         Catch ex As Exception
             CreateTextFile("GSTR2CDNExcel.txt", ex.Message, "ErrLog")
+            If rsExcel IsNot Nothing AndAlso Not rsExcel.IsClosed Then rsExcel.Close()
+            If xlApp IsNot Nothing Then
+                xlApp.DisplayAlerts = False
+                xlApp.Quit()
+            End If
+            MsgBox(ex.Message)
         End Try
     End Sub
 

@@ -107,9 +107,13 @@ Partial Public Class frmGSTR2
             End If
 
         Catch ex As Exception
-            ' Errors, including Excel failing to start, are only logged and never shown to the
-            ' user.
+            ' Errors, including Excel failing to start, are logged and shown to the user.
             CreateTextFile("GSTR2Excel.txt", ex.Message, "ErrLog")
+            If ObjExcel IsNot Nothing Then
+                ObjExcel.DisplayAlerts = False
+                ObjExcel.Quit()
+            End If
+            MsgBox(ex.Message)
 
         End Try
     End Sub

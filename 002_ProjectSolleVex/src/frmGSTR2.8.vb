@@ -152,7 +152,7 @@ Partial Public Class frmGSTR2
             End If
 
         Catch ex As Exception
-            ' Errors are only written to the log file. The user gets no message.
+            ' Errors are written to the log file and shown to the user.
             CreateTextFile("GSTR2F2.txt", ex.Message, "ErrLog")
             If tDR IsNot Nothing AndAlso Not tDR.IsClosed Then tDR.Close()
             If objXLS IsNot Nothing Then
@@ -161,6 +161,7 @@ Partial Public Class frmGSTR2
                 objbook = Nothing
                 objXLS = Nothing
             End If
+            MsgBox(ex.Message)
         End Try
 
     End Sub
