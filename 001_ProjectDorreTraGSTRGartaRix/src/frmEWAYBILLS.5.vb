@@ -54,9 +54,6 @@ Partial Public Class frmEWAYBILLS
             For i = 0 To GridInv.RowCount - 1
                 ProgressBar1.Value = ProgressBar1.Value + 1
                 If GridInv.Item("Tag", i).Value = True Then
-                    ' Rows turn green when they are queued, before the service has answered.
-                    GridInv.Rows(i).DefaultCellStyle.ForeColor = Color.Green
-                    GridInv.Rows(i).DefaultCellStyle.SelectionForeColor = Color.Green
                     lGSTvNos = lGSTvNos & "'" & GridInv.Item("invoiceNo", i).Value.ToString() & "',"
                 End If
 
@@ -133,6 +130,13 @@ Partial Public Class frmEWAYBILLS
                                 ' cannot contain ":".
                                 CreateTextFile("EWayBill_" & lSupplyType & "_Errlog_" & mStatusCode & "_" & Replace(Date.Now, ":", ".") & ".txt", mStrResponse & vbCrLf & lInvoiceDetails, "ErrLog")
                             Else
+                                ' Rows turn green once the service has answered for their batch.
+                                For nRow As Integer = lBcnt - gEWAYBatch To i
+                                    If GridInv.Item("Tag", nRow).Value = True Then
+                                        GridInv.Rows(nRow).DefaultCellStyle.ForeColor = Color.Green
+                                        GridInv.Rows(nRow).DefaultCellStyle.SelectionForeColor = Color.Green
+                                    End If
+                                Next
                                 ' The response must be a JSON array of per-invoice results for the
                                 ' assignment to a JArray to succeed.
                                 lArrJson = JsonConvert.DeserializeObject(mStrResponse)

@@ -182,10 +182,8 @@ Partial Public Class frmGSTR
                 ' The maximum equals the row count, so each row moves the bar one step.
                 ProgressBar1.Value += 1
 
-                ' Only rows whose Tag cell is True are collected and turned green.
+                ' Only rows whose Tag cell is True are collected.
                 If grid_SaleInvoice.Item("Tag", K).Value = True Then
-                    grid_SaleInvoice.Rows(K).DefaultCellStyle.ForeColor = Color.Green
-                    grid_SaleInvoice.Rows(K).DefaultCellStyle.SelectionForeColor = Color.Green
                     ' Single quotes are doubled so the number can sit inside the SQL IN list. For
                     ' example, O'1 becomes 'O''1', followed by a comma.
                     mVnos = mVnos & "'" & Replace(grid_SaleInvoice.Item("invoiceNo", K).Value.ToString, "'", "''") & "',"
@@ -234,6 +232,12 @@ Partial Public Class frmGSTR
                                 ProgressBar1.Visible = False
                                 Exit Sub
                             End If
+                            For nRow As Integer = mBatch - Module1.gBatch To K
+                                If grid_SaleInvoice.Item("Tag", nRow).Value = True Then
+                                    grid_SaleInvoice.Rows(nRow).DefaultCellStyle.ForeColor = Color.Green
+                                    grid_SaleInvoice.Rows(nRow).DefaultCellStyle.SelectionForeColor = Color.Green
+                                End If
+                            Next
                             JO = JObject.Parse(mStrResponse)
                             ' If the response has no transid, the database is not updated for this
                             ' batch and no status is fetched.
@@ -356,8 +360,6 @@ Partial Public Class frmGSTR
                 ' Every row up to mTotalCount is added, with no Tag check. Quotes are doubled for
                 ' the SQL IN list.
                 mVnos = mVnos & "'" & Replace(GridInvoice.Item("invoiceNo", K).Value.ToString, "'", "''") & "',"
-                GridInvoice.Rows(K).DefaultCellStyle.ForeColor = Color.Green
-                GridInvoice.Rows(K).DefaultCellStyle.SelectionForeColor = Color.Green
 
                 ' A batch is flushed at each multiple of gBatch and at the final row. With gBatch
                 ' = 50 and 120 rows, three posts go out, covering 50, 50 and 20 invoices.
@@ -401,6 +403,10 @@ Partial Public Class frmGSTR
                                 ProgressBar1.Visible = False
                                 Exit Sub
                             End If
+                            For nRow As Integer = mBatch - Module1.gBatch To K
+                                GridInvoice.Rows(nRow).DefaultCellStyle.ForeColor = Color.Green
+                                GridInvoice.Rows(nRow).DefaultCellStyle.SelectionForeColor = Color.Green
+                            Next
                             JO = JObject.Parse(mStrResponse)
                             Dim msg = CType(JO.GetValue("transid"), JValue)
                             If Not msg Is Nothing Then

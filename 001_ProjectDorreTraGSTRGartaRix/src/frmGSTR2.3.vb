@@ -69,8 +69,6 @@ Partial Public Class frmGSTR2
                 lDocIDs += "'" & Replace(GridInvoice.Rows(I).Cells("invoiceNo").Value.ToString, "'", "''") & "',"
 
 
-                GridInvoice.Rows(I).DefaultCellStyle.ForeColor = Color.Green
-                GridInvoice.Rows(I).DefaultCellStyle.SelectionForeColor = Color.Green
                 If lDocIDs <> "" And (I = lBatchCounter - 1 Or TotalCnt = I + 1) Then
                     'DO UPLOADING
                     Try
@@ -127,6 +125,10 @@ Partial Public Class frmGSTR2
                                 ProgressBar1.Visible = False
                                 Exit Sub
                             End If
+                            For nRow As Integer = lBatchCounter - gBatch To I
+                                GridInvoice.Rows(nRow).DefaultCellStyle.ForeColor = Color.Green
+                                GridInvoice.Rows(nRow).DefaultCellStyle.SelectionForeColor = Color.Green
+                            Next
 
                             jsonObj = JObject.Parse(mStrResponse)
 

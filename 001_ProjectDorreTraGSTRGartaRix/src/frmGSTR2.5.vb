@@ -137,7 +137,7 @@ Label1:
                 ProgressBar1.Value = ProgressBar1.Value + 1
                 ' Tagged invoice numbers are quoted, with single quotes doubled, for the SQL IN
                 ' lists. A'1 becomes 'A''1', and the trailing comma is cut at 168.
-                If grid_SaleInvoice.Item("Tag", lVno).Value = True Then grid_SaleInvoice.Rows(lVno).DefaultCellStyle.ForeColor = Color.Green : grid_SaleInvoice.Rows(lVno).DefaultCellStyle.SelectionForeColor = Color.Green : mRetVno = mRetVno + "'" + Replace(grid_SaleInvoice.Item("invoiceNo", lVno).Value.ToString, "'", "''") + "',"
+                If grid_SaleInvoice.Item("Tag", lVno).Value = True Then mRetVno = mRetVno + "'" + Replace(grid_SaleInvoice.Item("invoiceNo", lVno).Value.ToString, "'", "''") + "',"
                 ' A batch is sent when the row count reaches mLastBatch or at the last row. With
                 ' gBatch = 50 and lCnt = 120, requests go after rows 50, 100 and 120. The boundary
                 ' moves on at every boundary, also one that passes with no tagged rows. With
@@ -168,6 +168,12 @@ Label1:
                             ' Exit Sub here still runs the Finally block, but it skips
                             ' DropTempTables below.
                             If CheckStatusErr() = True Then CreateTextFile("PurInv_Errlog" + mStatusCode.ToString + ".txt", mStrResponse, "ErrLog") : ProgressBar1.Value = 0 : ProgressBar1.Visible = False : Exit Sub
+                            For nRow As Integer = mLastBatch - gBatch To lVno
+                                If grid_SaleInvoice.Item("Tag", nRow).Value = True Then
+                                    grid_SaleInvoice.Rows(nRow).DefaultCellStyle.ForeColor = Color.Green
+                                    grid_SaleInvoice.Rows(nRow).DefaultCellStyle.SelectionForeColor = Color.Green
+                                End If
+                            Next
                             gJsonParsed_ = JObject.Parse(mStrResponse)
                             Dim jIsInvoiceDeleted1 As JValue
                             jIsInvoiceDeleted1 = gJsonParsed_.GetValue("transid")

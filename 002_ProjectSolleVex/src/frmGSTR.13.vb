@@ -184,8 +184,6 @@ Partial Public Class frmGSTR
                 ' clauses. Embedded quotes are doubled.
                 mGSTvno = mGSTvno + "'" + Replace(GridInvoice.Item("invoiceNo", cntRow).Value.ToString, "'", "''") + "',"
 
-                GridInvoice.Rows(cntRow).DefaultCellStyle.ForeColor = Color.Green
-                GridInvoice.Rows(cntRow).DefaultCellStyle.SelectionForeColor = Color.Green
 
                 ' A batch is sent when the row count reaches lBatch or at the last row, and lBatch
                 ' then moves on by gBatch. With gBatch = 100 and 250 rows, batches go out after
@@ -237,6 +235,10 @@ Partial Public Class frmGSTR
                                 ProgressBar1.Visible = False
                                 Exit Sub
                             Else
+                                For nRow As Integer = lBatch - gBatch To cntRow
+                                    GridInvoice.Rows(nRow).DefaultCellStyle.ForeColor = Color.Green
+                                    GridInvoice.Rows(nRow).DefaultCellStyle.SelectionForeColor = Color.Green
+                                Next
 
                                 mjson = JObject.Parse(mStrResponse)
                                 Dim mtransid As JValue = mjson.GetValue("transid")

@@ -69,8 +69,6 @@ Partial Public Class frmGSTR
                 ' Builds a quoted, comma-separated list for a SQL IN clause. Apostrophes are
                 ' doubled so invoice numbers containing them stay inside the quotes.
                 lInvoiceNo = lInvoiceNo & "'" & Replace(GridInvoice.Item("invoiceNo", k).Value.ToString, "'", "''") & "',"
-                GridInvoice.Rows(k).DefaultCellStyle.ForeColor = Color.Green
-                GridInvoice.Rows(k).DefaultCellStyle.SelectionForeColor = Color.Green
 
                 ' A batch closes every 500 rows or at the last row. With 1200 rows it closes at
                 ' rows 500, 1000 and 1200, giving batches of 500, 500 and 200. StartIndex only
@@ -149,6 +147,10 @@ Partial Public Class frmGSTR
                             If CheckStatusErr() Then
                                 CreateTextFile("GSTR1SaleInv_Errlog_" & mStatusCode.ToString & "_" & Replace(System.DateTime.Now, ":", ".") & ".txt", mStrResponse & vbCrLf & strFinal, "ErrLog")
                             Else
+                                For nRow As Integer = StartIndex - EndIndex To k
+                                    GridInvoice.Rows(nRow).DefaultCellStyle.ForeColor = Color.Green
+                                    GridInvoice.Rows(nRow).DefaultCellStyle.SelectionForeColor = Color.Green
+                                Next
                                 jObject = JObject.Parse(mStrResponse)
 
                                 mStrResponse = ""
@@ -272,11 +274,7 @@ Partial Public Class frmGSTR
 
                 ProgressBar1.Value = ProgressBar1.Value + 1
 
-                ' Ticked rows turn green before their batch is sent, whatever the reply later
-                ' says.
                 If grid_SaleInvoice.Item("Tag", k).Value = True Then
-                    grid_SaleInvoice.Rows(k).DefaultCellStyle.ForeColor = Color.Green
-                    grid_SaleInvoice.Rows(k).DefaultCellStyle.SelectionForeColor = Color.Green
                     lInvoiceNo = lInvoiceNo & "'" & Replace(grid_SaleInvoice.Item("invoiceNo", k).Value.ToString, "'", "''") & "',"
                 End If
 
@@ -339,6 +337,13 @@ Partial Public Class frmGSTR
                             If CheckStatusErr() Then
                                 CreateTextFile("GSTR1SaleFailedInv_Errlog_" & mStatusCode.ToString & "_" & Replace(System.DateTime.Now, ":", ".") & ".txt", mStrResponse & vbCrLf & strFinal, "ErrLog")
                             Else
+                                ' Ticked rows turn green once the service has answered for their batch.
+                                For nRow As Integer = StartIndex - EndIndex To k
+                                    If grid_SaleInvoice.Item("Tag", nRow).Value = True Then
+                                        grid_SaleInvoice.Rows(nRow).DefaultCellStyle.ForeColor = Color.Green
+                                        grid_SaleInvoice.Rows(nRow).DefaultCellStyle.SelectionForeColor = Color.Green
+                                    End If
+                                Next
                                 jObject = JObject.Parse(mStrResponse)
 
                                 mStrResponse = ""

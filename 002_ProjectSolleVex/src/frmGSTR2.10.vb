@@ -184,8 +184,6 @@ Partial Public Class frmGSTR2
                 ' The loop runs lCount times, so the bar ends exactly at Maximum.
                 ProgressBar1.Value = ProgressBar1.Value + 1
                 If grid_SaleInvoice.Item("Tag", I).Value = True Then
-                    grid_SaleInvoice.Rows(I).DefaultCellStyle.ForeColor = Color.Green
-                    grid_SaleInvoice.Rows(I).DefaultCellStyle.SelectionForeColor = Color.Green
                     ' Single quotes are doubled so the invoice number stays a valid SQL literal in
                     ' the IN list. The trailing comma is cut before the call.
                     str = str & "'" & grid_SaleInvoice.Item("invoiceNo", I).Value.ToString.Replace("'", "''") & "',"
@@ -236,6 +234,12 @@ Partial Public Class frmGSTR2
                                 ProgressBar1.Visible = False
                                 Exit Sub
                             End If
+                            For nRow As Integer = mBatchSize - gBatch To I
+                                If grid_SaleInvoice.Item("Tag", nRow).Value = True Then
+                                    grid_SaleInvoice.Rows(nRow).DefaultCellStyle.ForeColor = Color.Green
+                                    grid_SaleInvoice.Rows(nRow).DefaultCellStyle.SelectionForeColor = Color.Green
+                                End If
+                            Next
 
                             objJson_PurDetails = JObject.Parse(mStrResponse)
                             Dim Id As JValue = objJson_PurDetails.GetValue("transid")

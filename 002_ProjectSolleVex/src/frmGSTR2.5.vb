@@ -63,8 +63,6 @@ Partial Public Class frmGSTR2
                 For i As Integer = 0 To lTotalRec - 1
                     ProgressBar1.Value += 1
                     InvNoStr = InvNoStr & "'" & GridInvoice.Item("invoiceNo", i).Value.ToString.Replace("'", "''") & "',"
-                    GridInvoice.Rows.Item(i).DefaultCellStyle.ForeColor = Color.Green
-                    GridInvoice.Rows.Item(i).DefaultCellStyle.SelectionForeColor = Color.Green
                     ' A batch is flushed when i+1 reaches lBatchCntr or the last row. With
                     ' gBatch=50 and 120 rows, it flushes at rows 50, 100 and 120.
                     If (InvNoStr <> "") And (lBatchCntr = i + 1 Or lTotalRec = i + 1) Then
@@ -108,6 +106,10 @@ Partial Public Class frmGSTR2
                                     ProgressBar1.Visible = False
                                     Exit Sub
                                 Else
+                                    For nRow As Integer = lBatchCntr - gBatch To i
+                                        GridInvoice.Rows(nRow).DefaultCellStyle.ForeColor = Color.Green
+                                        GridInvoice.Rows(nRow).DefaultCellStyle.SelectionForeColor = Color.Green
+                                    Next
                                     lJsonObj = JObject.Parse(mStrResponse)
                                     CourseId = CType(lJsonObj.GetValue("transid"), JValue)
                                     ' Without a transid nothing is marked, and the invoices keep
@@ -207,8 +209,6 @@ Partial Public Class frmGSTR2
             For i As Integer = 0 To lTotalRec - 1
                 ProgressBar1.Value += 1
                 InvNoStr = InvNoStr & "'" & GridInvoice.Item("invoiceNo", i).Value.ToString.Replace("'", "''") & "',"
-                GridInvoice.Rows.Item(i).DefaultCellStyle.ForeColor = Color.Green
-                GridInvoice.Rows.Item(i).DefaultCellStyle.SelectionForeColor = Color.Green
                 ' Same batching rule as UploadDataKARVY. With gBatch=50 and 120 rows, it flushes
                 ' at 50, 100 and 120.
                 If (InvNoStr <> "") And (lBatchCntr = i + 1 Or lTotalRec = i + 1) Then
@@ -267,6 +267,10 @@ Partial Public Class frmGSTR2
                             If CheckStatusErr() = True Then
                                 CreateTextFile("GSTR2SaleInv_Errlog_" & mStatusCode.ToString & "_" & Replace(Date.Now, ":", ".") & ".txt", mStrResponse & vbNewLine & lAllDataJson, "ErrLog")
                             Else
+                                For nRow As Integer = lBatchCntr - gBatch To i
+                                    GridInvoice.Rows(nRow).DefaultCellStyle.ForeColor = Color.Green
+                                    GridInvoice.Rows(nRow).DefaultCellStyle.SelectionForeColor = Color.Green
+                                Next
                                 lJsonObj = JObject.Parse(mStrResponse)
                                 mStrResponse = ""
                                 ' If "allData" is missing, no invoice status changes.
