@@ -56,6 +56,13 @@ Public Class EWayBillTests
                      f.btnOk.PerformClick()
                  End Sub)
             Assert.Equal({"DT/0001", "DT/0006"}, Listed(f))
+            Run("update SP1GstSumm set vdt = '01-Dec-2026' where vtype = 'S1' and vno = 1")
+            Run("update Salepurchase1 set vdt = '01-Dec-2026' where vtyp = 'S1' and vno = 1")
+            OnUi(Sub()
+                     f.dtpTo.Value = #12/31/2026#
+                     f.btnOk.PerformClick()
+                 End Sub)
+            Assert.Equal({"DT/0006", "DT/0001", "DT/0008"}, Listed(f))
         Finally
             OnUi(Sub() Forms.MainScreen.Close())
         End Try

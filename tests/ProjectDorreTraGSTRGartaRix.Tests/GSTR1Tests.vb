@@ -81,10 +81,11 @@ Public Class GSTR1Tests
                  Assert.True(f.gbFind.Visible)
                  f.txtFind.Text = "Sharma" : f.btnFindOk.PerformClick()
                  Assert.Equal("DT/0001", f.GridInvoice.CurrentRow.Cells("invoiceNo").Value)
+                 f.btnFindNext.PerformClick()
                  Key(Keys.F1)
                  f.txtFind.Text = "NOBODY" : f.btnFindOk.PerformClick()
              End Sub)
-        Assert.Equal({" Not Found"}, Messages)
+        Assert.Equal({" Not Found", " Not Found"}, Messages)
     End Sub
 
     <Fact>
@@ -98,6 +99,24 @@ Public Class GSTR1Tests
         Dim first = CLng(Run("select TransId from SP1GstSumm where GSTvno = 'DT/0002'"))
         Assert.Equal({"P " & first & " ", "F " & first & " customergstin is not a valid GSTIN", "P " & first + 1 & " "}, {Status("DT/0002"), Status("DT/0006"), Status("DT/0001")})
         Assert.Equal(" 0 ", Status("DT/0003"))
+    End Sub
+
+    <Fact>
+    Public Sub ReuploadBatchesTheTaggedAfterARunWithNoneTagged()
+        ' Six failed B2B invoices; the first batch of two holds no tagged one, the next three are tagged.
+        Run("update Acm set GSTNo = '07AAFCS5678K1ZQ' where code in (103, 104)")
+        Run("update acmextra set appdt = '01-Jul-2017' where code = 106")
+        Run("update SP1GstSumm set IDResult = 'F' where vtype in ('S1', 'S2') and vno between 1 and 6")
+        OnUi(Sub()
+                 f.rdB2B.Checked = True : f.rdSaleStatus.Checked = True
+                 Assert.Equal({"DT/0001", "DT/0002", "DT/0005", "DT/0003", "DT/0004", "DT/0006"}, Listed(f.grid_SaleInvoice))
+                 For r = 2 To 4
+                     f.grid_SaleInvoice.Item("Tag", r).Value = True
+                 Next
+                 f.btnInvoiceUpload.PerformClick()
+             End Sub)
+        Dim first = CLng(Run("select TransId from SP1GstSumm where GSTvno = 'DT/0005'"))
+        Assert.Equal({"P " & first & " ", "P " & first + 1 & " "}, {Status("DT/0003"), Status("DT/0004")})
     End Sub
 
     <Fact>
@@ -148,6 +167,14 @@ Public Class GSTR1Tests
                  f.btnFormat3.PerformClick()
                  Assert.Contains("24-11-2026,SR/0001,Anita Chemist,,30039090,525.00,500.00,2.50,12.50,2.50,12.50,0.00,0.00", Sheets())
              End Sub)
+        Run("update Salepurchase1 set Status = 'C' where GSTvno = 'DT/0005'")
+        OnUi(Sub()
+                 f.rdB2C.Checked = True
+                 f.btnFormat3.PerformClick()
+             End Sub)
+        Dim f3 = Sheets()
+        Assert.Contains(f3, Function(l) l.Contains(",DT/0003,"))
+        Assert.DoesNotContain(f3, Function(l) l.Contains(",DT/0005,"))
     End Sub
 
     <Fact>

@@ -152,6 +152,13 @@ Public Class Gstr1Tests
         Assert.Contains("04-Dec-2026,SV/2627/0102,KARNATAKA PHARMA TRADERS,29BADGSTIN,30039090,7840,2000,0,0,0,0,12,240", sheets)
         Assert.Contains("27AAPFS1234K1ZW,SHREE GANESH MEDICALS,Credit,CN/2627/0001,11-12-2026,1120,Change in POS,B2B,SV/2627/0091", sheets)
         Assert.Contains("Altercode,Customer Name,State Code,GSTIN,Invoice,Date,Amount,Reason" & vbLf & "C101,SHREE GANESH MEDICALS,27,27AAPFS1234K1ZW,SV/2627/0101,02/12/2026,11200," & vbLf & "C102,KARNATAKA PHARMA TRADERS,29,29BADGSTIN,SV/2627/0102,04/12/2026,7840,customergstin is not a valid GSTIN", sheets.Replace(vbCrLf, vbLf))
+        ' A list of one invoice goes to Excel too.
+        Exec("update SP1GstSumm set IDResult = 'P' where GSTvno <> 'SV/2627/0104'")
+        OnGstr1(Sub(f)
+                    f.rdB2C.Checked = True
+                    f.btnCreateExcel.PerformClick()
+                End Sub)
+        Assert.Contains(",SV/2627/0104,", ExcelText())
     End Sub
 
     <Fact>

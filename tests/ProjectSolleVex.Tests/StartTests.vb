@@ -11,6 +11,13 @@ Public Class StartTests
         OnUi(Sub() Assert.Equal("SOLLEVEX PHARMA DISTRIBUTORS (PUNE)  -  Fin Year : 01-04-2026  To : 31-03-2027", Forms.MainScreen.Text))
         Assert.Equal("3", Scalar("select code from master where slcd = 'HC' and altercode = '30049099' and cgst = 6"))
         Assert.Equal("6", Scalar("select count(*) from master where slcd = 'HC'"))
+        Exec("update control set branch = null")
+        OnUi(Sub()
+                 Forms.MainScreen.Close()
+                 Forms.MainScreen.Show()
+                 Assert.Equal("SOLLEVEX PHARMA DISTRIBUTORS  -  Fin Year : 01-04-2026  To : 31-03-2027", Forms.MainScreen.Text)
+             End Sub)
+        Assert.Empty(Messages)
     End Sub
 
     Private Sub Register(lPassword As String)
