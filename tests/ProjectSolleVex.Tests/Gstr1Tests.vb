@@ -1,4 +1,4 @@
-' SolleVex GSTR-1 (issue 12): the jobs of frmGSTR from MainScreen's GSTR1 menu, on the sample sales of Dec 2026.
+' SolleVex GSTR-1: the jobs of frmGSTR from MainScreen's GSTR1 menu, on the sample sales of Dec 2026.
 Public Class Gstr1Tests
     Inherits SolleVexTest
 

@@ -1,4 +1,4 @@
-' SolleVex GSTR-2 (issue 13): the jobs of frmGSTR2 from MainScreen's GSTR2 menu, on the sample purchases of Dec 2026.
+' SolleVex GSTR-2: the jobs of frmGSTR2 from MainScreen's GSTR2 menu, on the sample purchases of Dec 2026.
 Public Class Gstr2Tests
     Inherits SolleVexTest
 
