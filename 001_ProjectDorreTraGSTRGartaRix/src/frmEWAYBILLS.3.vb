@@ -84,11 +84,11 @@ Partial Public Class frmEWAYBILLS
 
     Private Sub FillINVOICE()
         Dim dt As New DataTable
-        Dim lDateCond As String
+        Dim lFilterCond As String
         Dim lCaption As String = ""
-        Dim tInvtype As String = ""
+        Dim lAddedInvCond As String = ""
         Dim strBillamt As String
-        strBillamt = "" : lDateCond = ""
+        strBillamt = "" : lFilterCond = ""
 
         Try
             ' SELECT INTO fails if the table already exists, so it is dropped first. The error is
@@ -101,26 +101,26 @@ Partial Public Class frmEWAYBILLS
             If txtRegUnreg.Text.Trim = "R" Then
                 ' Registered means a GSTIN is present and the invoice is dated on or after appdt,
                 ' or appdt is null.
-                lDateCond = lDateCond & " and (a.GSTno <> '' and (GS.vdt >= ae.appdt or appdt is null)) "
+                lFilterCond = lFilterCond & " and (a.GSTno <> '' and (GS.vdt >= ae.appdt or appdt is null)) "
             ElseIf txtRegUnreg.Text.Trim = "U" Then
                 ' Unregistered also covers a party that has a GSTIN but billed before its appdt.
-                lDateCond = lDateCond + " and (a.GSTno = '' or a.GSTno is null or (a.gstno <> '' and GS.vdt < ae.appdt)) "
+                lFilterCond = lFilterCond + " and (a.GSTno = '' or a.GSTno is null or (a.gstno <> '' and GS.vdt < ae.appdt)) "
             End If
 
             ' mGSTvno goes into each IN (...) as it stands, so it must already be a
             ' comma-separated SQL list. It is matched against invoice number, alter code and
             ' GSTIN.
             If mAddInvoice Then
-                tInvtype = " and (s1.GSTvno in (" & mGSTvno & ") or a.altercode in (" + mGSTvno & ") or a.GSTNo in (" & mGSTvno & "))"
+                lAddedInvCond = " and (s1.GSTvno in (" & mGSTvno & ") or a.altercode in (" + mGSTvno & ") or a.GSTNo in (" & mGSTvno & "))"
             End If
             ' A code of 0 means no filter on that master. Each nonzero code adds one condition.
-            If mCustCode <> 0 Then lDateCond = lDateCond & " and (ae.slcd='CL' and ae.code=" & mCustCode & " ) "
-            If mSmanCode <> 0 Then lDateCond = lDateCond & " and (ms.slcd='SM' and ms.code=" & mSmanCode & " ) "
-            If mAreaCode <> 0 Then lDateCond = lDateCond & " and (ma.slcd='AR' and ma.code=" & mAreaCode & " ) "
-            If mRootCode <> 0 Then lDateCond = lDateCond & " and (mr.slcd='RT' and mr.code=" & mRootCode & " ) "
+            If mCustCode <> 0 Then lFilterCond = lFilterCond & " and (ae.slcd='CL' and ae.code=" & mCustCode & " ) "
+            If mSmanCode <> 0 Then lFilterCond = lFilterCond & " and (ms.slcd='SM' and ms.code=" & mSmanCode & " ) "
+            If mAreaCode <> 0 Then lFilterCond = lFilterCond & " and (ma.slcd='AR' and ma.code=" & mAreaCode & " ) "
+            If mRootCode <> 0 Then lFilterCond = lFilterCond & " and (mr.slcd='RT' and mr.code=" & mRootCode & " ) "
 
             ' "B" means both, so no localcent condition is added.
-            If txtLocalCent.Text.Trim() <> "B" Then lDateCond = lDateCond + " and s1.localcent = '" & txtLocalCent.Text.Trim().Replace("'", "''") & "' "
+            If txtLocalCent.Text.Trim() <> "B" Then lFilterCond = lFilterCond + " and s1.localcent = '" & txtLocalCent.Text.Trim().Replace("'", "''") & "' "
 
             If chkAmtInvWise.Checked Then
                 ' An empty or zero amount means no minimum.
@@ -148,7 +148,7 @@ Partial Public Class frmEWAYBILLS
                 " left join Master mr with(nolock) on s1.route=mr.code and mr.slcd='RT' " & _
                 " left join eWayBillDet ew with(nolock) on s1.GSTvno=ew.DocNo " & _
                 " where ew.TrnNo is null and (GS.Vtype like 'S[0-9B]' or GS.vtype like 'Z[1-9]' or GS.vtype like 'ES' or (GS.vtype like 'BT' and GS.Lorc = 'C')) and GS.vdt between '" & _
-                    Format(dtpFrom.Value, "dd-MMM-yyyy") & "' and '" & Format(dtpTo.Value, "dd-MMM-yyyy") & "'" & tInvtype & lDateCond & strBillamt &
+                    Format(dtpFrom.Value, "dd-MMM-yyyy") & "' and '" & Format(dtpTo.Value, "dd-MMM-yyyy") & "'" & lAddedInvCond & lFilterCond & strBillamt &
                     " order by s1.vdt,s1.vno,a.name,a.altercode"
                 gda.InsertUpdateDeleteRecord(mStrsql)
 

@@ -40,32 +40,32 @@ Partial Public Class frmEWAYBILLS
         Dim mFinaljson As String = ""
 
         Dim mInvValue As String = ""
-        Dim MRN As String = ""
+        Dim lInvoiceNo As String = ""
         Dim mSelValue As String = ""
-        Dim mDocType As String = ""
+        Dim lSupplyType As String = ""
 
         Dim m As String
         Dim MaxCount As Integer
         Dim recCount1 As Integer
 
         m = ""
-        MRN = ""
+        lInvoiceNo = ""
         mInvValue = ""
         MaxCount = 500
         recCount1 = 500
-        mDocType = cmbSupplyType.SelectedValue.ToString()
+        lSupplyType = cmbSupplyType.SelectedValue.ToString()
         Application.DoEvents()
-        Dim iTagRowCount As Integer = 0
-        iTagRowCount = GridInv.RowCount
+        Dim lRowCount As Integer = 0
+        lRowCount = GridInv.RowCount
         ' With no rows there is nothing to export, so the method returns before the progress
         ' message is shown.
-        If iTagRowCount = 0 Then
+        If lRowCount = 0 Then
             Exit Sub
         End If
         ShowHideMessage(True, "Create Json data please wait !!!")
         ProgressBar1.Visible = True
         ProgressBar1.Minimum = 0
-        ProgressBar1.Maximum = iTagRowCount
+        ProgressBar1.Maximum = lRowCount
         Dim iRow As Integer = 0
 
         Dim mRefvno As String = ""
@@ -79,7 +79,7 @@ Partial Public Class frmEWAYBILLS
                 If GridInv.Item("Tag", iRow).Value = True Then
                     GridInv.Rows(iRow).DefaultCellStyle.ForeColor = Color.Green
                     GridInv.Rows(iRow).DefaultCellStyle.SelectionForeColor = Color.Green
-                    MRN = GridInv.Item("invoiceNo", iRow).Value.ToString()
+                    lInvoiceNo = GridInv.Item("invoiceNo", iRow).Value.ToString()
                 End If
 
                 If GridInv.Item("Tag", iRow).Value = True Then
@@ -99,7 +99,7 @@ Partial Public Class frmEWAYBILLS
 
                     ' Dates are passed as dd-MMM-yyyy text to match the BETWEEN literals in the
                     ' query.
-                    mUpload = EwayBillsJson(Format(dtpFrom.Value, "dd-MMM-yyyy"), Format(dtpTo.Value, "dd-MMM-yyyy"), MRN)
+                    mUpload = EwayBillsJson(Format(dtpFrom.Value, "dd-MMM-yyyy"), Format(dtpTo.Value, "dd-MMM-yyyy"), lInvoiceNo)
 
                     If mUpload = True Then
 
@@ -112,17 +112,17 @@ Partial Public Class frmEWAYBILLS
                         dtHD.Dispose()
 
 
-                        Dim mRefvno1 As String = ""
-                        Dim mRefvdt1 As String = ""
+                        Dim lDocNo As String = ""
+                        Dim lDocDate As String = ""
 
                         For J = 0 To Headobj.Count - 1
-                            mRefvno1 = Headobj.Item(J)("docNo").ToString()
-                            mRefvdt1 = Headobj.Item(J)("docDate").ToString()
+                            lDocNo = Headobj.Item(J)("docNo").ToString()
+                            lDocDate = Headobj.Item(J)("docDate").ToString()
 
                             ' Items are matched to the header by invoice number and date as text.
                             ' The offline query formats both docDate and Vdt with style 103
                             ' (dd/mm/yyyy), so the two strings compare equal.
-                            dtItem = gda.GetDataTable("select * from zzTmpOffEwayJsonItems where GSTvno ='" & SqlText(mRefvno1) & "' and Vdt='" & SqlText(mRefvdt1) & "'")
+                            dtItem = gda.GetDataTable("select * from zzTmpOffEwayJsonItems where GSTvno ='" & SqlText(lDocNo) & "' and Vdt='" & SqlText(lDocDate) & "'")
                             ' GSTvno and Vdt are only join keys. They are removed so they do not
                             ' appear in each item's JSON.
                             dtItem.Columns.Remove("GSTvno")
@@ -131,7 +131,7 @@ Partial Public Class frmEWAYBILLS
                             sJson = JsonConvert.SerializeObject(Headobj.Item(J))
                             sItemJson = JsonConvert.SerializeObject(dtItem)
 
-                            If mRefvno1 <> "" And sItemJson <> "" Then
+                            If lDocNo <> "" And sItemJson <> "" Then
                                 mFinaljson = mFinaljson + sJson
                                 ' Cuts the closing brace off the header object so the item list
                                 ' can be added inside it. For example, {"docNo":"A1"} becomes
@@ -144,12 +144,12 @@ Partial Public Class frmEWAYBILLS
                             dtItem.Dispose()
                             sJson = ""
                             sItemJson = ""
-                            mRefvno1 = ""
+                            lDocNo = ""
                         Next J
 
 
                     End If
-                    MRN = ""
+                    lInvoiceNo = ""
                     MaxCount = MaxCount + recCount1
                 End If
                 ' This runs once per grid row and the buffer is cleared after writing, so each
@@ -163,7 +163,7 @@ Partial Public Class frmEWAYBILLS
                     ' The timestamp runs to ten-thousandths of a second, which keeps file names
                     ' apart when several invoices are written in quick succession. A supply type
                     ' of "O" is named Outward and anything else Inward.
-                    System.IO.File.WriteAllText(txtFolderPath.Text & "\\" & "EWAYBILL_" & IIf(mDocType = "O", "Outward", "Inward") & "_" & Date.Now.ToString("dd-MM-yyHHmmssffff") & ".json", mFinaljson)
+                    System.IO.File.WriteAllText(txtFolderPath.Text & "\\" & "EWAYBILL_" & IIf(lSupplyType = "O", "Outward", "Inward") & "_" & Date.Now.ToString("dd-MM-yyHHmmssffff") & ".json", mFinaljson)
                     mFinaljson = ""
                 End If
             Next
@@ -171,7 +171,7 @@ Partial Public Class frmEWAYBILLS
             Dim newST As StackTrace = New StackTrace(ex, True)
             ' Colons are removed from the date because they are not allowed in Windows file names.
             ' Only the line number of the top stack frame is recorded.
-            CreateTextFile("EWAYBILL_" & mDocType & "_Errlog_" & Replace(Date.Now, ":", "") & ".txt", ex.Message + vbCrLf & " STACK " & newST.GetFrame(0).GetFileLineNumber().ToString, "ErrLog")
+            CreateTextFile("EWAYBILL_" & lSupplyType & "_Errlog_" & Replace(Date.Now, ":", "") & ".txt", ex.Message + vbCrLf & " STACK " & newST.GetFrame(0).GetFileLineNumber().ToString, "ErrLog")
         Finally
             dtHD.Dispose()
             dtHD = Nothing
@@ -293,21 +293,21 @@ Partial Public Class frmEWAYBILLS
     End Sub
 
     Sub SearchGrid()
-        ' f holds the last searched text and d the last matched row. Changing the text restarts
-        ' the search at the first row, while Find Next continues after d.
-        If f <> Trim(txtFind.Text) Then mFindNext = False
-        If mFindNext = False Then f = Trim(txtFind.Text)
-        If mFindNext = False Then d = -1 : 'find first row
-        If Trim(f) <> "" Then
-            Dim nStart As Integer = d
-            d = -1
+        ' mFindText holds the last searched text and mFoundRow the last matched row. Changing the text restarts
+        ' the search at the first row, while Find Next continues after mFoundRow.
+        If mFindText <> Trim(txtFind.Text) Then mFindNext = False
+        If mFindNext = False Then mFindText = Trim(txtFind.Text)
+        If mFindNext = False Then mFoundRow = -1 : 'find first row
+        If Trim(mFindText) <> "" Then
+            Dim nStart As Integer = mFoundRow
+            mFoundRow = -1
             For k = nStart + 1 To GridInv.Rows.Count - 1
                 If IsDBNull(GridInv.Item("invoiceNo", k).Value) Then Exit For
                 ' A row matches if the text occurs anywhere in the joined fields, or if the text
                 ' is a nonzero number equal to the invoice value. A search for "0" or other
                 ' non-numeric text therefore never matches on value.
-                If (InStr(GridInv.Item("altercode", k).Value + " " + GridInv.Item("customerName", k).Value + " " + GridInv.Item("customerGSTIN", k).Value + " " + GridInv.Item("invoiceNo", k).Value + " " + GridInv.Item("statecode", k).Value + " ", f) <> 0) Or IIf(Val(f) = 0, False, Val(GridInv.Item("invoiceValue", k).Value) = Val(f)) Then
-                    d = k
+                If (InStr(GridInv.Item("altercode", k).Value + " " + GridInv.Item("customerName", k).Value + " " + GridInv.Item("customerGSTIN", k).Value + " " + GridInv.Item("invoiceNo", k).Value + " " + GridInv.Item("statecode", k).Value + " ", mFindText) <> 0) Or IIf(Val(mFindText) = 0, False, Val(GridInv.Item("invoiceValue", k).Value) = Val(mFindText)) Then
+                    mFoundRow = k
                     mFindNext = True
                     Exit For
                 End If
@@ -315,24 +315,24 @@ Partial Public Class frmEWAYBILLS
         End If
 
         gbFind.Visible = False
-        ' d is -1 when nothing matched after the last hit, and in that case the next search starts
+        ' mFoundRow is -1 when nothing matched after the last hit, and in that case the next search starts
         ' from the top again.
-        If d = -1 Then
+        If mFoundRow = -1 Then
             MsgBox(" Not Found", MsgBoxStyle.Information)
             GridInv.Focus()
             mFindNext = False
         Else
-            GridInv.CurrentCell = GridInv.Item(0, d)
+            GridInv.CurrentCell = GridInv.Item(0, mFoundRow)
             GridInv.Focus()
             ' For matches below row 13, the cell five rows up is selected first, which changes
             ' which rows the grid scrolls into view. The final selection is then placed on column
             ' 1 of the match.
-            If d > 13 Then
-                GridInv.CurrentCell = GridInv.Item(0, d - 5)
+            If mFoundRow > 13 Then
+                GridInv.CurrentCell = GridInv.Item(0, mFoundRow - 5)
             Else
-                GridInv.CurrentCell = GridInv.Item(0, d)
+                GridInv.CurrentCell = GridInv.Item(0, mFoundRow)
             End If
-            GridInv.CurrentCell = GridInv.Item(1, d)
+            GridInv.CurrentCell = GridInv.Item(1, mFoundRow)
             GridInv.Focus()
 
 

@@ -9,8 +9,8 @@ Imports System.Text.RegularExpressions
 Partial Public Class frmEWAYBILLS
     Inherits System.Windows.Forms.Form
 
-    Private d As Integer
-    Private f As String
+    Private mFoundRow As Integer
+    Private mFindText As String
 
     Private Sub cmbHSN_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles cmbHSN.KeyDown
         If e.KeyCode = Keys.Enter Then

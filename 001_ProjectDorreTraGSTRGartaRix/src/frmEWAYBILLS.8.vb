@@ -21,7 +21,7 @@ Partial Public Class frmEWAYBILLS
         Dim cnt As Long
         Dim xlSht
 
-        Dim rngtxt
+        Dim lLastCol
 
         Dim Head(6) As String
         Head(0) = "Altercode"
@@ -43,7 +43,7 @@ Partial Public Class frmEWAYBILLS
             xlwb = xlapp.Workbooks.Add
             xlSht = xlapp.Sheets(1)
 
-            rngtxt = "G"
+            lLastCol = "G"
 
             cnt = 0
 
@@ -69,34 +69,34 @@ Partial Public Class frmEWAYBILLS
             ' With no rows the sheet stays blank, but Excel is still shown.
             If cnt > 0 Then
 
-                xlSht.range("A1:" & rngtxt & "1").merge()
-                xlSht.range("A2:" & rngtxt & "2").merge()
+                xlSht.range("A1:" & lLastCol & "1").merge()
+                xlSht.range("A2:" & lLastCol & "2").merge()
 
                 ' -4108 is Excel's xlCenter value.
-                xlSht.range("A1:" & rngtxt & "1").HorizontalAlignment = -4108
-                xlSht.range("A1:" & rngtxt & "1").Font.ColorIndex = 9
-                xlSht.range("A1:" & rngtxt & "1").Font.Size = 12
-                xlSht.range("A1:" & rngtxt & "1").Value = rptStr & " INVOICES"
-                xlSht.range("A1:" & rngtxt & "1").Font.Bold = True
-                xlSht.range("A1:" & rngtxt & "1").Font.Underline = True
-                xlSht.range("A2:" & rngtxt & "2").Value = "From : " & dtpFrom.Value & "  To :" & dtpTo.Value
-                xlSht.range("A2:" & rngtxt & "2").Font.Bold = True
-                xlSht.range("A2:" & rngtxt & "2").Font.Underline = True
+                xlSht.range("A1:" & lLastCol & "1").HorizontalAlignment = -4108
+                xlSht.range("A1:" & lLastCol & "1").Font.ColorIndex = 9
+                xlSht.range("A1:" & lLastCol & "1").Font.Size = 12
+                xlSht.range("A1:" & lLastCol & "1").Value = rptStr & " INVOICES"
+                xlSht.range("A1:" & lLastCol & "1").Font.Bold = True
+                xlSht.range("A1:" & lLastCol & "1").Font.Underline = True
+                xlSht.range("A2:" & lLastCol & "2").Value = "From : " & dtpFrom.Value & "  To :" & dtpTo.Value
+                xlSht.range("A2:" & lLastCol & "2").Font.Bold = True
+                xlSht.range("A2:" & lLastCol & "2").Font.Underline = True
 
-                xlSht.range("A4:" & rngtxt & "4").Value = Head
+                xlSht.range("A4:" & lLastCol & "4").Value = Head
 
                 ' One array assignment writes the whole block; with cnt = 3 it fills A5:H8 from
                 ' the first rows of exlArr.
                 xlSht.range("A5").Resize(cnt + 1, 8).Value = exlArr
 
-                xlSht.range("A1:" & rngtxt & cnt + 4).Font.Name = "Rockwell"
+                xlSht.range("A1:" & lLastCol & cnt + 4).Font.Name = "Rockwell"
 
-                xlSht.range("A4:" & rngtxt & "4").Interior.Colorindex = 34
-                xlSht.range("A4:" & rngtxt & "4").Font.Color = 1
-                xlSht.range("A4:" & rngtxt & "4").Font.Bold = True
-                xlSht.range("A4:" & rngtxt & "4").Font.Size = 11
+                xlSht.range("A4:" & lLastCol & "4").Interior.Colorindex = 34
+                xlSht.range("A4:" & lLastCol & "4").Font.Color = 1
+                xlSht.range("A4:" & lLastCol & "4").Font.Bold = True
+                xlSht.range("A4:" & lLastCol & "4").Font.Size = 11
 
-                xlSht.Range("A:" & rngtxt).entirecolumn.autofit()
+                xlSht.Range("A:" & lLastCol).entirecolumn.autofit()
 
             End If
 

@@ -7,8 +7,8 @@ Partial Public Class frmGSTR
         Dim ExcelArray(200000, 8) As Object
 
 
-        Dim exWB, x As Object
-        Dim lastcell As Object
+        Dim exWB, xlapp As Object
+        Dim lLastCol As Object
         Dim xlRW As String = ""
         Dim xlFCName As String = ""
         Dim lsfilename As String = ""
@@ -19,20 +19,19 @@ Partial Public Class frmGSTR
         Dim dt1 As New DataTable
         Dim numRows As Long
         Dim xlWSH As Object
-        Dim wsArray As Object
         Dim rowNo As Integer
         Dim Columnheader() As String = {"Altercode", "Customer Name", "State Code", "GSTIN", "Invoice", "Date", "Amount", "Reason"}
         Try
             ' Get Excel Application object.
-            x = CreateObject("Excel.Application")
+            xlapp = CreateObject("Excel.Application")
 
 
-            exWB = x.Workbooks.Add
+            exWB = xlapp.Workbooks.Add
 
 
-            xlWSH = x.Sheets(1)
+            xlWSH = xlapp.Sheets(1)
 
-            lastcell = "H"
+            lLastCol = "H"
             numRows = 0 'Initialize our row counter
             For rowNo = 0 To grid_SaleInvoice.RowCount - 1
 
@@ -61,41 +60,40 @@ Partial Public Class frmGSTR
             If numRows > 0 Then
 
 
-                wsArray = xlWSH
 
-                With wsArray
-                    .range("A1:" & lastcell & "1").Value = Columnheader
+                With xlWSH
+                    .range("A1:" & lLastCol & "1").Value = Columnheader
                     ' Only the top-left block of the array is written. For example, 3 invoices
                     ' fill A2:H5.
                     .range("A2").Resize(numRows + 1, 8).Value = ExcelArray
 
                     'Format the field names
-                    .range("A1:" & lastcell & numRows + 1).Font.Name = "Rockwell"
-                    .Range("A1:" & lastcell & "1").Interior.Colorindex = 34
-                    .Range("A1:" & lastcell & "1").Font.Color = 1
-                    .Range("A1:" & lastcell & "1").Font.Bold = True
-                    .Range("A1:" & lastcell & "1").Font.Size = 11
-                    .Range("A:" & lastcell).entirecolumn.autofit
+                    .range("A1:" & lLastCol & numRows + 1).Font.Name = "Rockwell"
+                    .Range("A1:" & lLastCol & "1").Interior.Colorindex = 34
+                    .Range("A1:" & lLastCol & "1").Font.Color = 1
+                    .Range("A1:" & lLastCol & "1").Font.Bold = True
+                    .Range("A1:" & lLastCol & "1").Font.Size = 11
+                    .Range("A:" & lLastCol).entirecolumn.autofit
                 End With
             End If
 
 
             ' Excel is shown even when no rows were exported.
-            x.visible = True
+            xlapp.visible = True
 
 
             ' Release COM objects.
             exWB = Nothing
 
-            x = Nothing
+            xlapp = Nothing
 
         Catch ex As Exception
 
 
             CreateTextFile("GSTR1Excel.txt", ex.Message, "ErrLog")
-            If x IsNot Nothing Then
-                x.DisplayAlerts = False
-                x.Quit()
+            If xlapp IsNot Nothing Then
+                xlapp.DisplayAlerts = False
+                xlapp.Quit()
             End If
             MsgBox(ex.Message)
 

@@ -20,7 +20,7 @@ Partial Public Class frmGSTR
         Dim XcelWrkBk, XcelWrkSht As Object
         Dim vdt, vno, vname, amt, taxable, cgst, sgst, igst, StateCode, rc, ecom As String
         Dim var1, cnt As Long
-        Dim trnstype As Object
+        Dim lLastCol As Object
         Dim header As String()
         header = New String(8) {}
         header(0) = "Date"
@@ -40,7 +40,7 @@ Partial Public Class frmGSTR
             XcelWrkBk = XcelApp.Workbooks.Add
             XcelWrkSht = XcelApp.Sheets(1)
 
-            trnstype = "I"
+            lLastCol = "I"
             var1 = 0
 
             If rdB2C.Checked = True Then
@@ -114,30 +114,30 @@ Partial Public Class frmGSTR
             ' With no rows the sheet stays blank, but Excel is still shown.
             If var1 > 0 Then
                 With XcelWrkSht
-                .Range("A1:" & trnstype & "1").merge()
-                .Range("A2:" & trnstype & "2").merge()
+                .Range("A1:" & lLastCol & "1").merge()
+                .Range("A2:" & lLastCol & "2").merge()
 
-                    .Range("A1:" & trnstype & "1").HorizontalAlignment = -4108 ' alignment of cell (center)
-                    .Range("A1:" & trnstype & "1").Font.ColorIndex = 9
-                    .Range("A1:" & trnstype & "1").Font.Size = 12
-                    .Range("A1:" & trnstype & "1").Value = viewTyp & " INVOICES"
-                    .Range("A1:" & trnstype & "1").Font.Bold = True
-                    .Range("A1:" & trnstype & "1").Font.Underline = True
-                    .Range("A2:" & trnstype & "2").Value = "From : " & dtpFrom.Value & "  To :" & dtpTo.Value
-                    .Range("A2:" & trnstype & "2").Font.Bold = True
-                    .Range("A2:" & trnstype & "2").Font.Underline = True
+                    .Range("A1:" & lLastCol & "1").HorizontalAlignment = -4108 ' alignment of cell (center)
+                    .Range("A1:" & lLastCol & "1").Font.ColorIndex = 9
+                    .Range("A1:" & lLastCol & "1").Font.Size = 12
+                    .Range("A1:" & lLastCol & "1").Value = viewTyp & " INVOICES"
+                    .Range("A1:" & lLastCol & "1").Font.Bold = True
+                    .Range("A1:" & lLastCol & "1").Font.Underline = True
+                    .Range("A2:" & lLastCol & "2").Value = "From : " & dtpFrom.Value & "  To :" & dtpTo.Value
+                    .Range("A2:" & lLastCol & "2").Font.Bold = True
+                    .Range("A2:" & lLastCol & "2").Font.Underline = True
 
-                    .Range("A4:" & trnstype & "4").Value = header
+                    .Range("A4:" & lLastCol & "4").Value = header
                     ' Data starts at row 5 under the header in row 4. Only var1 + 1 rows and 9
                     ' columns are copied, and array row var1 is still empty.
                     .Range("A5").Resize(var1 + 1, 9).Value = Data2 ' resize(no. of rows, no. of col)
-                    .Range("A1:" & trnstype & var1 + 4).Font.Name = "Rockwell"  'global font
-                    .Range("A4:" & trnstype & "4").Interior.Colorindex = 34
-                    .Range("A4:" & trnstype & "4").Font.Color = 1
-                    .Range("A4:" & trnstype & "4").Font.Bold = True
-                    .Range("A4:" & trnstype & "4").Font.Size = 11
+                    .Range("A1:" & lLastCol & var1 + 4).Font.Name = "Rockwell"  'global font
+                    .Range("A4:" & lLastCol & "4").Interior.Colorindex = 34
+                    .Range("A4:" & lLastCol & "4").Font.Color = 1
+                    .Range("A4:" & lLastCol & "4").Font.Bold = True
+                    .Range("A4:" & lLastCol & "4").Font.Size = 11
 
-                    .Range("A:" & trnstype).entirecolumn.autofit()
+                    .Range("A:" & lLastCol).entirecolumn.autofit()
 
                 End With
 

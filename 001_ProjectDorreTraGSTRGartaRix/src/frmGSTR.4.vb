@@ -15,9 +15,9 @@ Partial Public Class frmGSTR
         Dim xlapp, xlsBook, xlsSheet As Object
         Dim st As String
         Dim hdr() As String
-        Dim ss3, ss4, ss5 As String
-        Dim nEndRow As Object
-        ss3 = ""
+        Dim lGstinFilter, ss4, ss5 As String
+        Dim lLastCol As Object
+        lGstinFilter = ""
         ss4 = ""
         ss5 = ""
         st = ""
@@ -36,20 +36,20 @@ Partial Public Class frmGSTR
             xlsSheet = xlapp.Sheets(1)
 
             ' Column M is the 13th column, matching the 13 headers and g columns 0 to 12.
-            nEndRow = "M"
+            lLastCol = "M"
             cnt = 0
             If rdB2C.Checked = True Then
                 mTitle = "B2C"
                 ' A party with a GSTIN still counts as B2C for invoices dated before its acmextra
                 ' appdt. A null appdt fails the comparison here but passes the B2B test, so each
                 ' invoice falls into only one of the two views.
-                ss3 = " (a.GSTno = '' or a.GSTno is null or (a.gstno <> '' and GS.vdt < ae.appdt)) and "
+                lGstinFilter = " (a.GSTno = '' or a.GSTno is null or (a.gstno <> '' and GS.vdt < ae.appdt)) and "
             ElseIf rdB2B.Checked = True Then
                 mTitle = "B2B"
-                ss3 = " (a.GSTno <> '' and (GS.vdt >= ae.appdt or appdt is null)) and "
+                lGstinFilter = " (a.GSTno <> '' and (GS.vdt >= ae.appdt or appdt is null)) and "
             End If
-            ' For the CDN and export views, ss3 is ignored because only the default query uses it.
-            ' If neither B2C nor B2B is checked, ss3 stays empty and the default query has no
+            ' For the CDN and export views, lGstinFilter is ignored because only the default query uses it.
+            ' If neither B2C nor B2B is checked, lGstinFilter stays empty and the default query has no
             ' GSTIN filter.
             If rdCdnView.Checked = True Then
                 mTitle = "CDN"
@@ -78,7 +78,7 @@ Partial Public Class frmGSTR
                         "inner join Salepurchase1 s1 with (nolock) on (s1.Vdt = GS.Vdt and S1.vtyp = GS.Vtype and S1.Vno = GS.vno) " & _
                         "inner join Acm a with (nolock) on case when (s1.Trfac is null or s1.TrfAc = '' or left(s1.TrfAc,1) = '#' or s1.localcent = 'C') then Convert(nvarchar(10),s1.acno) else s1.TrfAc end = Convert(nvarchar(10),a.code) and case when s1.trfac ='' or s1.TrfAc is null or LEFT(s1.trfac,1)='#' " & _
                         " or s1.localcent = 'C' then s1.slcd else a.slcd end  = a.slcd " & _
-                        "left join acmextra ae with (nolock) on s1.acno=ae.code where" & ss3 & " s1.GSTvno <> '' and (s1.status is null or s1.status <> 'C') and (GS.Vtype like 'S[0-9B]' or GS.vtype like 'Z[1-9]' or GS.vtype like 'ES' or (GS.vtype like 'BT' and GS.Lorc = 'C')) and GS.vdt between '" & _
+                        "left join acmextra ae with (nolock) on s1.acno=ae.code where" & lGstinFilter & " s1.GSTvno <> '' and (s1.status is null or s1.status <> 'C') and (GS.Vtype like 'S[0-9B]' or GS.vtype like 'Z[1-9]' or GS.vtype like 'ES' or (GS.vtype like 'BT' and GS.Lorc = 'C')) and GS.vdt between '" & _
                         Format(dtpFrom.Value, "dd-MMM-yyyy") & "' and '" & Format(dtpTo.Value, "dd-MMM-yyyy") & "' order by s1.vdt,s1.gstvno,a.name"
             End If
             rsTmp = gda.GetRecords(Query)
@@ -104,27 +104,27 @@ Partial Public Class frmGSTR
             ' With no rows, an empty workbook is still shown.
             If cnt > 0 Then
                 With xlsSheet
-                    .Range("A1:" & nEndRow & "1").merge()
-                    .Range("A2:" & nEndRow & "2").merge()
-                    .Range("A1:" & nEndRow & "1").HorizontalAlignment = -4108
-                    .Range("A1:" & nEndRow & "1").Font.ColorIndex = 9
-                    .Range("A1:" & nEndRow & "1").Font.Size = 12
-                    .Range("A1:" & nEndRow & "1").Value = mTitle + " INVOICES"
-                    .Range("A1:" & nEndRow & "1").Font.Bold = True
-                    .Range("A1:" & nEndRow & "1").Font.Underline = True
-                    .Range("A2:" & nEndRow & "2").Value = "From : " & dtpFrom.Value & "  To :" & dtpTo.Value
-                    .Range("A2:" & nEndRow & "2").Font.Bold = True
-                    .Range("A2:" & nEndRow & "2").Font.Underline = True
-                    .Range("A4:" & nEndRow & "4").Value = hdr
+                    .Range("A1:" & lLastCol & "1").merge()
+                    .Range("A2:" & lLastCol & "2").merge()
+                    .Range("A1:" & lLastCol & "1").HorizontalAlignment = -4108
+                    .Range("A1:" & lLastCol & "1").Font.ColorIndex = 9
+                    .Range("A1:" & lLastCol & "1").Font.Size = 12
+                    .Range("A1:" & lLastCol & "1").Value = mTitle + " INVOICES"
+                    .Range("A1:" & lLastCol & "1").Font.Bold = True
+                    .Range("A1:" & lLastCol & "1").Font.Underline = True
+                    .Range("A2:" & lLastCol & "2").Value = "From : " & dtpFrom.Value & "  To :" & dtpTo.Value
+                    .Range("A2:" & lLastCol & "2").Font.Bold = True
+                    .Range("A2:" & lLastCol & "2").Font.Underline = True
+                    .Range("A4:" & lLastCol & "4").Value = hdr
                     ' The data starts under the row 4 headers. It covers cnt + 1 rows, so one
                     ' blank row of g follows the last record.
                     .Range("A5").Resize(cnt + 1, 13).Value = g
-                    .Range("A1:" & nEndRow & cnt + 4).Font.Name = "Rockwell"
-                    .Range("A4:" & nEndRow & "4").Interior.Colorindex = 34
-                    .Range("A4:" & nEndRow & "4").Font.Color = 1
-                    .Range("A4:" & nEndRow & "4").Font.Bold = True
-                    .Range("A4:" & nEndRow & "4").Font.Size = 11
-                    .Range("A:" & nEndRow).entirecolumn.autofit
+                    .Range("A1:" & lLastCol & cnt + 4).Font.Name = "Rockwell"
+                    .Range("A4:" & lLastCol & "4").Interior.Colorindex = 34
+                    .Range("A4:" & lLastCol & "4").Font.Color = 1
+                    .Range("A4:" & lLastCol & "4").Font.Bold = True
+                    .Range("A4:" & lLastCol & "4").Font.Size = 11
+                    .Range("A:" & lLastCol).entirecolumn.autofit
                 End With
             End If
             ' Excel is left open for the user. Clearing the variables releases the references but
@@ -168,34 +168,34 @@ Partial Public Class frmGSTR
         SearchGrid()
     End Sub
 
-    Private gFound As Integer
-    Private gFindString As String
+    Private mFoundRow As Integer
+    Private mFindText As String
     ''' <summary>
-    ''' The search steps through the rows after gFound. Changing the search text starts again from
+    ''' The search steps through the rows after mFoundRow. Changing the search text starts again from
     ''' row 0.
     ''' </summary>
     Public Sub SearchGrid()
         Dim i As Integer
         Dim nStart As Integer
         Dim found As Boolean
-        If gFindString <> Trim(txtFind.Text) Then mFindNext = False
-        If Not mFindNext Then gFindString = Trim(txtFind.Text)
-        If Not mFindNext Then gFound = -1
-        If Trim(gFindString) <> "" Then
-            nStart = gFound
-            gFound = -1
+        If mFindText <> Trim(txtFind.Text) Then mFindNext = False
+        If Not mFindNext Then mFindText = Trim(txtFind.Text)
+        If Not mFindNext Then mFoundRow = -1
+        If Trim(mFindText) <> "" Then
+            nStart = mFoundRow
+            mFoundRow = -1
             For i = nStart + 1 To GridInvoice.Rows.Count - 1
                 ' The blank rows that pad the list end the search.
                 If IsDBNull(GridInvoice.Item("invoiceNo", i).Value) Then Exit For
                 ' A numeric search also matches rows whose invoiceValue equals that number. Text
                 ' that evaluates to 0 is matched only as text.
-                found = InStr(GridInvoice.Item("altercode", i).Value + " " + GridInvoice.Item("customerName", i).Value + " " + GridInvoice.Item("invoiceNo", i).Value + " " + GridInvoice.Item("Status", i).Value + " " + GridInvoice.Item("customerGSTIN", i).Value + " " + GridInvoice.Item("invoiceDate", i).Value, gFindString) <> 0 _
-                Or IIf(Val(gFindString) = 0, False, (Val(GridInvoice.Item("invoiceValue", i).Value) = Val(gFindString)))
+                found = InStr(GridInvoice.Item("altercode", i).Value + " " + GridInvoice.Item("customerName", i).Value + " " + GridInvoice.Item("invoiceNo", i).Value + " " + GridInvoice.Item("Status", i).Value + " " + GridInvoice.Item("customerGSTIN", i).Value + " " + GridInvoice.Item("invoiceDate", i).Value, mFindText) <> 0 _
+                Or IIf(Val(mFindText) = 0, False, (Val(GridInvoice.Item("invoiceValue", i).Value) = Val(mFindText)))
 
                 If found Then
-                    gFound = i
+                    mFoundRow = i
                     mFindNext = True
-                    ' The search stops at the first match and keeps gFound, so Find Next resumes
+                    ' The search stops at the first match and keeps mFoundRow, so Find Next resumes
                     ' from the following row.
                     GoTo l99:
                 End If
@@ -203,21 +203,21 @@ Partial Public Class frmGSTR
 l99:
         End If
         gbFind.Visible = False
-        If gFound = -1 Then
+        If mFoundRow = -1 Then
             MsgBox(" Not Found", MsgBoxStyle.Information)
             GridInvoice.Focus()
             mFindNext = False
         Else
-            GridInvoice.CurrentCell = GridInvoice.Item(0, gFound)
+            GridInvoice.CurrentCell = GridInvoice.Item(0, mFoundRow)
             GridInvoice.Focus()
             ' For rows past 13, the row five above is selected first so the grid scrolls the match
             ' into view with context above it. The selection then moves to column 1 of the match.
-            If gFound > 13 Then
-                GridInvoice.CurrentCell = GridInvoice.Item(0, gFound - 5)
+            If mFoundRow > 13 Then
+                GridInvoice.CurrentCell = GridInvoice.Item(0, mFoundRow - 5)
             Else
-                GridInvoice.CurrentCell = GridInvoice.Item(0, gFound)
+                GridInvoice.CurrentCell = GridInvoice.Item(0, mFoundRow)
             End If
-            GridInvoice.CurrentCell = GridInvoice.Item(1, gFound)
+            GridInvoice.CurrentCell = GridInvoice.Item(1, mFoundRow)
             FillDetails()
             GridInvoice.Focus()
         End If

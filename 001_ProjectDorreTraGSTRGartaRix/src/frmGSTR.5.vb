@@ -71,19 +71,19 @@ Partial Public Class frmGSTR
         Dim mStrRequest As String = ""
         Dim jsons As String = ""
         Dim url As String = ""
-        Dim grid_failed As String
+        Dim lStatusType As String
 
         Try
-            grid_failed = "valid"
+            lStatusType = "valid"
             If lFlag = "INVOICE" Then
                 mStrRequest = "{""invclist"":[""" + lvno + """]}"
-                url = mUrl_SaleDelete + "?transid=" & lTransId & "&=&type=" + grid_failed
+                url = mUrl_SaleDelete + "?transid=" & lTransId & "&=&type=" + lStatusType
             ElseIf lFlag = "CDN" Then
                 mStrRequest = "{""cdnlist"":[""" + lvno + """]}"
-                url = mUrl_CdnDelete + "?transid=" & lTransId & "&=&type=" + grid_failed
+                url = mUrl_CdnDelete + "?transid=" & lTransId & "&=&type=" + lStatusType
             ElseIf lFlag = "EXPORT" Then
                 mStrRequest = "{""invclist"":[""" + lvno + """]}"
-                url = mUrl_ExportDelete + "?transid=" & lTransId & "&=&type=" + grid_failed
+                url = mUrl_ExportDelete + "?transid=" & lTransId & "&=&type=" + lStatusType
             End If
 
             mStrResponse = methodRequest(url, mStrRequest, "POST", "")
@@ -165,21 +165,21 @@ Partial Public Class frmGSTR
         If Me.chkTagAll.Checked = True Then
             ' Tagging stops at the first blank row, but untagging clears every row, including
             ' padding.
-            For Each dt As DataGridViewRow In Me.grid_SaleInvoice.Rows
-                If IsDBNull(Me.grid_SaleInvoice.Item("invoiceNo", dt.Index).Value) = True Then
+            For Each lRow As DataGridViewRow In Me.grid_SaleInvoice.Rows
+                If IsDBNull(Me.grid_SaleInvoice.Item("invoiceNo", lRow.Index).Value) = True Then
                     Exit For
                 End If
-                DirectCast(dt.Cells("Tag"), DataGridViewCheckBoxCell).Value = True
+                DirectCast(lRow.Cells("Tag"), DataGridViewCheckBoxCell).Value = True
             Next
         Else
-            For Each dt As DataGridViewRow In Me.grid_SaleInvoice.Rows
-                DirectCast(dt.Cells("Tag"), DataGridViewCheckBoxCell).Value = False
+            For Each lRow As DataGridViewRow In Me.grid_SaleInvoice.Rows
+                DirectCast(lRow.Cells("Tag"), DataGridViewCheckBoxCell).Value = False
             Next
         End If
     End Sub
 
     Private Sub btnInvoiceUpload_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnInvoiceUpload.Click
-        Dim lRowCnt As Integer = 0
+        Dim lRow As Integer = 0
         Dim lRowCheckCnt As Integer = 0
         Dim lTagChecked As Boolean = False
         ' Requires a current row. Nothing happens when the current row is a blank padding row.
@@ -187,11 +187,11 @@ Partial Public Class frmGSTR
         btnInvoiceUpload.Cursor = System.Windows.Forms.Cursors.WaitCursor
         ' This loop only checks that at least one row is tagged and exits on the first one. This
         ' loop stops on a null vno rather than a null invoiceNo.
-        For lRowCnt = 0 To Me.grid_SaleInvoice.RowCount - 1
-            If IsDBNull(Me.grid_SaleInvoice.Item("Vno", lRowCnt).Value) = True Then
+        For lRow = 0 To Me.grid_SaleInvoice.RowCount - 1
+            If IsDBNull(Me.grid_SaleInvoice.Item("Vno", lRow).Value) = True Then
                 Exit For
             End If
-            If Me.grid_SaleInvoice.Item("Tag", lRowCnt).Value = True Then
+            If Me.grid_SaleInvoice.Item("Tag", lRow).Value = True Then
                 lRowCheckCnt = lRowCheckCnt + 1
                 lTagChecked = True
                 Exit For

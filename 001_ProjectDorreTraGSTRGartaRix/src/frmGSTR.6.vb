@@ -432,18 +432,18 @@ Partial Public Class frmGSTR
     End Sub
 
     Private Sub FillExport()
-        Dim lAmended As String = ""
+        Dim lStatusCond As String = ""
 
         DropIfThere("drop table zzTmpUploadGSTR1")
 
         Try
             If chkShowExpAmend.Checked = True Then
-                lAmended = " and sp1.IdResult = 'A' "
+                lStatusCond = " and sp1.IdResult = 'A' "
             ElseIf chkShowAllExp.Checked = False And mAddInvoice = False And rdExportView.Checked = True Then
-                lAmended = " and (sp1.IdResult = '' or sp1.IdResult = 'F')"
+                lStatusCond = " and (sp1.IdResult = '' or sp1.IdResult = 'F')"
             End If
             If mAddInvoice = True Then
-                lAmended = lAmended & AddedInvoices()
+                lStatusCond = lStatusCond & AddedInvoices()
             End If
 
             RunSql("select s.vdt,s.vtyp,s.vno,isnull(a.altercode,'') as Altercode,case when s.acno = -1 then s.Narr1 else a.Name end as PartyName,a.statecode,a.GSTNo," & _
@@ -454,7 +454,7 @@ Partial Public Class frmGSTR
                 "from Salepurchase1 s inner join Sp1Gst sg on s.vdt=sg.vdt and s.vtyp=sg.vtype and s.vno=sg.vno " & _
                 "inner join Sp1GstSumm sp1 on s.vdt=sp1.vdt and s.vtyp=sp1.vtype and s.vno=sp1.vno " & _
                 "inner join Acm a on s.acno=a.code and s.slcd = a.slcd left join acmextra ae on a.code=ae.code and a.slcd=ae.slcd " & _
-                "where s.vdt >= @p3 and s.vdt <= @p4 and (s.status is null or s.status <> 'C') and s.vtyp in ('SE') and sp1.rcm = 'N'" & lAmended,
+                "where s.vdt >= @p3 and s.vdt <= @p4 and (s.status is null or s.status <> 'C') and s.vtyp in ('SE') and sp1.rcm = 'N'" & lStatusCond,
                 gGSTNo & "", gBranch & "", CInt(cmbHSN.Text), dtpFrom.Value.Date, dtpTo.Value.Date)
         Catch ex As Exception
             CreateTextFile("FillExport_Errlog.txt", ex.Message, "ErrLog")

@@ -60,19 +60,19 @@ Partial Public Class frmGSTR
     ''' Shows the HSN lines of the status grid's current invoice.
     ''' </summary>
     Private Sub FillInvalidSaleInvSummary()
-        Dim lInvoiceNo As Int32 = 0
+        Dim lVno As Int32 = 0
         Dim lVType As String = ""
         Dim lDate As Date = #1/1/2000#
         Dim lTAB As DataTable
         Try
             If Not IsDBNull(grid_SaleInvoice.Item("Vno", grid_SaleInvoice.CurrentRow.Index).Value) Then
-                lInvoiceNo = grid_SaleInvoice.Item("Vno", grid_SaleInvoice.CurrentRow.Index).Value
+                lVno = grid_SaleInvoice.Item("Vno", grid_SaleInvoice.CurrentRow.Index).Value
                 lVType = grid_SaleInvoice.Item("Vtype", grid_SaleInvoice.CurrentRow.Index).Value
                 lDate = CDate(grid_SaleInvoice.Item("invoiceDate", grid_SaleInvoice.CurrentRow.Index).Value)
             End If
             lTAB = RunSql("select G.HSNCode as hsnsac,G.GSTOn as taxablevalue,G.IGSTPer as igstRate,G.IGSTAmt as igstAmount,G.CGSTPer as cgstRate,G.CGSTAmt as cgstAmount," & _
                 "G.SGSTPer as sgstRate,G.SGSTAmt as sgstAmount,G.TotQty as quantity,G.GSTCessPer as cessRate,G.GSTCessAmt as cessAmount " & _
-                "from SP1Gst G where G.vno=@p0 and G.vtype=@p1 and G.vdt=@p2", lInvoiceNo, lVType, lDate)
+                "from SP1Gst G where G.vno=@p0 and G.vtype=@p1 and G.vdt=@p2", lVno, lVType, lDate)
             If lTAB.Rows.Count < 5 Then
                 For i As Integer = lTAB.Rows.Count To 5
                     lTAB.Rows.Add(lTAB.NewRow())

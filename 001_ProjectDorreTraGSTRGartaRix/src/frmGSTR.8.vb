@@ -7,7 +7,7 @@ Partial Public Class frmGSTR
     ''' </summary>
     Private Sub ExcelB2BorB2C()
         Dim rsExcel As SqlClient.SqlDataReader
-        Dim slvSheet As Object
+        Dim xlapp As Object
         Dim dims(200000, 39) As Object
         Dim wb, wssheet As Object
         Dim cCol As Object
@@ -21,9 +21,9 @@ Partial Public Class frmGSTR
                 "CGST rate", "CGST amount", "SGST rate", "SGST amount", "UTGST rate", "UTGST amount", "Cess amount", "Indicate if the invoice is cancelled",
                 "Company GSTIN", "Branch Code", "Difference Percentage", "Transaction No", "Transaction Date", "Bussiness Name"}
 
-            slvSheet = CreateObject("Excel.Application")
-            wb = slvSheet.Workbooks.Add
-            wssheet = slvSheet.Sheets(1)
+            xlapp = CreateObject("Excel.Application")
+            wb = xlapp.Workbooks.Add
+            wssheet = xlapp.Sheets(1)
 
             cCol = "AL"
             nId = 0
@@ -69,15 +69,15 @@ Partial Public Class frmGSTR
             rsExcel.Close()
 
             WriteSheet(wssheet, headers, dims, nId, cCol, 38)
-            slvSheet.visible = True
+            xlapp.visible = True
             wb = Nothing
-            slvSheet = Nothing
+            xlapp = Nothing
         Catch ex As Exception
             CreateTextFile("GSTR1B2BorB2C.txt", ex.Message, "ErrLog")
             If rsExcel IsNot Nothing AndAlso Not rsExcel.IsClosed Then rsExcel.Close()
-            If slvSheet IsNot Nothing Then
-                slvSheet.DisplayAlerts = False
-                slvSheet.Quit()
+            If xlapp IsNot Nothing Then
+                xlapp.DisplayAlerts = False
+                xlapp.Quit()
             End If
             MsgBox(ex.Message)
         End Try
@@ -88,7 +88,7 @@ Partial Public Class frmGSTR
     ''' </summary>
     Private Sub ExcelCNDN()
         Dim rsExcel As SqlClient.SqlDataReader
-        Dim slvSheet As Object
+        Dim xlapp As Object
         Dim dims(200000, 34) As Object
         Dim wb, wssheet As Object
         Dim cCol As Object
@@ -100,9 +100,9 @@ Partial Public Class frmGSTR
                 "SGST Rate", "SGST Amount", "UTGST Rate", "UTGST Amount", "Cess Amount", "Company GSTIN", "Branch Code", "POS",
                 "Indicate if the note/voucher is cancelled", "Difference Percentage", "Transaction No", "Transaction Date", "Bussiness Name"}
 
-            slvSheet = CreateObject("Excel.Application")
-            wb = slvSheet.Workbooks.Add
-            wssheet = slvSheet.Sheets(1)
+            xlapp = CreateObject("Excel.Application")
+            wb = xlapp.Workbooks.Add
+            wssheet = xlapp.Sheets(1)
 
             cCol = "AI"
             nId = 0
@@ -149,15 +149,15 @@ Partial Public Class frmGSTR
             rsExcel.Close()
 
             WriteSheet(wssheet, headers, dims, nId, cCol, 34)
-            slvSheet.visible = True
+            xlapp.visible = True
             wb = Nothing
-            slvSheet = Nothing
+            xlapp = Nothing
         Catch ex As Exception
             CreateTextFile("GSTR1CNDN.txt", ex.Message, "ErrLog")
             If rsExcel IsNot Nothing AndAlso Not rsExcel.IsClosed Then rsExcel.Close()
-            If slvSheet IsNot Nothing Then
-                slvSheet.DisplayAlerts = False
-                slvSheet.Quit()
+            If xlapp IsNot Nothing Then
+                xlapp.DisplayAlerts = False
+                xlapp.Quit()
             End If
             MsgBox(ex.Message)
         End Try

@@ -135,7 +135,7 @@ Partial Public Class frmGSTR
         mBatch = Module1.gBatch
 
         Dim mSTRJSONCaption As String = ""
-        Dim mResponse As String
+        Dim lUrl As String
 
         Dim mTotalCount As Integer
         Dim K As Integer
@@ -155,13 +155,13 @@ Partial Public Class frmGSTR
         ' export.
         If lSaleType = "B2B" Or lSaleType = "B2C" Then
             mSTRJSONCaption = "salesinvoicelist"
-            mResponse = mUrl_SaleInvoice
+            lUrl = mUrl_SaleInvoice
         ElseIf lSaleType = "CDN" Then
             mSTRJSONCaption = "salescdnlist"
-            mResponse = mUrl_SaleCdn
+            lUrl = mUrl_SaleCdn
         Else
             mSTRJSONCaption = "exportinvlist"
-            mResponse = mUrl_SaleExport
+            lUrl = mUrl_SaleExport
         End If
 
 
@@ -219,7 +219,7 @@ Partial Public Class frmGSTR
                             Thread.Sleep(2000)
 
                             '----- API Call -----
-                            mStrResponse = methodRequest(mResponse, mSTRJSONComplete, "POST", lSaleType)
+                            mStrResponse = methodRequest(lUrl, mSTRJSONComplete, "POST", lSaleType)
 
                             ' ------- Test Write To DeBug --------------
                             Module1.CreateTextFile1("SaleDet_" & Replace(Date.Now, ":", ".") & ".txt", mStrResponse & mSTRJSONComplete, "ErrLog")
@@ -241,13 +241,13 @@ Partial Public Class frmGSTR
                             JO = JObject.Parse(mStrResponse)
                             ' If the response has no transid, the database is not updated for this
                             ' batch and no status is fetched.
-                            Dim msg = CType(JO.GetValue("transid"), JValue)
-                            If Not msg Is Nothing Then
+                            Dim lTransId = CType(JO.GetValue("transid"), JValue)
+                            If Not lTransId Is Nothing Then
                                 ' Summary rows are matched to the batch through Salepurchase1 on
                                 ' Vdt, Vtype and Vno, then filtered by GSTvno in the batch list
                                 ' and by the date range.
-                                gda.InsertUpdateDeleteRecord("update Gs set IDResult ='P', TransId=" & CLng(msg).ToString & " from  SP1GstSumm GS with (nolock)  inner join Salepurchase1 s1 with (nolock) on (s1.Vdt = GS.Vdt and S1.vtyp = GS.Vtype and S1.Vno = GS.vno)  where Gs.vdt between '" & Format(dtpFrom.Value, "dd-MMM-yyyy") & "' and '" & Format(dtpTo.Value, "dd-MMM-yyyy") & "' and s1.GSTvno in(" & mVnos & ")", 0)
-                                Get_SaleInvoice(msg, lSaleType)
+                                gda.InsertUpdateDeleteRecord("update Gs set IDResult ='P', TransId=" & CLng(lTransId).ToString & " from  SP1GstSumm GS with (nolock)  inner join Salepurchase1 s1 with (nolock) on (s1.Vdt = GS.Vdt and S1.vtyp = GS.Vtype and S1.Vno = GS.vno)  where Gs.vdt between '" & Format(dtpFrom.Value, "dd-MMM-yyyy") & "' and '" & Format(dtpTo.Value, "dd-MMM-yyyy") & "' and s1.GSTvno in(" & mVnos & ")", 0)
+                                Get_SaleInvoice(lTransId, lSaleType)
                             End If
                         End If
                     End If
@@ -315,7 +315,7 @@ Partial Public Class frmGSTR
         mBatch = Module1.gBatch
 
         Dim mSTRJSONCaption As String = ""
-        Dim mResponse As String
+        Dim lUrl As String
 
         Dim mTotalCount As Integer
         Dim K As Integer
@@ -331,13 +331,13 @@ Partial Public Class frmGSTR
 
         If lSaleType = "B2B" Or lSaleType = "B2C" Then
             mSTRJSONCaption = "salesinvoicelist"
-            mResponse = mUrl_SaleInvoice
+            lUrl = mUrl_SaleInvoice
         ElseIf lSaleType = "CDN" Then
             mSTRJSONCaption = "salescdnlist"
-            mResponse = mUrl_SaleCdn
+            lUrl = mUrl_SaleCdn
         Else
             mSTRJSONCaption = "exportinvlist"
-            mResponse = mUrl_SaleExport
+            lUrl = mUrl_SaleExport
         End If
 
 
@@ -390,7 +390,7 @@ Partial Public Class frmGSTR
                             Thread.Sleep(2000)
 
                             '----- API Call -----
-                            mStrResponse = methodRequest(mResponse, mSTRJSONComplete, "POST", lSaleType)
+                            mStrResponse = methodRequest(lUrl, mSTRJSONComplete, "POST", lSaleType)
 
                             ' ------- Test Write To DeBug --------------
                             Module1.CreateTextFile1("SaleDet_" & Replace(Date.Now, ":", ".") & ".txt", mStrResponse & mSTRJSONComplete, "ErrLog")
@@ -408,16 +408,16 @@ Partial Public Class frmGSTR
                                 GridInvoice.Rows(nRow).DefaultCellStyle.SelectionForeColor = Color.Green
                             Next
                             JO = JObject.Parse(mStrResponse)
-                            Dim msg = CType(JO.GetValue("transid"), JValue)
-                            If Not msg Is Nothing Then
+                            Dim lTransId = CType(JO.GetValue("transid"), JValue)
+                            If Not lTransId Is Nothing Then
                                 ' The transaction id is written to the temp table first. The next
                                 ' statement copies it into SP1GstSumm through the Vdt/Vtyp/Vno
                                 ' join.
-                                gda.InsertUpdateDeleteRecord("update zzTmpUploadGSTR1 set IDResult='P', TransId=" & CLng(msg).ToString & " where GSTvno in(" & mVnos & ")", 0)
+                                gda.InsertUpdateDeleteRecord("update zzTmpUploadGSTR1 set IDResult='P', TransId=" & CLng(lTransId).ToString & " where GSTvno in(" & mVnos & ")", 0)
 
                                 gda.InsertUpdateDeleteRecord("update s set s.IDResult =z.IDResult, s.TransId=z.TransId from  SP1GstSumm S with (nolock)  inner join zzTmpUploadGSTR1 z  with (nolock) on (s.Vdt = z.Vdt and S.vtype = z.Vtyp and S.Vno = z.vno)  where s.vdt between '" & Format(dtpFrom.Value, "dd-MMM-yyyy") & "' and '" & Format(dtpTo.Value, "dd-MMM-yyyy") & "' and z. GSTvno in (" & mVnos & ")", 0)
 
-                                Get_SaleInvoice(msg, lSaleType)
+                                Get_SaleInvoice(lTransId, lSaleType)
                             End If
                         End If
 

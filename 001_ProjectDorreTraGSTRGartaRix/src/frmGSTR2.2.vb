@@ -203,22 +203,22 @@ Partial Public Class frmGSTR2
     End Sub
 
     Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOk.Click
-        Dim lInvType As Boolean = False
+        Dim lShowAll As Boolean = False
         If rdB2BUR.Checked = True Then
             Label8.Text = "Total No. of Records (B2BUR) :"
             GBInvoiceDetails.Text = "B2BUR INVOICE"
             gbGetSaleInvoice.Visible = False
-            FillPUR_INVOICE("INVOICE", "B2BUR", lInvType)
+            FillPUR_INVOICE("INVOICE", "B2BUR", lShowAll)
         ElseIf rdB2BR.Checked = True Then
             Label8.Text = "Total No. of Records (B2BR) :"
             GBInvoiceDetails.Text = "B2BR INVOICE"
             gbGetSaleInvoice.Visible = False
-            FillPUR_INVOICE("INVOICE", "B2BR", lInvType)
+            FillPUR_INVOICE("INVOICE", "B2BR", lShowAll)
         ElseIf rdIMPGView.Checked = True Then
             Label8.Text = "Total No. of Records (IMPG) :"
             GBInvoiceDetails.Text = "IMPG"
             gbGetSaleInvoice.Visible = False
-            FillPUR_INVOICE("IMPG", "", lInvType)
+            FillPUR_INVOICE("IMPG", "", lShowAll)
         ElseIf rdCdnView.Checked = True Then
             Label8.Text = "Total No. of Records (CDN) :"
             GBInvoiceDetails.Text = "PURCHASE CDN"
@@ -226,11 +226,11 @@ Partial Public Class frmGSTR2
             If chkShowAllCDN.Checked = True Then
                 ' The show-all flag is passed as True only for the CDN view when the check box is
                 ' ticked.
-                lInvType = True
+                lShowAll = True
             Else
-                lInvType = False
+                lShowAll = False
             End If
-            FillPUR_INVOICE("CDN", "", lInvType)
+            FillPUR_INVOICE("CDN", "", lShowAll)
         ElseIf rdPurchaseStatus.Checked = True Then
             GBInvoiceDetails.Text = "PURCHASE INVOICE STATUS"
             SetgbGetPurInvoice()
@@ -429,30 +429,30 @@ Partial Public Class frmGSTR2
         End If
     End Sub
     Private Sub PickDate()
-        Dim ToDate As Date
+        Dim lToday As Date
 
         Dim lMonth As String = ""
         Dim lYear As Integer = 0
-        Dim i As Integer
+        Dim lImonth As Integer
         Try
             ' The month is parsed from its abbreviated name under the current culture, which
-            ' matches the MonthName(i, True) items added in PickMonth.
-            i = Date.ParseExact(cmbMonth.SelectedItem.ToString, "MMM", System.Globalization.CultureInfo.CurrentCulture).Month
+            ' matches the MonthName(lImonth, True) items added in PickMonth.
+            lImonth = Date.ParseExact(cmbMonth.SelectedItem.ToString, "MMM", System.Globalization.CultureInfo.CurrentCulture).Month
             ' In the current year, the current month or any later month is limited to the current
             ' month's range.
-            If cmbYear.SelectedItem.ToString = Now.ToString("yyyy") AndAlso i >= Now.Month Then
-                ToDate = Now
+            If cmbYear.SelectedItem.ToString = Now.ToString("yyyy") AndAlso lImonth >= Now.Month Then
+                lToday = Now
                 ' The date strings are converted to Date under the current culture. Any failure is
                 ' swallowed, and the pickers keep their previous values.
-                dtpFrom.Value = "01-" & MonthName(ToDate.Month, False) & "-" & ToDate.Year
-                dtpTo.Value = Date.DaysInMonth(ToDate.Year, ToDate.Month) & "-" & MonthName(ToDate.Month, False) & "-" & ToDate.Year
+                dtpFrom.Value = "01-" & MonthName(lToday.Month, False) & "-" & lToday.Year
+                dtpTo.Value = Date.DaysInMonth(lToday.Year, lToday.Month) & "-" & MonthName(lToday.Month, False) & "-" & lToday.Year
             Else
                 lYear = cmbYear.SelectedItem.ToString
                 lMonth = cmbMonth.SelectedItem.ToString
                 dtpFrom.Value = "01-" & lMonth & "-" & lYear
                 ' The last day comes from DaysInMonth, so February in a leap year ends on the
                 ' 29th.
-                dtpTo.Value = Date.DaysInMonth(lYear, i) & "-" & lMonth & "-" & lYear
+                dtpTo.Value = Date.DaysInMonth(lYear, lImonth) & "-" & lMonth & "-" & lYear
             End If
         Catch ex As Exception
 

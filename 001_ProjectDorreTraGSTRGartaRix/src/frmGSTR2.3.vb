@@ -8,11 +8,11 @@ Imports System.Security.Cryptography
 Partial Public Class frmGSTR2
     Inherits System.Windows.Forms.Form
 
-    Dim n As String
+    Dim mFindText As String
 
     Private Sub UploadDataKARVY(ByVal lSaleType As String, Optional ByVal lStatusvno As String = "", Optional ByVal lAmendment As Boolean = False)
         Dim Success As Boolean
-        Dim lpaymentarray As JArray
+        Dim lFailedArray As JArray
         Dim jsonObj As JObject
         Dim json As String = ""
         Dim lDocIDs As String = ""
@@ -21,7 +21,7 @@ Partial Public Class frmGSTR2
         ' Batches close on row index: with gBatch = 50 and 120 rows, uploads happen after rows 49,
         ' 99 and 119, giving batches of 50, 50 and 20.
         Dim lBatchCounter As Integer = gBatch
-        Dim tVal As String = ""
+        Dim lListKey As String = ""
 
         Dim mUrl As String = ""
         Application.DoEvents()
@@ -35,12 +35,12 @@ Partial Public Class frmGSTR2
         'prepare the url in case of vouchertype
         If lSaleType = "B2BR" Or lSaleType = "B2BUR" Then
             ' Registered and unregistered purchases share one endpoint and list key.
-            tVal = "purchaseinvoicelist"
+            lListKey = "purchaseinvoicelist"
             mUrl = mUrl_PurInvoice
 
         ElseIf lSaleType = "CDN" Then
 
-            tVal = "purchasecdnlist"
+            lListKey = "purchasecdnlist"
             mUrl = mUrl_PurCdn
         Else
             mUrl = mUrl_PurExport
@@ -103,7 +103,7 @@ Partial Public Class frmGSTR2
 
                             ' The row array is wrapped under the list key, e.g.
                             ' {"purchaseinvoicelist":[...]}.
-                            json = "{""" & tVal & """:" & json & "}"
+                            json = "{""" & lListKey & """:" & json & "}"
 
                             ' This pause happens before every batch, so three batches add 4.5
                             ' seconds.
@@ -194,7 +194,7 @@ Partial Public Class frmGSTR2
 
         Finally
             dt = Nothing
-            lpaymentarray = Nothing
+            lFailedArray = Nothing
             jsonObj = Nothing
             ShowHideMessage(False, "Generating Data Please wait...")
             Me.ProgressBar1.Value = 0
@@ -250,7 +250,7 @@ Partial Public Class frmGSTR2
     ''' 'F' with its validation error, first in zzTmpUploadGSTR2 and then in SP1GstSumm.
     ''' </summary>
     Private Sub Get_SaleInvoice(ByVal lTrnId As Integer, ByVal lFlag As String)
-        Dim lpaymentarray As JArray
+        Dim lFailedArray As JArray
         Dim jsonObj As JObject
         Dim lInvoiceNo As String = ""
         Dim lErrrMsg As String = ""
@@ -271,21 +271,21 @@ Partial Public Class frmGSTR2
             mStrResponse = GetRequest(mURL)
 
             jsonObj = JObject.Parse(mStrResponse)
-            lpaymentarray = CType(jsonObj.GetValue("table"), JArray)
-            If lpaymentarray.Count > 0 Then
-                If Not lpaymentarray Is Nothing Then
+            lFailedArray = CType(jsonObj.GetValue("table"), JArray)
+            If lFailedArray.Count > 0 Then
+                If Not lFailedArray Is Nothing Then
 
                     'Save Data History 
-                    mdt = JsonConvert.DeserializeObject(Of System.Data.DataTable)(lpaymentarray.ToString)
+                    mdt = JsonConvert.DeserializeObject(Of System.Data.DataTable)(lFailedArray.ToString)
                     If mdt.Rows.Count > 0 Then
                         Dim CurrentRow As Integer = 0
                         For CurrentRow = 0 To mdt.Rows.Count - 1
                             If lFlag = "B2BR" Then
-                                CreateTextFile("GSTR2Failed_Invoices_" & lTrnId.ToString & ".txt", lpaymentarray.ToString, lFlag)
+                                CreateTextFile("GSTR2Failed_Invoices_" & lTrnId.ToString & ".txt", lFailedArray.ToString, lFlag)
                             ElseIf lFlag = "CDN" Then
-                                CreateTextFile("GSTR2Failed_CDN_" & lTrnId.ToString & ".txt", lpaymentarray.ToString, lFlag)
+                                CreateTextFile("GSTR2Failed_CDN_" & lTrnId.ToString & ".txt", lFailedArray.ToString, lFlag)
                             ElseIf lFlag = "EXPORT" Then
-                                CreateTextFile("GSTR2Failed_Export_" & lTrnId.ToString & ".txt", lpaymentarray.ToString, lFlag)
+                                CreateTextFile("GSTR2Failed_Export_" & lTrnId.ToString & ".txt", lFailedArray.ToString, lFlag)
 
                             End If
 
@@ -364,11 +364,11 @@ Partial Public Class frmGSTR2
     ''' all show-all boxes, then reloads through btnOk_Click.
     ''' </summary>
     Private Sub rdB2BR_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdB2BR.CheckedChanged, rdCdnView.CheckedChanged, rdB2BUR.CheckedChanged, rdCdnStatus.CheckedChanged, rdIMPGStatus.CheckedChanged, rdPurchaseStatus.CheckedChanged, rdIMPGView.CheckedChanged
-        Dim Chk As RadioButton = DirectCast(sender, RadioButton)
-        If Chk.Name = "rdB2BR" Then
+        Dim lRadio As RadioButton = DirectCast(sender, RadioButton)
+        If lRadio.Name = "rdB2BR" Then
             Label24.Visible = True
             Label24.Text = "F3 For Update Invoice No."
-        ElseIf Chk.Name = "rdCdnView" Then
+        ElseIf lRadio.Name = "rdCdnView" Then
             Label24.Visible = True
             Label24.Text = "F3 For Update Pur. Ref. No."
         Else

@@ -9,7 +9,7 @@ Partial Public Class frmGSTR2
         Dim q As String
         Dim sheets As Object
         Dim range, path_ As String
-        Dim alts As Object
+        Dim lLastCol As Object
         Dim str As String = ""
         Dim i As Integer
         Dim RowCntr As Long
@@ -47,22 +47,22 @@ Partial Public Class frmGSTR2
                 xlapp = CreateObject("Excel.Application")
                 wb = xlapp.Workbooks.Add
                 sheet = xlapp.Sheets(1)
-                alts = "H"
+                lLastCol = "H"
                 With sheet
-                    .range("A1:" & alts & "1").Value = arr1
+                    .range("A1:" & lLastCol & "1").Value = arr1
                     ' The array is larger than the target range, so Excel takes only its top-left
                     ' block. For example, 3 rows fill A2:H5.
                     .range("A2").Resize(RowCntr + 1, 8).Value = myXlsArr
-                    .range("A1:" & alts & RowCntr + 1).Font.Name = "Rockwell"
-                    .Range("A1:" & alts & "1").Interior.Colorindex = 34
-                    .Range("A1:" & alts & "1").Font.Color = 1
-                    .Range("A1:" & alts & "1").Font.Bold = True
-                    .Range("A1:" & alts & "1").Font.Size = 11
+                    .range("A1:" & lLastCol & RowCntr + 1).Font.Name = "Rockwell"
+                    .Range("A1:" & lLastCol & "1").Interior.Colorindex = 34
+                    .Range("A1:" & lLastCol & "1").Font.Color = 1
+                    .Range("A1:" & lLastCol & "1").Font.Bold = True
+                    .Range("A1:" & lLastCol & "1").Font.Size = 11
                     .range("A1:A" & RowCntr + 1).EntireColumn.NumberFormat = "@"
                     .range("C1:C" & RowCntr + 1).EntireColumn.NumberFormat = "@"
                     .range("E1:E" & RowCntr + 1).EntireColumn.NumberFormat = "@"
                     .range("G1:G" & RowCntr + 1).EntireColumn.NumberFormat = "##0.00"
-                    .Range("A:" & alts).entirecolumn.autofit
+                    .Range("A:" & lLastCol).entirecolumn.autofit
                 End With
                 ' The workbook is shown unsaved; the user decides whether to keep it.
                 xlapp.visible = True

@@ -18,44 +18,44 @@ Partial Public Class frmGSTR2
     Private Sub btnFindOk_Click(sender As System.Object, e As System.EventArgs) Handles btnFindOk.Click
         mFindNext = False : SearchGrid()
     End Sub
-    Private m As Integer
+    Private mFoundRow As Integer
 
     Sub SearchGrid()
         Dim G As Integer
         ' The search starts again from the top when the text has changed or Find Next was not
-        ' requested. Otherwise it resumes after row m.
-        If n <> Trim(txtFind.Text) Then mFindNext = False
-        If mFindNext = False Then n = Trim(txtFind.Text)
-        If mFindNext = False Then m = -1
-        If Trim(n) <> "" Then
-            Dim nStart As Integer = m
-            m = -1
+        ' requested. Otherwise it resumes after row mFoundRow.
+        If mFindText <> Trim(txtFind.Text) Then mFindNext = False
+        If mFindNext = False Then mFindText = Trim(txtFind.Text)
+        If mFindNext = False Then mFoundRow = -1
+        If Trim(mFindText) <> "" Then
+            Dim nStart As Integer = mFoundRow
+            mFoundRow = -1
             For G = nStart + 1 To GridInvoice.Rows.Count - 1
                 ' The blank rows that pad the list end the search.
                 If IsDBNull(GridInvoice.Item("invoiceNo", G).Value) Then Exit For
                 ' A row matches when the text appears in the joined columns, or when the text is a
                 ' nonzero number equal to the invoice value. "0" matches only as text.
-                If InStr(GridInvoice.Item("altercode", G).Value + " " + GridInvoice.Item("customerName", G).Value + " " + GridInvoice.Item("invoiceNo", G).Value + " " + GridInvoice.Item("Status", G).Value + " " + GridInvoice.Item("customerGSTIN", G).Value + " " + GridInvoice.Item("invoiceDate", G).Value, n) <> 0 Or (IIf(Val(n) = 0, False, Val(GridInvoice.Item("invoiceValue", G).Value) = Val(n))) Then
-                    m = G : mFindNext = True : GoTo Label1
+                If InStr(GridInvoice.Item("altercode", G).Value + " " + GridInvoice.Item("customerName", G).Value + " " + GridInvoice.Item("invoiceNo", G).Value + " " + GridInvoice.Item("Status", G).Value + " " + GridInvoice.Item("customerGSTIN", G).Value + " " + GridInvoice.Item("invoiceDate", G).Value, mFindText) <> 0 Or (IIf(Val(mFindText) = 0, False, Val(GridInvoice.Item("invoiceValue", G).Value) = Val(mFindText))) Then
+                    mFoundRow = G : mFindNext = True : GoTo Label1
                 End If
             Next G
         End If
 Label1:
         gbFind.Visible = False
 
-        If m = -1 Then
+        If mFoundRow = -1 Then
             MsgBox(" Not Found", MsgBoxStyle.Information) : GridInvoice.Focus() : mFindNext = False
         Else
 
-            GridInvoice.CurrentCell = GridInvoice.Item(0, m)
+            GridInvoice.CurrentCell = GridInvoice.Item(0, mFoundRow)
             GridInvoice.Focus()
-            If m > 13 Then
-                GridInvoice.CurrentCell = GridInvoice.Item(0, m - 5)
+            If mFoundRow > 13 Then
+                GridInvoice.CurrentCell = GridInvoice.Item(0, mFoundRow - 5)
             Else
-                GridInvoice.CurrentCell = GridInvoice.Item(0, m)
+                GridInvoice.CurrentCell = GridInvoice.Item(0, mFoundRow)
 
             End If
-            GridInvoice.CurrentCell = GridInvoice.Item(1, m)
+            GridInvoice.CurrentCell = GridInvoice.Item(1, mFoundRow)
             GridInvoice.Focus()
 
         End If
@@ -103,12 +103,12 @@ Label1:
 
     Private Sub UploadFailed(lSaleType As String, Optional lStatusvno As String = "")
         Dim lRet As Boolean
-        Dim gJsonParsed_ As JObject
+        Dim lResponseObj As JObject
         Dim ljArr1 As JArray
-        Dim mSndInvData As String = "", mJsonParams As String = "", mRetVno As String = "", lPostData As String
+        Dim mSndInvData As String = "", mJsonParams As String = "", lInvoiceNos As String = "", lPostData As String
         Dim dtSaleDetails As New DataTable
         Dim dtTran As New DataTable
-        Dim lOption As String = "", lurl As String
+        Dim lListKey As String = "", lurl As String
         Dim mLastBatch As Integer = gBatch
         lPostData = ""
         ' Processes pending UI messages, such as the wait cursor, before the long upload starts.
@@ -119,44 +119,44 @@ Label1:
         Catch ex As Exception
         End Try
         If lSaleType = "B2BR" Or lSaleType = "B2BUR" Then
-            lOption = "purchaseinvoicelist"
+            lListKey = "purchaseinvoicelist"
             lurl = mUrl_PurInvoice
         ElseIf lSaleType = "CDN" Then
-            lOption = "purchasecdnlist"
+            lListKey = "purchasecdnlist"
             lurl = mUrl_PurCdn
         Else
             lurl = mUrl_PurExport
         End If
-        Dim lVno As Integer
+        Dim lRow As Integer
         Dim lCnt As Integer = grid_SaleInvoice.RowCount
         If lCnt = 0 Then Exit Sub
         ShowHideMessage(True, "Uploading data please wait !!!")
         ProgressBar1.Visible = True : ProgressBar1.Minimum = 0 : ProgressBar1.Maximum = lCnt
         Try
-            For lVno = 0 To lCnt - 1
+            For lRow = 0 To lCnt - 1
                 ProgressBar1.Value = ProgressBar1.Value + 1
                 ' Tagged invoice numbers are quoted, with single quotes doubled, for the SQL IN
                 ' lists. A'1 becomes 'A''1', and the trailing comma is cut at 168.
-                If grid_SaleInvoice.Item("Tag", lVno).Value = True Then mRetVno = mRetVno + "'" + Replace(grid_SaleInvoice.Item("invoiceNo", lVno).Value.ToString, "'", "''") + "',"
+                If grid_SaleInvoice.Item("Tag", lRow).Value = True Then lInvoiceNos = lInvoiceNos + "'" + Replace(grid_SaleInvoice.Item("invoiceNo", lRow).Value.ToString, "'", "''") + "',"
                 ' A batch is sent when the row count reaches mLastBatch or at the last row. With
                 ' gBatch = 50 and lCnt = 120, requests go after rows 50, 100 and 120. The boundary
                 ' moves on at every boundary, also one that passes with no tagged rows. With
                 ' gBatch = 0 there is a single request at the end.
-                If mRetVno = "" And mLastBatch = lVno + 1 Then mLastBatch = mLastBatch + gBatch
-                If mRetVno <> "" And (mLastBatch = lVno + 1 OrElse lCnt = lVno + 1) Then
+                If lInvoiceNos = "" And mLastBatch = lRow + 1 Then mLastBatch = mLastBatch + gBatch
+                If lInvoiceNos <> "" And (mLastBatch = lRow + 1 OrElse lCnt = lRow + 1) Then
                     Try
                         ' Clears the previous temp table. Any error, such as the table not
                         ' existing, is ignored.
                         gda.InsertUpdateDeleteRecord("drop table zzTmpUploadGSTR")
                     Catch ex2 As Exception
                     End Try
-                    mRetVno = mRetVno.Substring(0, Len(mRetVno) - 1)
-                    lRet = GSTR2InvoiceData_Prisavo(Format(dtpFrom.Value, "dd-MMM-yyyy"), Format(dtpTo.Value, "dd-MMM-yyyy"), mRetVno, lSaleType, mHSNno, rdvdt.Checked)
+                    lInvoiceNos = lInvoiceNos.Substring(0, Len(lInvoiceNos) - 1)
+                    lRet = GSTR2InvoiceData_Prisavo(Format(dtpFrom.Value, "dd-MMM-yyyy"), Format(dtpTo.Value, "dd-MMM-yyyy"), lInvoiceNos, lSaleType, mHSNno, rdvdt.Checked)
                     If lRet Then
                         dtSaleDetails = gda.GetDataTable("select * from zzTmpUploadGSTR")
                         mJsonParams = JsonConvert.SerializeObject(dtSaleDetails)
                         If dtSaleDetails.Rows.Count > 0 Then
-                            lPostData = "{""" + lOption + """:" + mJsonParams + "}"
+                            lPostData = "{""" + lListKey + """:" + mJsonParams + "}"
                             ' Waits two seconds before every batch post. This runs on the UI
                             ' thread, so the form does not respond meanwhile.
                             System.Threading.Thread.Sleep(2000)
@@ -168,36 +168,36 @@ Label1:
                             ' Exit Sub here still runs the Finally block, but it skips
                             ' DropTempTables below.
                             If CheckStatusErr() = True Then CreateTextFile("PurInv_Errlog" + mStatusCode.ToString + ".txt", mStrResponse, "ErrLog") : ProgressBar1.Value = 0 : ProgressBar1.Visible = False : Exit Sub
-                            For nRow As Integer = mLastBatch - gBatch To lVno
+                            For nRow As Integer = mLastBatch - gBatch To lRow
                                 If grid_SaleInvoice.Item("Tag", nRow).Value = True Then
                                     grid_SaleInvoice.Rows(nRow).DefaultCellStyle.ForeColor = Color.Green
                                     grid_SaleInvoice.Rows(nRow).DefaultCellStyle.SelectionForeColor = Color.Green
                                 End If
                             Next
-                            gJsonParsed_ = JObject.Parse(mStrResponse)
-                            Dim jIsInvoiceDeleted1 As JValue
-                            jIsInvoiceDeleted1 = gJsonParsed_.GetValue("transid")
-                            If jIsInvoiceDeleted1 IsNot Nothing Then
+                            lResponseObj = JObject.Parse(mStrResponse)
+                            Dim lTransID As JValue
+                            lTransID = lResponseObj.GetValue("transid")
+                            If lTransID IsNot Nothing Then
                                 ' With a show-all box checked, earlier results for these invoices
                                 ' are cleared in both tables first. A resent invoice then carries
                                 ' no old message next to its new P status.
                                 If Me.ChkShowAllSale.Checked = True Or Me.chkShowAllCDN.Checked Or Me.chkShowAllExp.Checked Then
-                                    gda.InsertUpdateDeleteRecord("update zzTmpUploadGSTR2 set IDResult ='', TransId=0 ,uploadmsg=''  where GSTVnoParty in (" + mRetVno + ")")
-                                    gda.InsertUpdateDeleteRecord("update s set s.IDResult = z.IDResult,s.TransId = z.TransId,s.uploadmsg = z.uploadmsg from SP1GstSumm S  inner join zzTmpUploadGSTR2 z  on (s.Vdt = z.Vdt and S.vtype = z.Vtyp and S.Vno = z.vno)  where s.vdt >= '" + Format(dtpFrom.Value, "dd-MMM-yyyy") + "' and s.vdt <= '" + Format(dtpTo.Value, "dd-MMM-yyyy") + "' and z.GSTVnoParty in (" + mRetVno + ")")
+                                    gda.InsertUpdateDeleteRecord("update zzTmpUploadGSTR2 set IDResult ='', TransId=0 ,uploadmsg=''  where GSTVnoParty in (" + lInvoiceNos + ")")
+                                    gda.InsertUpdateDeleteRecord("update s set s.IDResult = z.IDResult,s.TransId = z.TransId,s.uploadmsg = z.uploadmsg from SP1GstSumm S  inner join zzTmpUploadGSTR2 z  on (s.Vdt = z.Vdt and S.vtype = z.Vtyp and S.Vno = z.vno)  where s.vdt >= '" + Format(dtpFrom.Value, "dd-MMM-yyyy") + "' and s.vdt <= '" + Format(dtpTo.Value, "dd-MMM-yyyy") + "' and z.GSTVnoParty in (" + lInvoiceNos + ")")
                                 End If
                                 ' Val gives 0 for a non-numeric transid, and CLng ensures only a
                                 ' number reaches the SQL text.
-                                gda.InsertUpdateDeleteRecord("update zzTmpUploadGSTR2 set IDResult ='P', TransId=" + CStr(CLng(Val(jIsInvoiceDeleted1.ToString))) + " where GSTVnoParty in (" + mRetVno + ")")
+                                gda.InsertUpdateDeleteRecord("update zzTmpUploadGSTR2 set IDResult ='P', TransId=" + CStr(CLng(Val(lTransID.ToString))) + " where GSTVnoParty in (" + lInvoiceNos + ")")
                                 ' Copies the P status and transaction number into SP1GstSumm,
                                 ' matched on date, type and number and limited to the chosen date
                                 ' range.
-                                gda.InsertUpdateDeleteRecord("update s set s.IDResult =z.IDResult, s.TransId = z.TransId from SP1GstSumm S  inner join zzTmpUploadGSTR2 Z  on (s.Vdt = z.Vdt and S.vtype = z.Vtyp and S.Vno = z.vno)  where s.vdt >= '" + Format(dtpFrom.Value, "dd-MMM-yyyy") + "' and s.vdt <= '" + Format(dtpTo.Value, "dd-MMM-yyyy") + "'  and z.GSTVnoParty in (" + mRetVno + ")")
-                                Get_SaleInvoice(CInt(jIsInvoiceDeleted1), lSaleType)
+                                gda.InsertUpdateDeleteRecord("update s set s.IDResult =z.IDResult, s.TransId = z.TransId from SP1GstSumm S  inner join zzTmpUploadGSTR2 Z  on (s.Vdt = z.Vdt and S.vtype = z.Vtyp and S.Vno = z.vno)  where s.vdt >= '" + Format(dtpFrom.Value, "dd-MMM-yyyy") + "' and s.vdt <= '" + Format(dtpTo.Value, "dd-MMM-yyyy") + "'  and z.GSTVnoParty in (" + lInvoiceNos + ")")
+                                Get_SaleInvoice(CInt(lTransID), lSaleType)
                             End If
                         End If
                     End If
                     ' The list is emptied and the next boundary is set gBatch rows further on.
-                    mRetVno = "" : mLastBatch = mLastBatch + gBatch
+                    lInvoiceNos = "" : mLastBatch = mLastBatch + gBatch
                 End If
             Next
         Catch ex As System.Data.SqlClient.SqlException
@@ -215,7 +215,7 @@ Label1:
             If Integer.TryParse(ex.StackTrace.Substring(ex.StackTrace.LastIndexOf(" "c)), Linenumber) Then Else Linenumber = 0
             CreateTextFile("GSTR2PurInv_Errlog_" + Replace(DateTime.Now, ":", ".") + ".txt", ex.Message + vbNewLine + " ErrorLine " + CStr(Linenumber), "ErrLog")
         Finally
-            dtSaleDetails = Nothing : ljArr1 = Nothing : gJsonParsed_ = Nothing
+            dtSaleDetails = Nothing : ljArr1 = Nothing : lResponseObj = Nothing
             ShowHideMessage(False, "Generating Data Please wait...") : ProgressBar1.Value = 0 : ProgressBar1.Visible = False
         End Try
         DropTempTables()

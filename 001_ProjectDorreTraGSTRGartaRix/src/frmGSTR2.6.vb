@@ -231,7 +231,7 @@ Partial Public Class frmGSTR2
     End Sub
 
     Private Sub FillDetails()
-        Dim dtExcel As DataTable
+        Dim lDtDetails As DataTable
         Dim mLocalVno As Integer
         Dim mLocalVnoType As String = ""
         Dim mVnoDt As Date = #1/1/2000#
@@ -241,22 +241,22 @@ Partial Public Class frmGSTR2
                 mLocalVnoType = GridInvoice("Vtype", GridInvoice.CurrentRow.Index).Value
                 mVnoDt = CDate(GridInvoice("invoiceDate", GridInvoice.CurrentRow.Index).Value)
             End If
-            dtExcel = RunSql("select G.HSNCode as hsnsac,G.GSTOn as taxablevalue,G.IGSTPer as igstRate,G.IGSTAmt as igstAmount,G.CGSTPer as cgstRate," &
+            lDtDetails = RunSql("select G.HSNCode as hsnsac,G.GSTOn as taxablevalue,G.IGSTPer as igstRate,G.IGSTAmt as igstAmount,G.CGSTPer as cgstRate," &
                     "G.CGSTAmt as cgstAmount,G.SGSTPer as sgstRate,G.SGSTAmt as sgstAmount,G.TotQty as quantity,G.GSTCessPer as cessRate,G.GSTCessAmt as cessAmount" &
                     " from zzTmpUploadGSTR2 G where G.vno=@p0 and G.vtyp=@p1 and G.vdt=@p2", mLocalVno, mLocalVnoType, mVnoDt)
-            If dtExcel.Rows.Count < 5 Then
-                For Cnt As Integer = dtExcel.Rows.Count To 5
-                    dtExcel.Rows.Add(dtExcel.NewRow)
+            If lDtDetails.Rows.Count < 5 Then
+                For Cnt As Integer = lDtDetails.Rows.Count To 5
+                    lDtDetails.Rows.Add(lDtDetails.NewRow)
                 Next
             End If
-            GridInvoiceDet.DataSource = dtExcel
+            GridInvoiceDet.DataSource = lDtDetails
             GridInvoiceDet.CurrentCell = GridInvoiceDet.Item(0, 0)
             Call GetSaleInvTotal()
             InitGridInvoiceDet(GridInvoiceDet)
         Catch ex As Exception
             CreateTextFile("GSTR2Filldetails_Errlog.txt", ex.Message, "ErrLog")
         Finally
-            dtExcel = Nothing
+            lDtDetails = Nothing
         End Try
     End Sub
 
@@ -507,7 +507,7 @@ Partial Public Class frmGSTR2
     ''' invoice date. lHsn is not used: the HSN digits were cut when the list was built.
     ''' </summary>
     Public Function GSTR2InvoiceData_Karvy(ByVal dtfrom As String, ByVal dtto As String, ByVal gstvno As String, ByVal type As String, ByVal lHsn As String, ByVal ldtype As Boolean) As Boolean
-        Dim lDate As String = IIf(ldtype, "vdt", "pbilldt")
+        Dim lDateCol As String = IIf(ldtype, "vdt", "pbilldt")
         Dim strSQLinv As String = ""
         ' Amounts go as text with two decimals.
         Dim lNum = Function(lCol As String, lName As String) "convert(varchar(20),convert(decimal(18,2)," & lCol & ")) as " & lName & ","
@@ -520,7 +520,7 @@ Partial Public Class frmGSTR2
             If type = "IMPG" Or type = "EXPORT" Then
                 strSQLinv = "select case when s1.acno = -1 then s1.Narr1 else a.Name end as cname,a.email as cemail,s1.GSTvno as cdi," &
                       "case when s1.GSTVNOParty = '' or s1.GSTVNOParty is null then isnull(s1.Pbillno,'') else s1.GSTVNOParty end as sbnum," &
-                      "convert(varchar(10),s1." & lDate & ",103) as sbdt,GS.BillAmt as val,'' as entry_dt," &
+                      "convert(varchar(10),s1." & lDateCol & ",103) as sbdt,GS.BillAmt as val,'' as entry_dt," &
                       "'' as sbpcode,'WOPAY' as ex_tp,'N' as comptxp,@p1 as div," &
                       "case when s1.localcent='C' then 'INTER' else 'INTRA' end as sply_ty into zzTmpUploadGSTR " &
                       "from SP1GstSumm GS inner join Salepurchase1 s1 on s1.Vdt = GS.Vdt and s1.vtyp = GS.Vtype and s1.Vno = GS.vno " &
@@ -529,7 +529,7 @@ Partial Public Class frmGSTR2
             ElseIf type = "CDN" Then
                 strSQLinv = "select @p0 as processgstin,@p1 as branchcode,case when appdt > vdt then '' else GSTNo end as gstin," &
                        "case when vtyp = 'DN' then 'Debit' else 'Credit' end as typeofnote,PartyName as name,'No' as compositedealer," &
-                       "GSTVNOParty as reviseddcnoteno,convert(varchar(10)," & lDate & ",103) as reviseddcnotedate," &
+                       "GSTVNOParty as reviseddcnoteno,convert(varchar(10)," & lDateCol & ",103) as reviseddcnotedate," &
                        lNum("amt01+taxamt", "totaldiffvalue") &
                        "case when vtyp = 'DN' then 'Correction in Invoice' when vtyp = 'CN' then 'Change in POS' else 'Sales Return' end as reasonfornote," &
                        "case when vtyp = 'DN' then 'Correction in Invoice' when vtyp = 'CN' then 'Change in POS' else 'Sales Return' end as reasonfornotetxt,'' as totaltaxitc," &
@@ -540,7 +540,7 @@ Partial Public Class frmGSTR2
             ElseIf type = "B2BR" Or type = "B2BUR" Then
                 strSQLinv = "select @p0 as processgstin,@p1 as branchcode,Gstno as supplierGSTIN," &
                        "case when GSTNo = '' then '' else 'R' end as gstinInvoiceType,PartyName as supplierName," &
-                       "GSTVnoParty as invoiceNo,convert(varchar(10)," & lDate & ",103) as invoiceDate," &
+                       "GSTVnoParty as invoiceNo,convert(varchar(10)," & lDateCol & ",103) as invoiceDate," &
                        "'' as totaltaxablevalue," & lNum("Amt", "totalinvoicevalue") & "'' as totaltaxitc," &
                        "left(statecode,2) as pos,'NO' as reversecharge,'' as supplyreversecharge,'' as advancedocumentno,'' as advancedocumentdate,'Taxable' as isexmpted," &
                        "HSNCode as hsnsac,'' as description,'' as productcode,'Bdl' as uqc," & lTaxes("taxablevalue") & ",'NO' as compositedealer" &
