@@ -2,28 +2,28 @@ Partial Public Class frmGSTR2
     Inherits System.Windows.Forms.Form
 
     Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOk.Click
-        ' This flag is never set to True here, so the view fills never export.
-        Dim lblnExportExcel As Boolean = False
+        ' This flag is never set to True here, and FillPUR_INVOICE does not read it.
+        Dim lShowAll As Boolean = False
         If rdB2BUR.Checked = True Then
             Label8.Text = "Total No. of Records (B2BUR) :"
             GBInvoiceDetails.Text = "B2BUR INVOICE"
             gbGetSaleInvoice.Visible = False
-            FillPUR_INVOICE("INVOICE", "B2BUR", lblnExportExcel)
+            FillPUR_INVOICE("INVOICE", "B2BUR", lShowAll)
         ElseIf rdB2BR.Checked = True Then
             Label8.Text = "Total No. of Records (B2BR) :"
             GBInvoiceDetails.Text = "B2BR INVOICE"
             gbGetSaleInvoice.Visible = False
-            FillPUR_INVOICE("INVOICE", "B2BR", lblnExportExcel)
+            FillPUR_INVOICE("INVOICE", "B2BR", lShowAll)
         ElseIf rdIMPGView.Checked = True Then
             Label8.Text = "Total No. of Records (IMPG) :"
             GBInvoiceDetails.Text = "IMPG"
             gbGetSaleInvoice.Visible = False
-            FillPUR_INVOICE("IMPG", "", lblnExportExcel)
+            FillPUR_INVOICE("IMPG", "", lShowAll)
         ElseIf rdCdnView.Checked = True Then
             Label8.Text = "Total No. of Records (CDN) :"
             GBInvoiceDetails.Text = "PURCHASE CDN"
             gbGetSaleInvoice.Visible = False
-            FillPUR_INVOICE("CDN", "", lblnExportExcel)
+            FillPUR_INVOICE("CDN", "", lShowAll)
         ElseIf rdPurchaseStatus.Checked = True Then
             GBInvoiceDetails.Text = "PURCHASE INVOICE STATUS"
             SetgbGetPurInvoice()

@@ -8,7 +8,7 @@ Partial Public Class frmGSTR
         ' the log.
         Dim ExcelArray(200000, 8) As Object
         Dim dtExcel, dtExcelStock As DataTable
-        Dim ex, sheet, W As Object, Seperator As String, HDRText As Object
+        Dim xlApp, sheet, W As Object, Seperator As String, lLastCol As Object
 
         Dim HeaderColumnName(7) As String
         Dim FileName, SheetName, Query, ExcelStock As String
@@ -34,12 +34,12 @@ Partial Public Class frmGSTR
         HeaderColumnName(7) = "Reason"
 
         Try
-            ex = CreateObject("Excel.Application")
-            W = ex.Workbooks.Add()
-            sheet = ex.Sheets(1)
+            xlApp = CreateObject("Excel.Application")
+            W = xlApp.Workbooks.Add()
+            sheet = xlApp.Sheets(1)
 
             ' "H" is the eighth column, matching the eight header names and array columns.
-            HDRText = "H"
+            lLastCol = "H"
 
 
             R = 0
@@ -65,31 +65,31 @@ Partial Public Class frmGSTR
 
             If R > 0 Then
                 With sheet
-                    .range("A1:" & HDRText & "1").Value = HeaderColumnName
+                    .range("A1:" & lLastCol & "1").Value = HeaderColumnName
                     ' Only the top R+1 by 8 block is written, e.g. R = 3 fills A2:H5.
                     .range("A2").Resize(R + 1, 8).Value = ExcelArray
-                    .range("A1:" & HDRText & R + 1).font.Name = "Rockwell"
+                    .range("A1:" & lLastCol & R + 1).font.Name = "Rockwell"
 
-                    .Range("A1:" & HDRText & "1").Interior.Colorindex = 34
-                    .Range("A1:" & HDRText & "1").Font.Color = 1
-                    .Range("A1:" & HDRText & "1").Font.Bold = True
-                    .Range("A1:" & HDRText & "1").Font.Size = 11
-                    .Range("A:" & HDRText).entirecolumn.autofit
+                    .Range("A1:" & lLastCol & "1").Interior.Colorindex = 34
+                    .Range("A1:" & lLastCol & "1").Font.Color = 1
+                    .Range("A1:" & lLastCol & "1").Font.Bold = True
+                    .Range("A1:" & lLastCol & "1").Font.Size = 11
+                    .Range("A:" & lLastCol).entirecolumn.autofit
                 End With
             End If
 
             ' The workbook is shown unsaved, even when nothing was written.
-            ex.visible = True
+            xlApp.visible = True
 
             W = Nothing
-            ex = Nothing
+            xlApp = Nothing
 
         Catch excError As Exception
             CreateTextFile("GSTR1Excel.txt", excError.Message, "ErrLog")
-            If ex IsNot Nothing Then
-                ex.DisplayAlerts = False
-                ex.Quit()
-                ex = Nothing
+            If xlApp IsNot Nothing Then
+                xlApp.DisplayAlerts = False
+                xlApp.Quit()
+                xlApp = Nothing
             End If
             MsgBox("Excel export failed: " & excError.Message, MsgBoxStyle.Exclamation)
 

@@ -5,7 +5,7 @@ Partial Public Class frmGSTR
 
     Private Sub btnFormat2_Click(sender As Object, e As EventArgs) Handles btnFormat2.Click
 
-        Dim lsaf As Object, lsVno As String
+        Dim lLastCol As Object, lsVno As String
         Dim lsParty As String, lsINVH As String
         Dim lsSQL As String
         Dim i As Long
@@ -23,9 +23,9 @@ Partial Public Class frmGSTR
         H = {"Date", "Invoice", "Party Name", "Amount", "Taxable", "CGST Amt.", "SGST Amt.", "IGST Amt.", "StateCode"}
         Dim lsBsf As String, lsConvCity As String
         Dim lsVtype As String
-        Dim cq As String = ""
+        Dim lGstinFilter As String = ""
 
-        Dim BtoAS As String
+        Dim lSaleType As String
 
         lsbf = ""
         lsVno = ""
@@ -37,31 +37,31 @@ Partial Public Class frmGSTR
         Dim lspos As String
         Dim excel, wb, ws
 
-        BtoAS = ""
+        lSaleType = ""
 
         Try
 
             excel = CreateObject("Excel.Application")
             wb = excel.Workbooks.Add
             ws = excel.Sheets(1)
-            lsaf = "I"
+            lLastCol = "I"
             i = 0
 
             ' B2C takes parties with no GST number, or whose voucher date falls before ae.appdt.
             ' B2B takes parties with a GST number whose voucher is on or after appdt, or who have
             ' no appdt.
             If rdB2C.Checked = True Then
-                BtoAS = "B2C"
-                cq = " (a.GSTno = '' or a.GSTno is null or (a.gstno <> '' and GS.vdt < ae.appdt)) and "
+                lSaleType = "B2C"
+                lGstinFilter = " (a.GSTno = '' or a.GSTno is null or (a.gstno <> '' and GS.vdt < ae.appdt)) and "
             ElseIf rdB2B.Checked = True Then
-                BtoAS = "B2B"
-                cq = " (a.GSTno <> '' and (GS.vdt >= ae.appdt or appdt is null)) and "
+                lSaleType = "B2B"
+                lGstinFilter = " (a.GSTno <> '' and (GS.vdt >= ae.appdt or appdt is null)) and "
             End If
-            ' CDN and Export are tested after B2C/B2B, so either one replaces the title in BtoAS
-            ' and runs its own query; cq only feeds the query in the final Else branch.
+            ' CDN and Export are tested after B2C/B2B, so either one replaces the title in lSaleType
+            ' and runs its own query; lGstinFilter only feeds the query in the final Else branch.
             If rdCdnView.Checked = True Then
-                BtoAS = "CDN"
-                BtoAS = "CDN"
+                lSaleType = "CDN"
+                lSaleType = "CDN"
 
                 ' The party comes from TrfAc unless TrfAc is empty, null or starts with '#', or
                 ' localcent is 'C'. In those cases s1.acno and s1.slcd are used. GST columns are
@@ -86,7 +86,7 @@ Partial Public Class frmGSTR
                        "group by s1.gstvno,s1.vdt,a.name,a.statecode,GS.BillAmt order by s1.vdt,s1.gstvno,a.name"
             ElseIf rdExportView.Checked = True Then
 
-                BtoAS = "EXPORT"
+                lSaleType = "EXPORT"
 
                 ' Export vouchers ('SE') join the party directly on acno and slcd, with no TrfAc
                 ' substitution.
@@ -120,7 +120,7 @@ Partial Public Class frmGSTR
                      " and iif(s1.trfac ='' or s1.TrfAc is null or LEFT(s1.trfac,1)='#'  or s1.localcent = 'C',s1.slcd,a.slcd)= a.slcd ) " & _
                      " left join acmextra ae " & _
                      " on s1.acno=ae.code )" & _
-                     " where" & cq & " s1.GSTvno <> '' and (GS.Vtype like 'S[0-9B]' or GS.vtype like 'Z[1-9]'" & _
+                     " where" & lGstinFilter & " s1.GSTvno <> '' and (GS.Vtype like 'S[0-9B]' or GS.vtype like 'Z[1-9]'" & _
                      " or GS.vtype like 'ES'" & _
                      " or (GS.vtype like 'BT' and GS.Lorc = 'C'))" & _
                      " and GS.vdt between #" & Format(dtpFrom.Value, "dd-MMM-yyyy") & "# " & _
@@ -156,29 +156,29 @@ Partial Public Class frmGSTR
             If i > 0 Then
 
                 With ws
-                    .range("A1:" & lsaf & "1").merge
-                    .range("A2:" & lsaf & "2").merge
+                    .range("A1:" & lLastCol & "1").merge
+                    .range("A2:" & lLastCol & "2").merge
                     ' -4108 is Excel's xlCenter.
-                    .range("A1:" & lsaf & "1").HorizontalAlignment = -4108
-                    .range("A1:" & lsaf & "1").Font.ColorIndex = 9
-                    .range("A1:" & lsaf & "1").Font.Size = 12
-                    .range("A1:" & lsaf & "1").Value = BtoAS & " INVOICES"
-                    .range("A1:" & lsaf & "1").Font.Bold = True
-                    .range("A1:" & lsaf & "1").Font.Underline = True
-                    .range("A2:" & lsaf & "2").Value = "From : " & dtpFrom.Value & "  To :" & dtpTo.Value
-                    .range("A2:" & lsaf & "2").Font.Bold = True
-                    .range("A2:" & lsaf & "2").Font.Underline = True
-                    .range("A4:" & lsaf & "4").Value = H
+                    .range("A1:" & lLastCol & "1").HorizontalAlignment = -4108
+                    .range("A1:" & lLastCol & "1").Font.ColorIndex = 9
+                    .range("A1:" & lLastCol & "1").Font.Size = 12
+                    .range("A1:" & lLastCol & "1").Value = lSaleType & " INVOICES"
+                    .range("A1:" & lLastCol & "1").Font.Bold = True
+                    .range("A1:" & lLastCol & "1").Font.Underline = True
+                    .range("A2:" & lLastCol & "2").Value = "From : " & dtpFrom.Value & "  To :" & dtpTo.Value
+                    .range("A2:" & lLastCol & "2").Font.Bold = True
+                    .range("A2:" & lLastCol & "2").Font.Underline = True
+                    .range("A4:" & lLastCol & "4").Value = H
                     ' The i+1 rows include one blank row past the data. For 3 invoices, A5:I8 is
                     ' filled and row 8 stays empty. The tenth array column is dropped.
                     .range("A5").Resize(i + 1, 9).Value = arr
-                    .range("A1:" & lsaf & (i + 4)).Font.Name = "Rockwell"
-                    .range("A4:" & lsaf & "4").Interior.Colorindex = 34
-                    .range("A4:" & lsaf & "4").Font.Color = 1
-                    .range("A4:" & lsaf & "4").Font.Bold = True
+                    .range("A1:" & lLastCol & (i + 4)).Font.Name = "Rockwell"
+                    .range("A4:" & lLastCol & "4").Interior.Colorindex = 34
+                    .range("A4:" & lLastCol & "4").Font.Color = 1
+                    .range("A4:" & lLastCol & "4").Font.Bold = True
 
-                    .range("A4:" & lsaf & "4").Font.Size = 11
-                    .Range("A:" & lsaf).entirecolumn.autofit
+                    .range("A4:" & lLastCol & "4").Font.Size = 11
+                    .Range("A:" & lLastCol).entirecolumn.autofit
 
                 End With
             End If

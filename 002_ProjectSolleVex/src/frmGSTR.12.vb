@@ -14,14 +14,14 @@ Partial Public Class frmGSTR
         Dim tblCustomer As New DataTable
         Dim mQry As String
         Dim mSaleType As String
-        Dim mWithSign As String = ""
+        Dim lGstinFilter As String = ""
         Dim mWithoutSign As String = ""
         Dim mCrTrfAc As String = ""
         Dim mSField As String = ""
         Dim mDrCheck As String = ""
         Dim cntrow As Long
 
-        Dim mHeaderRowStart As Object
+        Dim lLastCol As Object
         Dim Heading(12) As String
         Heading(0) = "Date"
         Heading(1) = "Invoice"
@@ -50,24 +50,24 @@ Partial Public Class frmGSTR
             xlSheet = xlapp.Sheets(1)
 
             ' "M" is the 13th column, matching the 13 headings A through M.
-            mHeaderRowStart = "M"
+            lLastCol = "M"
             cntrow = 0
             If Me.rdB2C.Checked = True Then
                 mSaleType = "B2C"
                 ' A party counts as B2C when it has no GSTIN or when the invoice predates appdt.
                 ' The condition ends in " and " because it is spliced into the general query's
                 ' WHERE.
-                mWithSign = " (a.GSTno = '' or a.GSTno is null or (a.gstno <> '' and GS.vdt < ae.appdt)) and "
+                lGstinFilter = " (a.GSTno = '' or a.GSTno is null or (a.gstno <> '' and GS.vdt < ae.appdt)) and "
             ElseIf Me.rdB2B.Checked Then
                 mSaleType = "B2B"
                 ' A party with a GSTIN but no acmextra row has a null appdt and still counts as
                 ' B2B. In the B2C test the comparison with null fails, so such a party never lands
                 ' there.
-                mWithSign = " (a.GSTno <> '' and (GS.vdt >= ae.appdt or appdt is null)) and "
+                lGstinFilter = " (a.GSTno <> '' and (GS.vdt >= ae.appdt or appdt is null)) and "
             End If
 
             ' This If is separate from the B2B/B2C one, so CDN or Export overrides mSaleType.
-            ' mWithSign is only spliced into the general query. With no option checked the general
+            ' lGstinFilter is only spliced into the general query. With no option checked the general
             ' query runs unfiltered and the title reads " INVOICES".
             If Me.rdCdnView.Checked = True Then
                 mSaleType = "CDN"
@@ -129,7 +129,7 @@ Partial Public Class frmGSTR
                                               "= str(a.code)  and iif(s1.trfac ='' or s1.TrfAc is null or LEFT(s1.trfac,1)='#'  or s1.localcent = 'C',s1.slcd ,a.slcd )= a.slcd ) " &
                                               " left join acmextra ae " &
                                               " on s1.acno=ae.code ) " &
-                                              " where" & mWithSign &
+                                              " where" & lGstinFilter &
                                               " s1.GSTvno <> '' and (GS.Vtype like 'S[0-9B]' or GS.vtype like 'Z[1-9]' or GS.vtype like 'ES' or (GS.vtype like 'BT' and GS.Lorc = 'C'))" &
                                               " and GS.vdt between #" & Format(dtpFrom.Value, "dd-MMM-yyyy") & "# and #" & Format(dtpTo.Value, "dd-MMM-yyyy") & "#" &
                                               " order by s1.vdt,s1.gstvno,a.name"
@@ -162,30 +162,30 @@ Partial Public Class frmGSTR
             ' With no rows nothing is written, but the empty workbook is still shown.
             If cntrow > 0 Then
                 With xlSheet
-                    .range("A1:" & mHeaderRowStart & "1").merge
-                    .range("A2:" & mHeaderRowStart & "2").merge
+                    .range("A1:" & lLastCol & "1").merge
+                    .range("A2:" & lLastCol & "2").merge
                     ' -4108 is Excel's xlCenter alignment constant.
-                    .range("A1:" & mHeaderRowStart & "1").HorizontalAlignment = -4108
-                    .range("A1:" & mHeaderRowStart & "1").Font.ColorIndex = 9
-                    .range("A1:" & mHeaderRowStart & "1").Font.Size = 12
-                    .range("A1:" & mHeaderRowStart & "1").Value = mSaleType & " INVOICES"
-                    .range("A1:" & mHeaderRowStart & "1").Font.Bold = True
-                    .range("A1:" & mHeaderRowStart & "1").Font.Underline = True
-                    .range("A2:" & mHeaderRowStart & "2").Value = "From : " & Me.dtpFrom.Value & "  To :" & Me.dtpTo.Value
-                    .range("A2:" & mHeaderRowStart & "2").Font.Bold = True
-                    .range("A2:" & mHeaderRowStart & "2").Font.Underline = True
+                    .range("A1:" & lLastCol & "1").HorizontalAlignment = -4108
+                    .range("A1:" & lLastCol & "1").Font.ColorIndex = 9
+                    .range("A1:" & lLastCol & "1").Font.Size = 12
+                    .range("A1:" & lLastCol & "1").Value = mSaleType & " INVOICES"
+                    .range("A1:" & lLastCol & "1").Font.Bold = True
+                    .range("A1:" & lLastCol & "1").Font.Underline = True
+                    .range("A2:" & lLastCol & "2").Value = "From : " & Me.dtpFrom.Value & "  To :" & Me.dtpTo.Value
+                    .range("A2:" & lLastCol & "2").Font.Bold = True
+                    .range("A2:" & lLastCol & "2").Font.Underline = True
                     ' A one-dimensional array assigned to a row range fills it across the columns.
-                    .range("A4:" & mHeaderRowStart & "4").Value = mHead
+                    .range("A4:" & lLastCol & "4").Value = mHead
                     ' bGrid is far larger than the target range, so Excel fills the range from the
                     ' array's top-left and drops the rest. Data begins at row 5, leaving row 3
                     ' blank under the two title rows.
                     .range("A5").Resize(cntrow + 1, 13).Value = bGrid
-                    .range("A1:" & mHeaderRowStart & cntrow + 4).Font.Name = "Rockwell"
-                    .range("A4:" & mHeaderRowStart & "4").Interior.Colorindex = 34
-                    .range("A4:" & mHeaderRowStart & "4").Font.Color = 1
-                    .range("A4:" & mHeaderRowStart & "4").Font.Bold = True
-                    .range("A4:" & mHeaderRowStart & "4").Font.Size = 11
-                    .Range("A:" & mHeaderRowStart).entirecolumn.autofit
+                    .range("A1:" & lLastCol & cntrow + 4).Font.Name = "Rockwell"
+                    .range("A4:" & lLastCol & "4").Interior.Colorindex = 34
+                    .range("A4:" & lLastCol & "4").Font.Color = 1
+                    .range("A4:" & lLastCol & "4").Font.Bold = True
+                    .range("A4:" & lLastCol & "4").Font.Size = 11
+                    .Range("A:" & lLastCol).entirecolumn.autofit
 
                 End With
             End If

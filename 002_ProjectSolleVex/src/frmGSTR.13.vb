@@ -135,7 +135,7 @@ Partial Public Class frmGSTR
         Dim lBatch As Integer
         lBatch = gBatch
 
-        Dim lTableNm As String = ""
+        Dim lListKey As String = ""
         Application.DoEvents()
         Try
             If Not CheckForInternetConnection() Then
@@ -145,19 +145,19 @@ Partial Public Class frmGSTR
 
         End Try
 
-        Dim lErrLog As String
+        Dim lUrl As String
 
         ' B2B and B2C share one table and endpoint. Any type other than B2B, B2C or CDN is sent as
         ' export.
         If lSaleType = "B2B" Or lSaleType = "B2C" Then
-            lTableNm = "salesinvoicelist"
-            lErrLog = mUrl_SaleInvoice
+            lListKey = "salesinvoicelist"
+            lUrl = mUrl_SaleInvoice
         ElseIf lSaleType = "CDN" Then
-            lTableNm = "salescdnlist"
-            lErrLog = mUrl_SaleCdn
+            lListKey = "salescdnlist"
+            lUrl = mUrl_SaleCdn
         Else
-            lTableNm = "exportinvlist"
-            lErrLog = mUrl_SaleExport
+            lListKey = "exportinvlist"
+            lUrl = mUrl_SaleExport
         End If
 
         Dim mNoOfRows As Integer
@@ -220,10 +220,10 @@ Partial Public Class frmGSTR
                         If mDTTemp.Rows.Count > 0 Then
                             ' The service expects the rows as a JSON array under a key named after
                             ' the table, e.g. {"salescdnlist":[...]}.
-                            lPostData = "{""" + lTableNm + """:" + mJsonString + "}"
+                            lPostData = "{""" + lListKey + """:" + mJsonString + "}"
                             System.Threading.Thread.Sleep(2000)
 
-                            mStrResponse = methodRequest(lErrLog, lPostData, "POST", lSaleType)
+                            mStrResponse = methodRequest(lUrl, lPostData, "POST", lSaleType)
 
                             CreateTextFile1("SaleDet_" + Replace(Date.Now, ":", ".") + ".txt", mStrResponse + lPostData, "ErrLog")
 
@@ -368,7 +368,6 @@ Partial Public Class frmGSTR
 
         Dim req As HttpWebRequest
         Dim sr As StreamReader
-        Dim err As HttpWebResponse
 
         Dim result As String = ""
 
@@ -398,7 +397,6 @@ Partial Public Class frmGSTR
 
             ' An HTTP error status raises WebException. The error body is returned as the result
             ' so the caller can read the service's message.
-            err = TryCast(ex.Response, System.Net.HttpWebResponse)
 
             strreader = New StreamReader(ex.Response.GetResponseStream)
             str = strreader.ReadToEnd()

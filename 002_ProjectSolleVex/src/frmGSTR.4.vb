@@ -15,13 +15,13 @@ Partial Public Class frmGSTR
         Dim lResult As Boolean
         Dim k As Integer
         Dim strFinal As String = ""
-        Dim ltblName As String = ""
+        Dim lCdi As String = ""
         Dim JsonString As String = ""
         Dim lInvoiceNo As String = ""
         Dim lDs As New DataSet
 
-        Dim StartIndex As Integer
-        Dim EndIndex As Integer
+        Dim lBatchEndRow As Integer
+        Dim lBatchSize As Integer
 
         Dim Dt As New DataTable
         Dim dtItems As New DataTable
@@ -33,8 +33,8 @@ Partial Public Class frmGSTR
         Dim j As Integer
         Dim llblTotalRecCount As Integer
 
-        StartIndex = 500
-        EndIndex = 500
+        lBatchEndRow = 500
+        lBatchSize = 500
 
         Application.DoEvents()
 
@@ -71,9 +71,9 @@ Partial Public Class frmGSTR
                 lInvoiceNo = lInvoiceNo & "'" & Replace(GridInvoice.Item("invoiceNo", k).Value.ToString, "'", "''") & "',"
 
                 ' A batch closes every 500 rows or at the last row. With 1200 rows it closes at
-                ' rows 500, 1000 and 1200, giving batches of 500, 500 and 200. StartIndex only
+                ' rows 500, 1000 and 1200, giving batches of 500, 500 and 200. lBatchEndRow only
                 ' advances when a batch is sent.
-                If lInvoiceNo <> "" And (StartIndex = k + 1 Or llblTotalRecCount = k + 1) Then
+                If lInvoiceNo <> "" And (lBatchEndRow = k + 1 Or llblTotalRecCount = k + 1) Then
                     Try
                         ' Both work tables are dropped before each batch, so the reads below see
                         ' only what this batch's GSTRInvoiceData call leaves.
@@ -103,8 +103,8 @@ Partial Public Class frmGSTR
                         'Now add other inner data by looping for loop
                         For j = 0 To jArraAllRecord.Count - 1
                             ' The cdi value of each header row selects its item rows by invoiceNo.
-                            ltblName = jArraAllRecord.Item(j)("cdi").ToString
-                            dtItems = gda.GetDataTable("select * from zzTmpUploadItemsGSTR where invoiceNo in ('" & Replace(ltblName, "'", "''") & "')")
+                            lCdi = jArraAllRecord.Item(j)("cdi").ToString
+                            dtItems = gda.GetDataTable("select * from zzTmpUploadItemsGSTR where invoiceNo in ('" & Replace(lCdi, "'", "''") & "')")
                             ' invoiceNo only links items to their header, so it is removed before
                             ' the items are turned into JSON.
                             dtItems.Columns.Remove("invoiceNo")
@@ -113,7 +113,7 @@ Partial Public Class frmGSTR
                             dtItems.Dispose()
 
                             ' A header with no item rows is left out of the request.
-                            If ltblName <> "" And lJsonString <> "" Then
+                            If lCdi <> "" And lJsonString <> "" Then
                                 ' The serialized header ends in "}". Cutting that brace and
                                 ' appending the items turns {"cdi":"A1"} into
                                 ' {"cdi":"A1","items":[...]},
@@ -123,7 +123,7 @@ Partial Public Class frmGSTR
                                 JsonString = ""
                                 lJsonString = ""
                             End If
-                            ltblName = ""
+                            lCdi = ""
                         Next
 
                         'use this finak json and call api
@@ -147,7 +147,7 @@ Partial Public Class frmGSTR
                             If CheckStatusErr() Then
                                 CreateTextFile("GSTR1SaleInv_Errlog_" & mStatusCode.ToString & "_" & Replace(System.DateTime.Now, ":", ".") & ".txt", mStrResponse & vbCrLf & strFinal, "ErrLog")
                             Else
-                                For nRow As Integer = StartIndex - EndIndex To k
+                                For nRow As Integer = lBatchEndRow - lBatchSize To k
                                     GridInvoice.Rows(nRow).DefaultCellStyle.ForeColor = Color.Green
                                     GridInvoice.Rows(nRow).DefaultCellStyle.SelectionForeColor = Color.Green
                                 Next
@@ -185,7 +185,7 @@ Partial Public Class frmGSTR
                         End If
                     End If
                     lInvoiceNo = ""
-                    StartIndex = StartIndex + EndIndex
+                    lBatchEndRow = lBatchEndRow + lBatchSize
                 End If
             Next
         Catch ex As Exception
@@ -228,13 +228,13 @@ Partial Public Class frmGSTR
         Dim lResult As Boolean
         Dim k As Integer
         Dim strFinal As String = ""
-        Dim ltblName As String = ""
+        Dim lCdi As String = ""
         Dim JsonString As String = ""
         Dim lInvoiceNo As String = ""
 
 
-        Dim StartIndex As Integer
-        Dim EndIndex As Integer
+        Dim lBatchEndRow As Integer
+        Dim lBatchSize As Integer
 
         Dim Dt As New DataTable
         Dim dtItems As New DataTable
@@ -246,8 +246,8 @@ Partial Public Class frmGSTR
         Dim j As Integer
         Dim llblTotalRecCount As Integer
 
-        StartIndex = 2000
-        EndIndex = 2000
+        lBatchEndRow = 2000
+        lBatchSize = 2000
 
         Application.DoEvents()
 
@@ -280,8 +280,8 @@ Partial Public Class frmGSTR
 
                 ' A batch closes every 2000 grid rows or at the last row. Unticked rows still
                 ' count toward the 2000, and a window with no ticked invoices is skipped.
-                If lInvoiceNo = "" And StartIndex = k + 1 Then StartIndex = StartIndex + EndIndex
-                If lInvoiceNo <> "" And (StartIndex = k + 1 Or llblTotalRecCount = k + 1) Then
+                If lInvoiceNo = "" And lBatchEndRow = k + 1 Then lBatchEndRow = lBatchEndRow + lBatchSize
+                If lInvoiceNo <> "" And (lBatchEndRow = k + 1 Or llblTotalRecCount = k + 1) Then
 
                     Try
                         gda.InsertUpdateDeleteRecord("drop table zzTmpUploadGSTR")
@@ -310,13 +310,13 @@ Partial Public Class frmGSTR
                             ' The item table from the previous pass is disposed here, before the
                             ' next one is loaded.
                             dtItems.Dispose()
-                            ltblName = jArraAllRecord.Item(j)("cdi").ToString
-                            dtItems = gda.GetDataTable("select * from zzTmpUploadItemsGSTR where invoiceNo in ('" & Replace(ltblName, "'", "''") & "')")
+                            lCdi = jArraAllRecord.Item(j)("cdi").ToString
+                            dtItems = gda.GetDataTable("select * from zzTmpUploadItemsGSTR where invoiceNo in ('" & Replace(lCdi, "'", "''") & "')")
                             dtItems.Columns.Remove("invoiceNo")
                             JsonString = JsonConvert.SerializeObject(jArraAllRecord.Item(j))
                             lJsonString = CreateJson(dtItems)
 
-                            If ltblName <> "" And lJsonString <> "" Then
+                            If lCdi <> "" And lJsonString <> "" Then
                                 strFinal = strFinal & JsonString
                                 strFinal = Strings.Left(strFinal, Len(strFinal) - 1)
                                 strFinal = strFinal & ",""items"":" & lJsonString & "},"
@@ -324,7 +324,7 @@ Partial Public Class frmGSTR
                                 lJsonString = ""
 
                             End If
-                            ltblName = ""
+                            lCdi = ""
                         Next
 
                         'use this finak json and call api
@@ -338,7 +338,7 @@ Partial Public Class frmGSTR
                                 CreateTextFile("GSTR1SaleFailedInv_Errlog_" & mStatusCode.ToString & "_" & Replace(System.DateTime.Now, ":", ".") & ".txt", mStrResponse & vbCrLf & strFinal, "ErrLog")
                             Else
                                 ' Ticked rows turn green once the service has answered for their batch.
-                                For nRow As Integer = StartIndex - EndIndex To k
+                                For nRow As Integer = lBatchEndRow - lBatchSize To k
                                     If grid_SaleInvoice.Item("Tag", nRow).Value = True Then
                                         grid_SaleInvoice.Rows(nRow).DefaultCellStyle.ForeColor = Color.Green
                                         grid_SaleInvoice.Rows(nRow).DefaultCellStyle.SelectionForeColor = Color.Green
@@ -372,7 +372,7 @@ Partial Public Class frmGSTR
                         End If
                     End If
                     lInvoiceNo = ""
-                    StartIndex = StartIndex + EndIndex
+                    lBatchEndRow = lBatchEndRow + lBatchSize
                 End If
             Next
         Catch ex As Exception

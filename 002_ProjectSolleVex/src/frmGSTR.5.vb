@@ -16,7 +16,7 @@ Partial Public Class frmGSTR
                                        Optional ByVal lAmendment As Boolean = False)
         Dim lResult As Boolean
         Dim lReqArray As JArray
-        Dim lReqObject As JObject
+        Dim lRespObject As JObject
         Dim lReqstring As String = ""
 
         Dim lVno As String = ""
@@ -123,8 +123,8 @@ Partial Public Class frmGSTR
                                 End If
                             Next
 
-                            lReqObject = JObject.Parse(mStrResponse)
-                            lTransid = lReqObject.GetValue("transid")
+                            lRespObject = JObject.Parse(mStrResponse)
+                            lTransid = lRespObject.GetValue("transid")
 
                             If (Not lTransid Is Nothing) Then
                                 If Long.TryParse(lTransid.ToString, Globalization.NumberStyles.Integer, Globalization.CultureInfo.InvariantCulture, lTransidNo) Then
@@ -172,7 +172,7 @@ Partial Public Class frmGSTR
         Finally
             lDt = Nothing
             lReqArray = Nothing
-            lReqObject = Nothing
+            lRespObject = Nothing
 
             ShowHideMessage(False, "Generating Data Please wait...")
             ProgressBar1.Value = 0

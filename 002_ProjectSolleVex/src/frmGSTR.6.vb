@@ -24,7 +24,7 @@ Partial Public Class frmGSTR
         Dim rsExcel As OleDbDataReader
         Dim dtHelp As DataTable
         Dim dtProdHelp As DataTable
-        Dim slvSheet As Object
+        Dim xlApp As Object
         Dim cInvSeries As String
         ' There is room for 200,001 rows. A larger table raises an index error, which lands in the
         ' Catch, so no sheet is shown.
@@ -43,7 +43,7 @@ Partial Public Class frmGSTR
         Dim strQ As String
         Dim nId As Long
         rsExcel = Nothing
-        slvSheet = Nothing
+        xlApp = Nothing
         Try
             Dim headers(36) As String
             headers(0) = "GSTIN/ UIN of the customer" & vbTab & "Name of the customer"
@@ -86,9 +86,9 @@ Partial Public Class frmGSTR
             headers = headers(0).Split(vbTab).Concat(headers.Skip(1)).ToArray()
 
             cInvSeries = ""
-            slvSheet = CreateObject("Excel.Application")
-            wb = slvSheet.Workbooks.Add
-            wssheet = slvSheet.Sheets(1)
+            xlApp = CreateObject("Excel.Application")
+            wb = xlApp.Workbooks.Add
+            wssheet = xlApp.Sheets(1)
 
             ' AL is the 38th column, the width that Resize writes for the data rows.
             cCol = "AL"
@@ -186,17 +186,17 @@ Partial Public Class frmGSTR
 
             ' Setting the references to Nothing does not quit Excel. The visible instance is left
             ' for the user to save or close.
-            slvSheet.visible = True
+            xlApp.visible = True
             wb = Nothing
-            slvSheet = Nothing
+            xlApp = Nothing
 
         Catch ex As Exception
             ' Failures are logged to the ErrLog file and shown.
             CreateTextFile("GSTR1B2BorB2C.txt", ex.Message, "ErrLog")
             If rsExcel IsNot Nothing AndAlso Not rsExcel.IsClosed Then rsExcel.Close()
-            If slvSheet IsNot Nothing Then
-                slvSheet.DisplayAlerts = False
-                slvSheet.Quit()
+            If xlApp IsNot Nothing Then
+                xlApp.DisplayAlerts = False
+                xlApp.Quit()
             End If
             MsgBox(ex.Message)
         End Try
@@ -208,7 +208,7 @@ Partial Public Class frmGSTR
         Dim rsExcel As OleDbDataReader
         Dim dtHelp As DataTable
         Dim dtProdHelp As DataTable
-        Dim slvSheet As Object
+        Dim xlApp As Object
         Dim cInvSeries As String
         Dim dims(200000, 34) As Object
         Dim wb, wssheet As Object
@@ -259,9 +259,9 @@ Partial Public Class frmGSTR
             headers(34) = "Bussiness Name"
 
             cInvSeries = ""
-            slvSheet = CreateObject("Excel.Application")
-            wb = slvSheet.Workbooks.Add
-            wssheet = slvSheet.Sheets(1)
+            xlApp = CreateObject("Excel.Application")
+            wb = xlApp.Workbooks.Add
+            wssheet = xlApp.Sheets(1)
 
             ' AI is the 35th column, one per entry in headers(0..34).
             cCol = "AI"
@@ -332,16 +332,16 @@ Partial Public Class frmGSTR
                 End With
             End If
 
-            slvSheet.visible = True
+            xlApp.visible = True
             wb = Nothing
-            slvSheet = Nothing
+            xlApp = Nothing
 
         Catch ex As Exception
             CreateTextFile("GSTR2.txt", ex.Message, "ErrLog")
             If rsExcel IsNot Nothing AndAlso Not rsExcel.IsClosed Then rsExcel.Close()
-            If slvSheet IsNot Nothing Then
-                slvSheet.DisplayAlerts = False
-                slvSheet.Quit()
+            If xlApp IsNot Nothing Then
+                xlApp.DisplayAlerts = False
+                xlApp.Quit()
             End If
             MsgBox(ex.Message)
         End Try

@@ -81,14 +81,14 @@ Partial Public Class frmGSTR
 
     Private Sub FillInvalidSaleInvSummary()
 
-        Dim lInvoiceNo As Int32 = 0
+        Dim lVno As Int32 = 0
         Dim lVType As String = ""
         Dim lDate As String = "01-Jan-2000"
         Dim lTAB As System.Data.DataTable
         Try
             ' On a padding row the defaults are kept: number 0, an empty type and 01-Jan-2000.
             If Not IsDBNull(grid_SaleInvoice.CurrentRow.Cells("Vno").Value) Then
-                lInvoiceNo = grid_SaleInvoice.CurrentRow.Cells("Vno").Value
+                lVno = grid_SaleInvoice.CurrentRow.Cells("Vno").Value
                 lVType = grid_SaleInvoice.Item("Vtype", grid_SaleInvoice.CurrentRow.Index).Value
                 ' The date is rebuilt as dd-MMM-yyyy so it can be placed between # marks as a date
                 ' literal in the query below.
@@ -96,7 +96,7 @@ Partial Public Class frmGSTR
             End If
             ' Single quotes in the type are doubled to keep the string literal intact. Vno is an
             ' integer, so it is inserted unquoted.
-            mStrsql = "select G.HSNCode as hsnsac,G.GSTOn as taxablevalue,G.IGSTPer as igstRate,G.IGSTAmt as igstAmount,G.CGSTPer as cgstRate,G.CGSTAmt as cgstAmount, G.SGSTPer as sgstRate,G.SGSTAmt as sgstAmount,G.TotQty as quantity,G.GSTCessPer as cessRate,G.GSTCessAmt as cessAmount from SP1Gst G  where G.vno=" & lInvoiceNo & " and G.vtype='" & lVType.Replace("'", "''") & "' and G.vdt=#" & lDate & "#"
+            mStrsql = "select G.HSNCode as hsnsac,G.GSTOn as taxablevalue,G.IGSTPer as igstRate,G.IGSTAmt as igstAmount,G.CGSTPer as cgstRate,G.CGSTAmt as cgstAmount, G.SGSTPer as sgstRate,G.SGSTAmt as sgstAmount,G.TotQty as quantity,G.GSTCessPer as cessRate,G.GSTCessAmt as cessAmount from SP1Gst G  where G.vno=" & lVno & " and G.vtype='" & lVType.Replace("'", "''") & "' and G.vdt=#" & lDate & "#"
             lTAB = gda.GetDataTable(mStrsql)
 
             ' Pads the summary to at least 6 rows. For example, 2 rows get 4 blank rows added (i =

@@ -23,9 +23,9 @@ Partial Public Class frmGSTR
             ExlApp = CreateObject("Excel.Application")
             ExlBooks = ExlApp.Workbooks.Add
             ExlSheets = ExlApp.Sheets(1)
-            Dim iRowIndx As Object
+            Dim lLastCol As Object
             ' Last column of the sheet, matching the eight headings in arrColhead.
-            iRowIndx = "H"
+            lLastCol = "H"
 
             RowCnt = 0
             ' If no option is checked, the title reads just " INVOICES".
@@ -72,30 +72,30 @@ Partial Public Class frmGSTR
             If RowCnt > 0 Then
 
                 With ExlSheets
-                    .range("A1:" & iRowIndx & "1").merge()
-                    .range("A2:" & iRowIndx & "2").merge()
+                    .range("A1:" & lLastCol & "1").merge()
+                    .range("A2:" & lLastCol & "2").merge()
                     ' -4108 is Excel's xlCenter.
-                    .range("A1:" & iRowIndx & "1").HorizontalAlignment = -4108
-                    .range("A1:" & iRowIndx & "1").Font.ColorIndex = 9
-                    .range("A1:" & iRowIndx & "1").Font.Size = 12
-                    .range("A1:" & iRowIndx & "1").Value = strInvoicetype & " INVOICES"
-                    .range("A1:" & iRowIndx & "1").Font.Bold = True
-                    .range("A1:" & iRowIndx & "1").Font.Underline = True
+                    .range("A1:" & lLastCol & "1").HorizontalAlignment = -4108
+                    .range("A1:" & lLastCol & "1").Font.ColorIndex = 9
+                    .range("A1:" & lLastCol & "1").Font.Size = 12
+                    .range("A1:" & lLastCol & "1").Value = strInvoicetype & " INVOICES"
+                    .range("A1:" & lLastCol & "1").Font.Bold = True
+                    .range("A1:" & lLastCol & "1").Font.Underline = True
 
-                    .range("A2:" & iRowIndx & "2").Value = "From : " & dtpFrom.Value & "  To :" & dtpTo.Value
-                    .range("A2:" & iRowIndx & "2").Font.Bold = True
-                    .range("A2:" & iRowIndx & "2").Font.Underline = True
+                    .range("A2:" & lLastCol & "2").Value = "From : " & dtpFrom.Value & "  To :" & dtpTo.Value
+                    .range("A2:" & lLastCol & "2").Font.Bold = True
+                    .range("A2:" & lLastCol & "2").Font.Underline = True
 
-                    .range("A4:" & iRowIndx & "4").Value = arrColhead
+                    .range("A4:" & lLastCol & "4").Value = arrColhead
                     ' The array goes in from its top-left, filling rows 5 to RowCnt + 5.
                     .range("A5").Resize(RowCnt + 1, 8).Value = ArrDtl
-                    .range("A1:" & iRowIndx & RowCnt + 4).Font.Name = "Rockwell"
+                    .range("A1:" & lLastCol & RowCnt + 4).Font.Name = "Rockwell"
 
-                    .range("A4:" & iRowIndx & "4").Interior.Colorindex = 34
-                    .range("A4:" & iRowIndx & "4").Font.Color = 1
-                    .range("A4:" & iRowIndx & "4").Font.Bold = True
-                    .range("A4:" & iRowIndx & "4").Font.Size = 11
-                    .Range("A:" & iRowIndx).entirecolumn.autofit()
+                    .range("A4:" & lLastCol & "4").Interior.Colorindex = 34
+                    .range("A4:" & lLastCol & "4").Font.Color = 1
+                    .range("A4:" & lLastCol & "4").Font.Bold = True
+                    .range("A4:" & lLastCol & "4").Font.Size = 11
+                    .Range("A:" & lLastCol).entirecolumn.autofit()
                 End With
 
 

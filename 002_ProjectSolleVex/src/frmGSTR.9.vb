@@ -16,14 +16,14 @@ Partial Public Class frmGSTR
         Dim oFSO As Object
         Dim xlBook As Object
         Dim oSheet As Object
-        Dim lAmtsTobePosted As Object
-        Dim lCancelledInvCnd As String = ""
+        Dim lLastCol As Object
+        Dim lB2BHeaderCols As String = ""
         Dim lCstr1 As String = ""
-        Dim lInvoiceNo As String = ""
+        Dim lGstinFilter As String = ""
         Dim lSaleInfo As String = ""
         Dim lSaleType_SaleInv As String = lSaleType + "_SaleInv"
-        Dim dtMaindet As New DataTable
-        Dim dtDetails As New DataTable
+        Dim dtLines As New DataTable
+        Dim dtHeader As New DataTable
         Dim llasrno As Long
 
         ' The order here must match the PostingArr column indexes 0 to 51. There are 52 entries,
@@ -87,13 +87,13 @@ Partial Public Class frmGSTR
             If lSaleType = "B2B" Then
                 ' Only B2B gets inv_typ and ctin prepended to its header select. For the other
                 ' types this and the filter stay empty, so their queries are built without them.
-                lCancelledInvCnd = " 'R' as inv_typ,a.Gstno as ctin,"
+                lB2BHeaderCols = " 'R' as inv_typ,a.Gstno as ctin,"
                 ' B2B needs a non-empty GSTIN, with the voucher dated on or after appdt or no
                 ' appdt at all. The B2C filter below is the complement, so a party with a GSTIN
                 ' lands in B2C only for vouchers dated before appdt.
-                lInvoiceNo = "a.GSTno <> '' and (GS.vdt >= ae.appdt or appdt is null) and "
+                lGstinFilter = "a.GSTno <> '' and (GS.vdt >= ae.appdt or appdt is null) and "
             ElseIf lSaleType = "B2C" Then
-                lInvoiceNo = "(a.GSTno = '' or a.GSTno is null or (a.gstno <> '' and GS.vdt < ae.appdt)) and "
+                lGstinFilter = "(a.GSTno = '' or a.GSTno is null or (a.gstno <> '' and GS.vdt < ae.appdt)) and "
             End If
             oFSO = CreateObject("Scripting.FileSystemObject")
             xlApp = CreateObject("Excel.Application")
@@ -102,7 +102,7 @@ Partial Public Class frmGSTR
 
             ' AZ is the 52nd column letter (Z is 26, AA is 27, AZ is 52), matching the 52 headers
             ' and array columns.
-            lAmtsTobePosted = "AZ"
+            lLastCol = "AZ"
             llasrno = 0
             ' Each picked grid row runs its own header query and line query. The line items of
             ' every invoice are appended in grid order.
@@ -115,7 +115,7 @@ Partial Public Class frmGSTR
                     ' The result has one row per matching voucher. Style 103 gives dd/mm/yyyy, and
                     ' the slashes are stripped, so 05/07/2017 becomes 05072017. pos is the first
                     ' two characters of the GSTIN in control.
-                    dtDetails = gda.GetDataTable("select " + lCancelledInvCnd + " case when s1.acno = -1 then s1.Narr1 else a.Name end as cname,a.email as cemail,s1.GSTvno as cdi,s1.GSTvno as inum,replace(Convert(nvarchar,GS.vdt,103),'/','') as idt,GS.BillAmt as val, (select substring(gstno,1,2) from control) as pos,'N' as rchrg,'' as self_inum,'N' as is_isd_self_inv,'' as entry_dt, '' as etin,case when ae.gsttype = 'C' then 'Y' else 'N' end as comptxp from SP1GstSumm GS " & _
+                    dtHeader = gda.GetDataTable("select " + lB2BHeaderCols + " case when s1.acno = -1 then s1.Narr1 else a.Name end as cname,a.email as cemail,s1.GSTvno as cdi,s1.GSTvno as inum,replace(Convert(nvarchar,GS.vdt,103),'/','') as idt,GS.BillAmt as val, (select substring(gstno,1,2) from control) as pos,'N' as rchrg,'' as self_inum,'N' as is_isd_self_inv,'' as entry_dt, '' as etin,case when ae.gsttype = 'C' then 'Y' else 'N' end as comptxp from SP1GstSumm GS " & _
                 " inner join Salepurchase1 s1 " & _
                 " on (s1.Vdt = GS.Vdt and S1.vtyp = GS.Vtype and S1.Vno = GS.vno)" & _
                 " inner join Acm a " & _
@@ -123,25 +123,25 @@ Partial Public Class frmGSTR
                 " a.slcd = s1.slcd " & _
                 " left join acmextra ae " & _
                 " on (a.code=ae.code and a.slcd = ae.slcd)" & _
-                " where " + lInvoiceNo + " GS.vdt between '" & Format(dtpFrom.Value, "dd-MMM-yyyy") & "' and '" & Format(dtpTo.Value, "dd-MMM-yyyy") & "' and s1.GSTvno in(" & lCstr1 & ")")
-                    If dtDetails.Rows.Count > 0 Then
+                " where " + lGstinFilter + " GS.vdt between '" & Format(dtpFrom.Value, "dd-MMM-yyyy") & "' and '" & Format(dtpTo.Value, "dd-MMM-yyyy") & "' and s1.GSTvno in(" & lCstr1 & ")")
+                    If dtHeader.Rows.Count > 0 Then
 
                         ' Only the first header row is used. Its values are quoted as literals
                         ' into the line query, so every line row of the invoice repeats the
                         ' invoice-level fields. Embedded quotes are doubled to keep each literal
                         ' closed.
-                        lSaleInfo = If(lSaleType = "B2B", "'" & dtDetails.Rows(0)("inv_typ").ToString.Replace("'", "''") & "' as inv_typ,'" & dtDetails.Rows(0)("ctin").ToString.Replace("'", "''") & "' as ctin,", "") & _
-                        " '" & dtDetails.Rows(0)("cname").ToString.Replace("'", "''") & "' as cname,'" & dtDetails.Rows(0)("cemail").ToString.Replace("'", "''") & "' as cemail,'" & dtDetails.Rows(0)("cdi").ToString.Replace("'", "''") & "' as cdi,'" & _
-                        dtDetails.Rows(0)("inum").ToString.Replace("'", "''") & "' as inum,'" & dtDetails.Rows(0)("idt").ToString.Replace("'", "''") & "' as idt,'" & dtDetails.Rows(0)("val").ToString.Replace("'", "''") & "' as val,'" & _
-                        dtDetails.Rows(0)("pos").ToString.Replace("'", "''") & "' as pos,'" & dtDetails.Rows(0)("rchrg").ToString.Replace("'", "''") & "' as rchrg ,'" & dtDetails.Rows(0)("self_inum").ToString.Replace("'", "''") & "' as self_inum,'" & _
-                        dtDetails.Rows(0)("is_isd_self_inv").ToString.Replace("'", "''") & "' as is_isd_self_inv,'" & dtDetails.Rows(0)("entry_dt").ToString.Replace("'", "''") & "' as entry_dt,'" & _
-                        dtDetails.Rows(0)("etin").ToString.Replace("'", "''") & "' as etin,'" & dtDetails.Rows(0)("comptxp").ToString.Replace("'", "''") & "' as comptxp ,"
+                        lSaleInfo = If(lSaleType = "B2B", "'" & dtHeader.Rows(0)("inv_typ").ToString.Replace("'", "''") & "' as inv_typ,'" & dtHeader.Rows(0)("ctin").ToString.Replace("'", "''") & "' as ctin,", "") & _
+                        " '" & dtHeader.Rows(0)("cname").ToString.Replace("'", "''") & "' as cname,'" & dtHeader.Rows(0)("cemail").ToString.Replace("'", "''") & "' as cemail,'" & dtHeader.Rows(0)("cdi").ToString.Replace("'", "''") & "' as cdi,'" & _
+                        dtHeader.Rows(0)("inum").ToString.Replace("'", "''") & "' as inum,'" & dtHeader.Rows(0)("idt").ToString.Replace("'", "''") & "' as idt,'" & dtHeader.Rows(0)("val").ToString.Replace("'", "''") & "' as val,'" & _
+                        dtHeader.Rows(0)("pos").ToString.Replace("'", "''") & "' as pos,'" & dtHeader.Rows(0)("rchrg").ToString.Replace("'", "''") & "' as rchrg ,'" & dtHeader.Rows(0)("self_inum").ToString.Replace("'", "''") & "' as self_inum,'" & _
+                        dtHeader.Rows(0)("is_isd_self_inv").ToString.Replace("'", "''") & "' as is_isd_self_inv,'" & dtHeader.Rows(0)("entry_dt").ToString.Replace("'", "''") & "' as entry_dt,'" & _
+                        dtHeader.Rows(0)("etin").ToString.Replace("'", "''") & "' as etin,'" & dtHeader.Rows(0)("comptxp").ToString.Replace("'", "''") & "' as comptxp ,"
 
                         ' rt is the sum of the three tax percentages converted to a whole number,
                         ' e.g. 9 + 9 + 0 gives 18. When no master row matches the HSN code and
                         ' rates, desc falls back to the fixed text. Each matching master row
                         ' yields its own copy of the line.
-                        dtMaindet = gda.GetDataTable("select " + lSaleInfo + " G.GSTOn as txval,Convert(decimal(18,0),G.cgstper+G.sgstper+G.igstper) as rt,G.IGSTAmt as iamt,G.CGSTAmt as camt, " & _
+                        dtLines = gda.GetDataTable("select " + lSaleInfo + " G.GSTOn as txval,Convert(decimal(18,0),G.cgstper+G.sgstper+G.igstper) as rt,G.IGSTAmt as iamt,G.CGSTAmt as camt, " & _
                                 " G.SGSTAmt as samt,G.GSTCessAmt as csamt,G.HSNCode as hsn_sac, case when m.name is null or m.name = '' then 'DRUGS AND MEDICINES' else m.name end as [desc],'' as product_code," & _
                                 " G.TotQty as qty,'PAC' as uqc,'N' as nil_rtd,'N' as exmpt, 'N' as nngst from SP1Gst G " & _
                                 " inner join SP1GstSumm GS " & _
@@ -163,7 +163,7 @@ Partial Public Class frmGSTR
                     ' for a party without a GSTIN with Lorc C and a bill of 2500000 or more. It is
                     ' B2CS only for Lorc L and a bill under 2500000, and empty otherwise. p_gst is
                     ' Y when the original date is before 01-Jul-2017.
-                    dtDetails = gda.GetDataTable("select " +
+                    dtHeader = gda.GetDataTable("select " +
                     "a.Gstno as ctin, case when s1.acno = -1 then s1.Narr1 else a.Name end as cname,a.email as cemail,s1.GSTvno as cdi,case when s2.gstvno = '' then isnull(s1.GSTVNOParty,'') else isnull(s2.gstvno,'') end as oi_inum, case when s1.mRefVdt is null then replace(Convert(nvarchar,s1.GSTVnoPartyDT,103),'/','') else replace(Convert(nvarchar,s1.mRefVdt,103),'/','') end as oi_idt,GS.BillAmt as val, (select substring(gstno,1,2) from control) as pos,'N' as rchrg,'' as entry_dt, '' as etin,case when GS.vtype = 'DN' then 'D' else " +
                     "case when GS.vtype = 'CN' then 'C' else " +
                     "'R' end " +
@@ -179,18 +179,18 @@ Partial Public Class frmGSTR
                 " left join acmextra ae " & _
                 " on (a.code=ae.code and a.slcd = ae.slcd)" & _
                 " where  GS.vdt between '" & Format(dtpFrom.Value, "dd-MMM-yyyy") & "' and '" & Format(dtpTo.Value, "dd-MMM-yyyy") & "' and s1.GSTvno in(" & lCstr1 & ")")
-                    If dtDetails.Rows.Count > 0 Then
+                    If dtHeader.Rows.Count > 0 Then
                         ' These are the same invoice-level literals as for B2B/B2C, plus the note
                         ' fields, so each line row carries note number, type, reason and original
                         ' invoice.
-                        lSaleInfo = "'" & dtDetails.Rows(0)("ctin").ToString.Replace("'", "''") & "' as ctin,'" & dtDetails.Rows(0)("cname").ToString.Replace("'", "''") & "' as cname,'" & dtDetails.Rows(0)("cemail").ToString.Replace("'", "''") & "' as cemail,'" & _
-                        dtDetails.Rows(0)("cdi").ToString.Replace("'", "''") & "' as cdi,'" & dtDetails.Rows(0)("oi_inum").ToString.Replace("'", "''") & "' as oi_inum,'" & dtDetails.Rows(0)("oi_idt").ToString.Replace("'", "''") & "' as oi_idt,'" & _
-                        dtDetails.Rows(0)("val").ToString.Replace("'", "''") & "' as val,'" & dtDetails.Rows(0)("pos").ToString.Replace("'", "''") & "' as pos,'" & dtDetails.Rows(0)("rchrg").ToString.Replace("'", "''") & "' as rchrg ,'" & dtDetails.Rows(0)("entry_dt").ToString.Replace("'", "''") & "' as entry_dt,'" & _
-                        dtDetails.Rows(0)("etin").ToString.Replace("'", "''") & "' as etin,'" & dtDetails.Rows(0)("ntty").ToString.Replace("'", "''") & "' as ntty,'" & dtDetails.Rows(0)("nt_num").ToString.Replace("'", "''") & "' as nt_num,'" & _
-                        dtDetails.Rows(0)("nt_dt").ToString.Replace("'", "''") & "' as nt_dt ,'" & dtDetails.Rows(0)("cdnur_ty").ToString.Replace("'", "''") & "' as cdnur_ty,'" & dtDetails.Rows(0)("rsn").ToString.Replace("'", "''") & "' as rsn,'" & dtDetails.Rows(0)("p_gst").ToString.Replace("'", "''") & "' as p_gst,'" & _
-                        dtDetails.Rows(0)("oi_sbnum").ToString.Replace("'", "''") & "' as oi_sbnum,'" & dtDetails.Rows(0)("oi_sbdt").ToString.Replace("'", "''") & "' as oi_sbdt,'" & dtDetails.Rows(0)("comptxp").ToString.Replace("'", "''") & "' as comptxp, "
+                        lSaleInfo = "'" & dtHeader.Rows(0)("ctin").ToString.Replace("'", "''") & "' as ctin,'" & dtHeader.Rows(0)("cname").ToString.Replace("'", "''") & "' as cname,'" & dtHeader.Rows(0)("cemail").ToString.Replace("'", "''") & "' as cemail,'" & _
+                        dtHeader.Rows(0)("cdi").ToString.Replace("'", "''") & "' as cdi,'" & dtHeader.Rows(0)("oi_inum").ToString.Replace("'", "''") & "' as oi_inum,'" & dtHeader.Rows(0)("oi_idt").ToString.Replace("'", "''") & "' as oi_idt,'" & _
+                        dtHeader.Rows(0)("val").ToString.Replace("'", "''") & "' as val,'" & dtHeader.Rows(0)("pos").ToString.Replace("'", "''") & "' as pos,'" & dtHeader.Rows(0)("rchrg").ToString.Replace("'", "''") & "' as rchrg ,'" & dtHeader.Rows(0)("entry_dt").ToString.Replace("'", "''") & "' as entry_dt,'" & _
+                        dtHeader.Rows(0)("etin").ToString.Replace("'", "''") & "' as etin,'" & dtHeader.Rows(0)("ntty").ToString.Replace("'", "''") & "' as ntty,'" & dtHeader.Rows(0)("nt_num").ToString.Replace("'", "''") & "' as nt_num,'" & _
+                        dtHeader.Rows(0)("nt_dt").ToString.Replace("'", "''") & "' as nt_dt ,'" & dtHeader.Rows(0)("cdnur_ty").ToString.Replace("'", "''") & "' as cdnur_ty,'" & dtHeader.Rows(0)("rsn").ToString.Replace("'", "''") & "' as rsn,'" & dtHeader.Rows(0)("p_gst").ToString.Replace("'", "''") & "' as p_gst,'" & _
+                        dtHeader.Rows(0)("oi_sbnum").ToString.Replace("'", "''") & "' as oi_sbnum,'" & dtHeader.Rows(0)("oi_sbdt").ToString.Replace("'", "''") & "' as oi_sbdt,'" & dtHeader.Rows(0)("comptxp").ToString.Replace("'", "''") & "' as comptxp, "
 
-                        dtMaindet = gda.GetDataTable("select " + lSaleInfo + " G.GSTOn as txval,Convert(decimal(18,0),G.cgstper+G.sgstper+G.igstper) as rt,G.IGSTAmt as iamt,G.CGSTAmt as camt, " & _
+                        dtLines = gda.GetDataTable("select " + lSaleInfo + " G.GSTOn as txval,Convert(decimal(18,0),G.cgstper+G.sgstper+G.igstper) as rt,G.IGSTAmt as iamt,G.CGSTAmt as camt, " & _
                                 "G.SGSTAmt as samt,G.GSTCessAmt as csamt,G.HSNCode as hsn_sac, case when m.name is null or m.name = '' then 'DRUGS AND MEDICINES' else m.name end as [desc],'' as product_code," & _
                                 " G.TotQty as qty,'PAC' as uqc,'N' as nil_rtd,'N' as exmpt, 'N' as nngst from SP1Gst G " & _
                                 " inner join SP1GstSumm GS " & _
@@ -211,7 +211,7 @@ Partial Public Class frmGSTR
                     ' For exports, the shipping bill number and date are the invoice's own GST
                     ' number and date. The export type is always WOPAY and the port code is always
                     ' empty.
-                    dtDetails = gda.GetDataTable("select case when s1.acno = -1 then s1.Narr1 else a.Name end as cname,a.email as cemail,s1.GSTvno as cdi,s1.GSTvno as sbnum, replace(Convert(nvarchar,GS.vdt,103),'/','') as sbdt,GS.BillAmt as val,'' as entry_dt,'' as sbpcode,'WOPAY' as ex_tp,case when ae.gsttype = 'C' then 'Y' else 'N' end as comptxp from SP1GstSumm GS " & _
+                    dtHeader = gda.GetDataTable("select case when s1.acno = -1 then s1.Narr1 else a.Name end as cname,a.email as cemail,s1.GSTvno as cdi,s1.GSTvno as sbnum, replace(Convert(nvarchar,GS.vdt,103),'/','') as sbdt,GS.BillAmt as val,'' as entry_dt,'' as sbpcode,'WOPAY' as ex_tp,case when ae.gsttype = 'C' then 'Y' else 'N' end as comptxp from SP1GstSumm GS " & _
                 " inner join Salepurchase1 s1 " & _
                 " on (s1.Vdt = GS.Vdt and S1.vtyp = GS.Vtype and S1.Vno = GS.vno)" & _
                 " inner join Acm a " & _
@@ -221,15 +221,15 @@ Partial Public Class frmGSTR
                 " on (a.code=ae.code and a.slcd = ae.slcd)" & _
             " where  GS.vdt between '" & Format(dtpFrom.Value, "dd-MMM-yyyy") & "' and '" & Format(dtpTo.Value, "dd-MMM-yyyy") & "' and s1.GSTvno in(" & lCstr1 & ");")
 
-                    If dtDetails.Rows.Count > 0 Then
-                        lSaleInfo = "'" & dtDetails.Rows(0)("cname").ToString.Replace("'", "''") & "' as cname,'" & dtDetails.Rows(0)("cemail").ToString.Replace("'", "''") & "' as cemail,'" & _
-                        dtDetails.Rows(0)("cdi").ToString.Replace("'", "''") & "' as cdi,'" & dtDetails.Rows(0)("sbnum").ToString.Replace("'", "''") & "' as sbnum,'" & dtDetails.Rows(0)("sbdt").ToString.Replace("'", "''") & "' as sbdt,'" & _
-                        dtDetails.Rows(0)("val").ToString.Replace("'", "''") & "' as val,'" & dtDetails.Rows(0)("entry_dt").ToString.Replace("'", "''") & "' as entry_dt,'" & _
-                        dtDetails.Rows(0)("sbpcode").ToString.Replace("'", "''") & "' as sbpcode ,'" & dtDetails.Rows(0)("ex_tp").ToString.Replace("'", "''") & "' as ex_tp,'" & dtDetails.Rows(0)("comptxp").ToString.Replace("'", "''") & "' as comptxp, "
+                    If dtHeader.Rows.Count > 0 Then
+                        lSaleInfo = "'" & dtHeader.Rows(0)("cname").ToString.Replace("'", "''") & "' as cname,'" & dtHeader.Rows(0)("cemail").ToString.Replace("'", "''") & "' as cemail,'" & _
+                        dtHeader.Rows(0)("cdi").ToString.Replace("'", "''") & "' as cdi,'" & dtHeader.Rows(0)("sbnum").ToString.Replace("'", "''") & "' as sbnum,'" & dtHeader.Rows(0)("sbdt").ToString.Replace("'", "''") & "' as sbdt,'" & _
+                        dtHeader.Rows(0)("val").ToString.Replace("'", "''") & "' as val,'" & dtHeader.Rows(0)("entry_dt").ToString.Replace("'", "''") & "' as entry_dt,'" & _
+                        dtHeader.Rows(0)("sbpcode").ToString.Replace("'", "''") & "' as sbpcode ,'" & dtHeader.Rows(0)("ex_tp").ToString.Replace("'", "''") & "' as ex_tp,'" & dtHeader.Rows(0)("comptxp").ToString.Replace("'", "''") & "' as comptxp, "
 
                         ' The export line query selects no camt, samt or csamt, so the CGST, SGST
                         ' and CESS columns stay empty for exports.
-                        dtMaindet = gda.GetDataTable("select " + lSaleInfo + " G.GSTOn as txval,Convert(decimal(18,0),G.cgstper+G.sgstper+G.igstper) as rt,G.IGSTAmt as iamt, " & _
+                        dtLines = gda.GetDataTable("select " + lSaleInfo + " G.GSTOn as txval,Convert(decimal(18,0),G.cgstper+G.sgstper+G.igstper) as rt,G.IGSTAmt as iamt, " & _
                                 " G.HSNCode as hsn_sac, case when m.name is null or m.name = '' then 'DRUGS AND MEDICINES' else m.name end as [desc],'' as product_code," & _
                                 " G.TotQty as qty,'PAC' as uqc,'N' as nil_rtd,'N' as exmpt, 'N' as nngst from SP1Gst G " & _
                                 " inner join SP1GstSumm GS " & _
@@ -252,9 +252,9 @@ Partial Public Class frmGSTR
                 ' select is written as an empty string, so each type fills only its own subset.
                 ' The leading apostrophe makes Excel keep the value as text, so a date like
                 ' 05072017 or a GSTIN keeps its leading zeros.
-                If dtMaindet.Rows.Count > 0 Then
-                    With dtMaindet.Columns
-                        For Each dr As DataRow In dtMaindet.Rows
+                If dtLines.Rows.Count > 0 Then
+                    With dtLines.Columns
+                        For Each dr As DataRow In dtLines.Rows
                             PostingArr(llasrno, 0) = If(.Contains("gstin") = True, "'" & dr("gstin"), "")
                             PostingArr(llasrno, 1) = If(.Contains("inv_typ") = True, "'" & dr("inv_typ"), "")
                             PostingArr(llasrno, 2) = If(.Contains("ctin") = True, "'" & dr("ctin"), "")
@@ -325,18 +325,18 @@ Partial Public Class frmGSTR
             If llasrno > 0 Then
                 With oSheet
                     ' A one-dimensional array assigned to a one-row range fills it left to right.
-                    .range("A1:" & lAmtsTobePosted & "1").Value = GSTRHeaderArray
+                    .range("A1:" & lLastCol & "1").Value = GSTRHeaderArray
                     ' Writes from A2 down, llasrno + 1 rows by 52 columns; only that top-left
                     ' block of the array is used, so index 52 is never written. With 3 data rows
                     ' this is A2:AZ5, and the last row is blank.
                     .range("A2").Resize(llasrno + 1, 52).Value = PostingArr
                     ' Rows 1 to llasrno + 1 cover the header and all data rows.
-                    .range("A1:" & lAmtsTobePosted & (llasrno + 1)).Font.Name = "Rockwell"
-                    .Range("A1:" & lAmtsTobePosted & "1").Interior.Colorindex = 34
-                    .Range("A1:" & lAmtsTobePosted & "1").Font.Color = 1
-                    .Range("A1:" & lAmtsTobePosted & "1").Font.Bold = True
-                    .Range("A1:" & lAmtsTobePosted & "1").Font.Size = 11
-                    .Range("A:" & lAmtsTobePosted).entirecolumn.autofit()
+                    .range("A1:" & lLastCol & (llasrno + 1)).Font.Name = "Rockwell"
+                    .Range("A1:" & lLastCol & "1").Interior.Colorindex = 34
+                    .Range("A1:" & lLastCol & "1").Font.Color = 1
+                    .Range("A1:" & lLastCol & "1").Font.Bold = True
+                    .Range("A1:" & lLastCol & "1").Font.Size = 11
+                    .Range("A:" & lLastCol).entirecolumn.autofit()
                 End With
             End If
 
@@ -354,8 +354,8 @@ Partial Public Class frmGSTR
             oFSO = Nothing
             xlBook = Nothing
             xlApp = Nothing
-            dtMaindet.Dispose()
-            dtMaindet = Nothing
+            dtLines.Dispose()
+            dtLines = Nothing
         Catch ex As Exception
             ' Only the message is written, to a file named after the sale type, e.g.
             ' B2B_SaleInv_Errlog.txt. Rows posted before the failure are not saved.

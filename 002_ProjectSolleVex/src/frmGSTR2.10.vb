@@ -104,7 +104,7 @@ Partial Public Class frmGSTR2
 
         Dim I As Integer = 0
         Dim mCount As Integer = 0
-        Dim SearchPending As Boolean = False
+        Dim lAnyTagged As Boolean = False
 
         If IsDBNull(grid_SaleInvoice.Item("invoiceNo", grid_SaleInvoice.CurrentRow.Index).Value) Then Exit Sub
         btnInvoiceUpload.Cursor = Cursors.WaitCursor
@@ -115,11 +115,11 @@ Partial Public Class frmGSTR2
             If IsDBNull(grid_SaleInvoice.Item("Vno", I).Value) Then Exit For
             If grid_SaleInvoice.Item("Tag", I).Value = True Then
                 mCount = mCount + 1
-                SearchPending = True
+                lAnyTagged = True
                 Exit For
             End If
         Next
-        If SearchPending = True Then
+        If lAnyTagged = True Then
             Select Case True
                 Case rdStatusB2BR.Checked And rdPurchaseStatus.Checked
                     UploadFailed("B2BR")
@@ -138,7 +138,7 @@ Partial Public Class frmGSTR2
     Private Sub UploadFailed(ByVal lSaleType As String, Optional ByVal lStatusvno As String = "")
 
         Dim objJson_PurInvoies As JArray
-        Dim objJson_PurDetails As JObject
+        Dim objJson_Response As JObject
 
         Dim I As Integer = 0
         Dim vno As String = ""
@@ -149,8 +149,8 @@ Partial Public Class frmGSTR2
         Dim dtSaleHSN As New DataTable
 
         Dim mResult As Boolean
-        Dim mBatchSize As Integer = gBatch
-        Dim PkSrNo As String = ""
+        Dim lBatchEndRow As Integer = gBatch
+        Dim lListKey As String = ""
 
         Dim lUrl As String
 
@@ -162,10 +162,10 @@ Partial Public Class frmGSTR2
         End Try
         ' Any type other than B2BR, B2BUR or CDN uses the export URL.
         If lSaleType = "B2BR" Or lSaleType = "B2BUR" Then
-            PkSrNo = "purchaseinvoicelist"
+            lListKey = "purchaseinvoicelist"
             lUrl = mUrl_PurInvoice
         ElseIf lSaleType = "CDN" Then
-            PkSrNo = "purchasecdnlist"
+            lListKey = "purchasecdnlist"
             lUrl = mUrl_PurCdn
         Else
             lUrl = mUrl_PurExport
@@ -188,11 +188,11 @@ Partial Public Class frmGSTR2
                     ' the IN list. The trailing comma is cut before the call.
                     str = str & "'" & grid_SaleInvoice.Item("invoiceNo", I).Value.ToString.Replace("'", "''") & "',"
                 End If
-                ' A batch is sent when the row count reaches mBatchSize or at the last row, and
+                ' A batch is sent when the row count reaches lBatchEndRow or at the last row, and
                 ' only if something is tagged. With gBatch = 50 that is after rows 50, 100 and so
                 ' on.
-                If str = "" And mBatchSize = I + 1 Then mBatchSize = mBatchSize + gBatch
-                If (str <> "") And (mBatchSize = I + 1 Or lCount = I + 1) Then
+                If str = "" And lBatchEndRow = I + 1 Then lBatchEndRow = lBatchEndRow + gBatch
+                If (str <> "") And (lBatchEndRow = I + 1 Or lCount = I + 1) Then
                     Try
                         ' The table is dropped before each batch so the rows read below come from
                         ' this batch's call. A failed drop, as when the table is absent, is
@@ -214,7 +214,7 @@ Partial Public Class frmGSTR2
                         If dt.Rows.Count > 0 Then
                             ' The body has the form {"purchaseinvoicelist":[{...},{...}]}, with
                             ' one object per temp-table row.
-                            lBody = "{" & Chr(34) & PkSrNo & Chr(34) & ":" & lJson & "}"
+                            lBody = "{" & Chr(34) & lListKey & Chr(34) & ":" & lJson & "}"
 
                             ' This blocks the UI thread for two seconds before each POST.
                             Threading.Thread.Sleep(2000)
@@ -234,15 +234,15 @@ Partial Public Class frmGSTR2
                                 ProgressBar1.Visible = False
                                 Exit Sub
                             End If
-                            For nRow As Integer = mBatchSize - gBatch To I
+                            For nRow As Integer = lBatchEndRow - gBatch To I
                                 If grid_SaleInvoice.Item("Tag", nRow).Value = True Then
                                     grid_SaleInvoice.Rows(nRow).DefaultCellStyle.ForeColor = Color.Green
                                     grid_SaleInvoice.Rows(nRow).DefaultCellStyle.SelectionForeColor = Color.Green
                                 End If
                             Next
 
-                            objJson_PurDetails = JObject.Parse(mStrResponse)
-                            Dim Id As JValue = objJson_PurDetails.GetValue("transid")
+                            objJson_Response = JObject.Parse(mStrResponse)
+                            Dim Id As JValue = objJson_Response.GetValue("transid")
                             ' Without a transid nothing is recorded for the batch, but the loop
                             ' still moves on to the next one.
                             If Id IsNot Nothing Then
@@ -271,7 +271,7 @@ Partial Public Class frmGSTR2
                         End If
                     End If
                     str = ""
-                    mBatchSize = mBatchSize + gBatch
+                    lBatchEndRow = lBatchEndRow + gBatch
                 End If
             Next
 
@@ -299,7 +299,7 @@ Partial Public Class frmGSTR2
         Finally
             dt = Nothing
             objJson_PurInvoies = Nothing
-            objJson_PurDetails = Nothing
+            objJson_Response = Nothing
             ShowHideMessage(False, "Generating Data Please wait...")
             ProgressBar1.Value = 0
             ProgressBar1.Visible = False
@@ -331,7 +331,7 @@ Partial Public Class frmGSTR2
 
     Private Sub Get_SaleInvoice(ByVal lTrnId As Integer, ByVal lFlag As String)
 
-        Dim objJson_B2BR As JArray
+        Dim objJson_Rejected As JArray
         Dim objJson_PurBody As JObject
 
         ' This local hides the form field of the same name.
@@ -352,18 +352,18 @@ Partial Public Class frmGSTR2
             mStrResponse = GetRequest(lUrl)
 
             objJson_PurBody = JObject.Parse(mStrResponse)
-            objJson_B2BR = objJson_PurBody.GetValue("table")
-            If objJson_B2BR IsNot Nothing Then
-                mdt = Newtonsoft.Json.JsonConvert.DeserializeObject(Of DataTable)(objJson_B2BR.ToString())
+            objJson_Rejected = objJson_PurBody.GetValue("table")
+            If objJson_Rejected IsNot Nothing Then
+                mdt = Newtonsoft.Json.JsonConvert.DeserializeObject(Of DataTable)(objJson_Rejected.ToString())
                 If mdt.Rows.Count > 0 Then
                     For cnt As Integer = 0 To mdt.Rows.Count - 1
 
                         If lFlag = "B2BR" Then
-                            CreateTextFile("GSTR2Failed_Invoices_" & lTrnId.ToString & ".txt", objJson_B2BR.ToString(), lFlag)
+                            CreateTextFile("GSTR2Failed_Invoices_" & lTrnId.ToString & ".txt", objJson_Rejected.ToString(), lFlag)
                         ElseIf lFlag = "CDN" Then
-                            CreateTextFile("GSTR2Failed_CDN_" & lTrnId.ToString & ".txt", objJson_B2BR.ToString(), lFlag)
+                            CreateTextFile("GSTR2Failed_CDN_" & lTrnId.ToString & ".txt", objJson_Rejected.ToString(), lFlag)
                         ElseIf lFlag = "EXPORT" Then
-                            CreateTextFile("GSTR2Failed_Export_" & lTrnId.ToString & ".txt", objJson_B2BR.ToString(), lFlag)
+                            CreateTextFile("GSTR2Failed_Export_" & lTrnId.ToString & ".txt", objJson_Rejected.ToString(), lFlag)
                         End If
 
                         ' Credit and debit notes are keyed by reviseddcnoteno, other types by

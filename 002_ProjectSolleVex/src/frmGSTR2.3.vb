@@ -103,7 +103,7 @@ Partial Public Class frmGSTR2
         '----------For Add Invoice------------------------END----
     End Sub
     Private Sub FillDetails()
-        Dim dtExcel As DataTable
+        Dim dtDetails As DataTable
         Dim mLocalVno As Integer
         Dim mLocalVnoType As String = ""
         Dim mVnoDt As String = "01-Jan-2000"
@@ -117,13 +117,13 @@ Partial Public Class frmGSTR2
                     "G.CGSTAmt as cgstAmount, G.SGSTPer as sgstRate,G.SGSTAmt as sgstAmount,G.TotQty as quantity,G.GSTCessPer as cessRate,G.GSTCessAmt as cessAmount" & _
                     " from zzTmpUploadGSTR2 G " & _
                     " where G.vno=" & mLocalVno & " and G.vtyp='" & mLocalVnoType & "' and G.vdt=#" & mVnoDt & "#"
-            dtExcel = gda.GetDataTable(mStrsql)
-            If dtExcel.Rows.Count < 5 Then
-                For Cnt As Integer = dtExcel.Rows.Count To 5
-                    dtExcel.Rows.Add(dtExcel.NewRow)
+            dtDetails = gda.GetDataTable(mStrsql)
+            If dtDetails.Rows.Count < 5 Then
+                For Cnt As Integer = dtDetails.Rows.Count To 5
+                    dtDetails.Rows.Add(dtDetails.NewRow)
                 Next
             End If
-            GridInvoiceDet.DataSource = dtExcel
+            GridInvoiceDet.DataSource = dtDetails
             GridInvoiceDet.CurrentCell = GridInvoiceDet.Item(0, 0)
             Call GetSaleInvTotal()
             InitGridInvoiceDet(GridInvoiceDet)
@@ -131,7 +131,7 @@ Partial Public Class frmGSTR2
             CreateTextFile("GSTR2Filldetails_Errlog.txt", ex.Message, "ErrLog")
             Exit Sub
         Finally
-            dtExcel = Nothing
+            dtDetails = Nothing
         End Try
     End Sub
 

@@ -24,7 +24,7 @@ Partial Public Class frmGSTR2
         Dim dt As New DataTable
         Dim dtItems As New DataTable
         Dim lBatchCntr As Integer = gBatch
-        Dim strErr As String = ""
+        Dim lListKey As String = ""
         Dim lUrl As String
         Application.DoEvents()
         Try
@@ -36,16 +36,16 @@ Partial Public Class frmGSTR2
         End Try
 
         If lSaleType = "B2BR" Or lSaleType = "B2BUR" Then
-            strErr = "purchaseinvoicelist"
+            lListKey = "purchaseinvoicelist"
             lUrl = mUrl_PurInvoice
         ElseIf lSaleType = "CDN" Then
-            strErr = "purchasecdnlist"
+            lListKey = "purchasecdnlist"
             lUrl = mUrl_PurCdn
         Else
             lUrl = mUrl_PurExport
         End If
 
-        Dim CourseId As JValue
+        Dim lTransId As JValue
 
         lTotalRec = Val(lblTotalRec.Text)
         ' A count of zero does nothing. Val returns 0 for non-numeric label text, so that uploads
@@ -92,7 +92,7 @@ Partial Public Class frmGSTR2
                             If dt.Rows.Count > 0 Then
                                 ' Wraps the rows under one key. For example:
                                 ' {"purchaseinvoicelist":[{...},{...}]}.
-                                lAllDataJson = "{""" + strErr + """:" + lJson & "}"
+                                lAllDataJson = "{""" + lListKey + """:" + lJson & "}"
                                 Thread.Sleep(2000)
                                 mStrResponse = methodRequest(lUrl, lAllDataJson, "POST", lSaleType)
                                 ' Colons in the timestamp become dots because Windows file names
@@ -111,14 +111,14 @@ Partial Public Class frmGSTR2
                                         GridInvoice.Rows(nRow).DefaultCellStyle.SelectionForeColor = Color.Green
                                     Next
                                     lJsonObj = JObject.Parse(mStrResponse)
-                                    CourseId = CType(lJsonObj.GetValue("transid"), JValue)
+                                    lTransId = CType(lJsonObj.GetValue("transid"), JValue)
                                     ' Without a transid nothing is marked, and the invoices keep
                                     ' their cleared or earlier status.
-                                    If Not CourseId Is Nothing Then
-                                        gda.InsertUpdateDeleteRecord("update zzTmpUploadGSTR2 set IDResult ='P', TransId=" & CourseId.ToString & " where GSTVnoParty in (" & InvNoStr & ")")
+                                    If Not lTransId Is Nothing Then
+                                        gda.InsertUpdateDeleteRecord("update zzTmpUploadGSTR2 set IDResult ='P', TransId=" & lTransId.ToString & " where GSTVnoParty in (" & InvNoStr & ")")
                                         ' update GST file (tagged GST file)
                                         gda.InsertUpdateDeleteRecord("update  SP1GstSumm s inner join zzTmpUploadGSTR2 Z  on (s.Vdt = z.Vdt and S.vtype = z.Vtyp and S.Vno = z.vno)  Set s.IDResult =z.IDResult, s.TransId = z.TransId   where s.vdt >= #" & Format(dtpFrom.Value, "dd-MMM-yyyy") & "# and s.vdt <= #" & Format(dtpTo.Value, "dd-MMM-yyyy") & "#  and z.GSTVnoParty in (" & InvNoStr & ")")
-                                        Get_SaleInvoice(CType(CourseId, Integer), lSaleType)
+                                        Get_SaleInvoice(CType(lTransId, Integer), lSaleType)
                                     End If
                                 End If
 
@@ -176,7 +176,7 @@ Partial Public Class frmGSTR2
     Private Sub UploadData(ByVal lSaleType As String, Optional ByVal lStatusvno As String = "")
         Dim lTotalRec As Integer
         Dim lRet As Boolean
-        Dim lJsonArray, lItemArray As JArray
+        Dim lJsonArray, lResultArray As JArray
         Dim lJsonObj As JObject
         Dim lJson As String = ""
         Dim lItemsJson As String = ""
@@ -274,12 +274,12 @@ Partial Public Class frmGSTR2
                                 lJsonObj = JObject.Parse(mStrResponse)
                                 mStrResponse = ""
                                 ' If "allData" is missing, no invoice status changes.
-                                lItemArray = lJsonObj.GetValue("allData")
-                                If Not lItemArray Is Nothing Then
-                                    For j As Integer = 0 To lItemArray.Count - 1
-                                        success = lItemArray(j).SelectToken("success")
-                                        customerDocumentNumber = lItemArray(j).SelectToken("customerDocumentNumber")
-                                        message = lItemArray(j).SelectToken("message")
+                                lResultArray = lJsonObj.GetValue("allData")
+                                If Not lResultArray Is Nothing Then
+                                    For j As Integer = 0 To lResultArray.Count - 1
+                                        success = lResultArray(j).SelectToken("success")
+                                        customerDocumentNumber = lResultArray(j).SelectToken("customerDocumentNumber")
+                                        message = lResultArray(j).SelectToken("message")
                                         ' The failure message is stored with the sale type
                                         ' prefixed, e.g. "B2BR-<message>". A success clears any
                                         ' earlier message.

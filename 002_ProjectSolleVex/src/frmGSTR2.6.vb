@@ -10,14 +10,14 @@ Partial Public Class frmGSTR2
         Dim path As String
         Dim arrCol() As String
         Dim clm As String
-        Dim m As Object, objFile As String
+        Dim lLastCol As Object, objFile As String
         Dim cnt As Long = 0
         Dim timeStr As String = ""
 
 
         clm = ""
         objFile = ""
-        m = ""
+        lLastCol = ""
         path = ""
         arrCol = {"Altercode", "Customer Name", "State Code", "GSTIN", "Invoice", "Date", "Amount", "Reason"}
 
@@ -47,19 +47,19 @@ Partial Public Class frmGSTR2
                 xlApp = CreateObject("Excel.Application")
                 xlWorkBook = xlApp.Workbooks.Add()
                 xlWorkSheet = xlApp.Sheets(1)
-                m = "H"
+                lLastCol = "H"
                 With xlWorkSheet
-                    .range("A1:" & m & "1").Value = arrCol
+                    .range("A1:" & lLastCol & "1").Value = arrCol
 
                     ' The header sits in row 1, so data starts at A2 and fills cnt+1 rows by 8
                     ' columns from the array.
                     .range("A2").Resize(cnt + 1, 8).Value = arr 'Data
-                    .range("A1:" & m & (cnt + 1)).Font.Name = "Rockwell"
+                    .range("A1:" & lLastCol & (cnt + 1)).Font.Name = "Rockwell"
 
-                    .Range("A1:" & m & "1").Interior.Colorindex = 34
-                    .Range("A1:" & m & "1").Font.Color = 1
-                    .Range("A1:" & m & "1").Font.Bold = True
-                    .Range("A1:" & m & "1").Font.Size = 11
+                    .Range("A1:" & lLastCol & "1").Interior.Colorindex = 34
+                    .Range("A1:" & lLastCol & "1").Font.Color = 1
+                    .Range("A1:" & lLastCol & "1").Font.Bold = True
+                    .Range("A1:" & lLastCol & "1").Font.Size = 11
 
                     .range("A1:A" & cnt + 1).EntireColumn.NumberFormat = "@"
                     .range("C1:C" & cnt + 1).EntireColumn.NumberFormat = "@"
@@ -68,7 +68,7 @@ Partial Public Class frmGSTR2
                     .range("G1:G" & cnt + 1).EntireColumn.NumberFormat = "##0.00"
 
 
-                    .Range("A:" & m).entirecolumn.autofit()
+                    .Range("A:" & lLastCol).entirecolumn.autofit()
                 End With
                 ' The workbook stays open and unsaved for the user; the local references are
                 ' dropped.

@@ -19,8 +19,7 @@ Partial Public Class frmGSTR2
         Dim objSheet As Object
         Dim ls_path As String
         Dim ColInvoice() As String
-        Dim sRange As Object
-        Dim sMyHead As Object
+        Dim lLastCol As Object
         Dim strName As String
         Dim longTot As Long
         Dim strsql As String
@@ -68,36 +67,35 @@ Partial Public Class frmGSTR2
                 ObjExcel = CreateObject("Excel.Application")
                 objBook = ObjExcel.Workbooks.Add
                 objSheet = ObjExcel.Sheets(1)
-                sMyHead = "H"
-                sRange = objSheet
-                sRange.range("A1:" & sMyHead & "1").merge
-                sRange.range("A2:" & sMyHead & "2").merge
-                sRange.range("A1:" & sMyHead & "1").HorizontalAlignment = -4108
-                sRange.range("A1:" & sMyHead & "1").Font.ColorIndex = 9
-                sRange.range("A1:" & sMyHead & "1").Font.Size = 12
-                sRange.range("A1:" & sMyHead & "1").Value = strName & " PURCHASE INVOICES"
-                sRange.range("A1:" & sMyHead & "1").Font.Bold = True
-                sRange.range("A1:" & sMyHead & "1").Font.Underline = True
-                sRange.range("A2:" & sMyHead & "2").Value = "From : " & dtpFrom.Value & "  To :" & dtpTo.Value
-                sRange.range("A2:" & sMyHead & "2").Font.Bold = True
-                sRange.range("A2:" & sMyHead & "2").Font.Underline = True
+                lLastCol = "H"
+                objSheet.range("A1:" & lLastCol & "1").merge
+                objSheet.range("A2:" & lLastCol & "2").merge
+                objSheet.range("A1:" & lLastCol & "1").HorizontalAlignment = -4108
+                objSheet.range("A1:" & lLastCol & "1").Font.ColorIndex = 9
+                objSheet.range("A1:" & lLastCol & "1").Font.Size = 12
+                objSheet.range("A1:" & lLastCol & "1").Value = strName & " PURCHASE INVOICES"
+                objSheet.range("A1:" & lLastCol & "1").Font.Bold = True
+                objSheet.range("A1:" & lLastCol & "1").Font.Underline = True
+                objSheet.range("A2:" & lLastCol & "2").Value = "From : " & dtpFrom.Value & "  To :" & dtpTo.Value
+                objSheet.range("A2:" & lLastCol & "2").Font.Bold = True
+                objSheet.range("A2:" & lLastCol & "2").Font.Underline = True
 
                 ' The 8 header names fill A4 to H4 across the row.
-                sRange.range("A4:" & sMyHead & "4").Value = ColInvoice
+                objSheet.range("A4:" & lLastCol & "4").Value = ColInvoice
 
                 ' Only the top-left block of arr that fits the resized range is written.
-                sRange.range("A5").Resize(longTot + 1, 8).Value = arr
-                sRange.range("A1:" & sMyHead & longTot + 4).Font.Name = "Rockwell"
+                objSheet.range("A5").Resize(longTot + 1, 8).Value = arr
+                objSheet.range("A1:" & lLastCol & longTot + 4).Font.Name = "Rockwell"
 
-                sRange.range("A4:" & sMyHead & "4").Interior.Colorindex = 34
-                sRange.range("A4:" & sMyHead & "4").Font.Color = 1
-                sRange.range("A4:" & sMyHead & "4").Font.Bold = True
-                sRange.range("A4:" & sMyHead & "4").Font.Size = 11
-                sRange.range("A5:A" & longTot + 1).entirecolumn.NumberFormat = "@"
-                sRange.range("E5:E" & longTot + 1).entirecolumn.NumberFormat = "@"
-                sRange.range("G5:G" & longTot + 1).entirecolumn.NumberFormat = "##0.00"
-                sRange.Range("A:" & sMyHead).Entirecolumn.Autofit()
-                sRange = Nothing
+                objSheet.range("A4:" & lLastCol & "4").Interior.Colorindex = 34
+                objSheet.range("A4:" & lLastCol & "4").Font.Color = 1
+                objSheet.range("A4:" & lLastCol & "4").Font.Bold = True
+                objSheet.range("A4:" & lLastCol & "4").Font.Size = 11
+                objSheet.range("A5:A" & longTot + 1).entirecolumn.NumberFormat = "@"
+                objSheet.range("E5:E" & longTot + 1).entirecolumn.NumberFormat = "@"
+                objSheet.range("G5:G" & longTot + 1).entirecolumn.NumberFormat = "##0.00"
+                objSheet.Range("A:" & lLastCol).Entirecolumn.Autofit()
+                objSheet = Nothing
                 ' The workbook is left open and visible for the user, and Excel is never closed
                 ' from here.
                 ObjExcel.visible = True

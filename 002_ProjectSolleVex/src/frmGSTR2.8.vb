@@ -8,22 +8,22 @@ Partial Public Class frmGSTR2
         ' one assignment. A row index past 200,000 throws and ends up in the Catch.
         Dim lolol(200000, 9) As Object, ColNames(8) As String
         Dim tDT As New DataTable, tDT2 As New DataTable, tstring As String
-        Dim r As Long, lastcol As Object, endR As String = "", filtstring As String = "", lrccond As String = ""
+        Dim r As Long, lastcol As Object, lStatusFilter As String = "", filtstring As String = "", lrccond As String = ""
         Dim sstring As String, glrccond As String = ""
         ColNames = {"Date", "Invoice", "Party Name", "Amount", "Taxable", "CGST Amt.", "SGST Amt.", "IGST Amt.", "StateCode"}
 
-        Dim sheetname As String = ""
+        Dim lSaleType As String = ""
         Try
 
             If rdB2BR.Checked Then
-                sheetname = "B2BR"
+                lSaleType = "B2BR"
                 ' filtstring is spliced between "where" and the next condition, so it must start
                 ' with a space and end with "and". The credit-note and import queries never use
                 ' it.
                 filtstring = " a.GSTno <> '' and "
 
             ElseIf rdB2BUR.Checked Then
-                sheetname = "B2BUR"
+                lSaleType = "B2BUR"
                 filtstring = " (a.GSTno = '' or a.GSTno is null) and   "
 
             End If
@@ -32,13 +32,13 @@ Partial Public Class frmGSTR2
             ' registered and unregistered views. Without a matching tick, only rows whose
             ' GS.IdResult is empty are listed.
             If (ChkShowAllSale.Checked = True And (rdB2BR.Checked = True Or rdB2BUR.Checked = True)) Or (rdCdnView.Checked = True And chkShowAllCDN.Checked = True) Or (rdIMPGView.Checked = True And chkShowAllExp.Checked = True) Then
-                endR = ""
+                lStatusFilter = ""
             Else
-                endR = " and GS.IdResult = '' "
+                lStatusFilter = " and GS.IdResult = '' "
             End If
 
             If rdCdnView.Checked = True Then
-                sheetname = "CDN"
+                lSaleType = "CDN"
 
                 sstring = "select s1.GSTVno,s1.Vdt,a.Name,GS.BillAmt as Amount, sum(G.GSTOn) as taxable," _
                         & "sum(iif(isnull(G.CGSTAmt),0,G.CGSTAmt)) as CGST  ,sum(iif(isnull(G.SGSTAmt),0,G.SGSTAmt)) as SGST,sum(iif(isnull(G.IGSTAmt),0,G.IGSTAmt)) as IGST,a.StateCode " _
@@ -47,18 +47,18 @@ Partial Public Class frmGSTR2
                         & " inner join Acm a on iif(s1.Trfac is null or s1.TrfAc = '',cstr(s1.acno),s1.TrfAc) = cstr(a.code) and a.slcd = s1.slcd " _
                         & " where s1.GSTvno <> '' and a.GSTno <> '' and (GS.vtype in ('ES') or (GS.vtype like 'DN' and (GS.Inout = 'I' or GS.Inout = ''))" _
                         & " or (GS.vtype like 'PR' and S1.Rncn = '*')) " _
-                        & " and GS.Rcm = 'N' and GS.lorc <> 'I' and s1.Taxamt <> 0 and GS.vdt between #" & Format(dtpFrom.Value, "dd-MMM-yyyy") & "# and #" & Format(dtpTo.Value, "dd-MMM-yyyy") & "#" & endR _
+                        & " and GS.Rcm = 'N' and GS.lorc <> 'I' and s1.Taxamt <> 0 and GS.vdt between #" & Format(dtpFrom.Value, "dd-MMM-yyyy") & "# and #" & Format(dtpTo.Value, "dd-MMM-yyyy") & "#" & lStatusFilter _
                         & " group by s1.gstvno,s1.vdt,a.name,a.statecode,GS.BillAmt order by s1.vdt,s1.gstvno,a.name"
 
             ElseIf rdIMPGView.Checked = True Then
-                sheetname = "IMPG"
+                lSaleType = "IMPG"
 
                 sstring = "select s1.GSTVno,s1.Vdt,a.Name,GS.BillAmt as Amount, sum(G.GSTOn) as taxable," _
                         & "sum(iif(isnull(G.CGSTAmt),0,G.CGSTAmt)) as CGST  ,sum(iif(isnull(G.SGSTAmt),0,G.SGSTAmt)) as SGST,sum(iif(isnull(G.IGSTAmt),0,G.IGSTAmt)) as IGST,a.StateCode " _
                         & " from ((SP1Gst G inner join SP1GstSumm GS on (G.Vdt = GS.Vdt and G.vtype = GS.Vtype and G.Vno = GS.vno))" _
                         & " inner join Salepurchase1 s1 on (s1.Vdt = GS.Vdt and S1.vtyp = GS.Vtype and S1.Vno = GS.vno)) " _
                         & " inner join Acm a on iif(s1.Trfac is null or s1.TrfAc = '',cstr(s1.acno),s1.TrfAc) = cstr(a.code) and a.slcd = s1.slcd " _
-                        & " where GS.GSTvno <> '' and GS.vtype in ('PB') and GS.lorc = 'I' and GS.Rcm = 'N' and GS.vdt between #" & Format(dtpFrom.Value, "dd-MMM-yyyy") & "# and #" & Format(dtpTo.Value, "dd-MMM-yyyy") & "# " & endR _
+                        & " where GS.GSTvno <> '' and GS.vtype in ('PB') and GS.lorc = 'I' and GS.Rcm = 'N' and GS.vdt between #" & Format(dtpFrom.Value, "dd-MMM-yyyy") & "# and #" & Format(dtpTo.Value, "dd-MMM-yyyy") & "# " & lStatusFilter _
                         & " group by s1.gstvno,s1.vdt,a.name,a.statecode,GS.BillAmt order by s1.vdt,s1.gstvno,a.name "
 
             Else
@@ -69,7 +69,7 @@ Partial Public Class frmGSTR2
                         & " inner join Salepurchase1 s1 on (s1.Vdt = GS.Vdt and S1.vtyp = GS.Vtype and S1.Vno = GS.vno)) " _
                         & " inner join Acm a on iif(s1.Trfac is null or s1.TrfAc = '',cstr(s1.acno),s1.TrfAc) = cstr(a.code) and a.slcd = s1.slcd " _
                         & " where" & filtstring & " a.lorc <> 'I' and (S1.trntype = 'PB' or (S1.trntype='BR' and GS.Lorc = 'C'))" _
-                        & " and GS.vdt between #" & Format(dtpFrom.Value, "dd-MMM-yyyy") & "# and #" & Format(dtpTo.Value, "dd-MMM-yyyy") & "#" & endR _
+                        & " and GS.vdt between #" & Format(dtpFrom.Value, "dd-MMM-yyyy") & "# and #" & Format(dtpTo.Value, "dd-MMM-yyyy") & "#" & lStatusFilter _
                         & " group by s1.gstvno,s1.vdt,a.name,a.statecode,GS.BillAmt order by s1.vdt,s1.gstvno,a.name"
             End If
 
@@ -109,7 +109,7 @@ Partial Public Class frmGSTR2
                         .range("A1:" & lastcol & "1").HorizontalAlignment = -4108 'xlcenter
                         .range("A1:" & lastcol & "1").Font.ColorIndex = 9
                         .range("A1:" & lastcol & "1").Font.Size = 12
-                        .range("A1:" & lastcol & "1").Value = sheetname & " PURCHASE INVOICES"
+                        .range("A1:" & lastcol & "1").Value = lSaleType & " PURCHASE INVOICES"
                         .range("A1:" & lastcol & "1").Font.Bold = True
                         .range("A1:" & lastcol & "1").Font.Underline = True
 
