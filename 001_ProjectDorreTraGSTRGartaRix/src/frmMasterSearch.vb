@@ -87,7 +87,7 @@ Public Class frmMasterSearch
     End Sub
     Private Sub txtSearch_TextChanged(sender As Object, e As EventArgs) Handles txtSearch.TextChanged
         ' Every keystroke runs a new query and rebuilds the grid.
-        Call FillMasterDetails(mSlcd, txtSearch.Text.ToString())
+        Call FillMasterDetails(mSlcd, txtSearch.Text)
     End Sub
 
     Private Sub btnCancle_Click(sender As Object, e As EventArgs) Handles btnCancle.Click
