@@ -81,6 +81,22 @@ Module Module1
             gda.InsertUpdateDeleteRecord("delete from master where slcd = 'HC' and code not in (select min(code) from master where slcd = 'HC' group by cgst,sgst,igst,altercode,name)")
         End If
     End Sub
+    ''' <summary>Turns green the grid rows lFirst to lLast of a batch the service has taken; with lTaggedOnly, only the tagged ones.</summary>
+    Sub MarkSent(ByVal lGrid As DataGridView, ByVal lFirst As Integer, ByVal lLast As Integer, Optional ByVal lTaggedOnly As Boolean = False)
+        For lRow As Integer = lFirst To lLast
+            If Not lTaggedOnly OrElse lGrid.Item("Tag", lRow).Value = True Then
+                lGrid.Rows(lRow).DefaultCellStyle.ForeColor = Color.Green
+                lGrid.Rows(lRow).DefaultCellStyle.SelectionForeColor = Color.Green
+            End If
+        Next
+    End Sub
+    ''' <summary>Quits an Excel that a failed export started and did not show, without asking to save.</summary>
+    Sub QuitExcel(ByVal lExcel As Object)
+        If lExcel IsNot Nothing Then
+            lExcel.DisplayAlerts = False
+            lExcel.Quit()
+        End If
+    End Sub
     ' A date in the file name may hold slashes, which would name folders; they become dashes.
     Sub CreateTextFile(ByVal lFileName As String, ByVal lErrMessage As String, Optional lFlag As String = "ErrLog")
         If Not System.IO.Directory.Exists(My.Application.Info.DirectoryPath & "\" & lFlag) Then

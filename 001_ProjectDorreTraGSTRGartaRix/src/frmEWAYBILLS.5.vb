@@ -131,12 +131,7 @@ Partial Public Class frmEWAYBILLS
                                 CreateTextFile("EWayBill_" & lSupplyType & "_Errlog_" & mStatusCode & "_" & Replace(Date.Now, ":", ".") & ".txt", mStrResponse & vbCrLf & lInvoiceDetails, "ErrLog")
                             Else
                                 ' Rows turn green once the service has answered for their batch.
-                                For nRow As Integer = lBcnt - gEWAYBatch To i
-                                    If GridInv.Item("Tag", nRow).Value = True Then
-                                        GridInv.Rows(nRow).DefaultCellStyle.ForeColor = Color.Green
-                                        GridInv.Rows(nRow).DefaultCellStyle.SelectionForeColor = Color.Green
-                                    End If
-                                Next
+                                MarkSent(GridInv, lBcnt - gEWAYBatch, i, True)
                                 ' The response must be a JSON array of per-invoice results for the
                                 ' assignment to a JArray to succeed.
                                 lArrJson = JsonConvert.DeserializeObject(mStrResponse)

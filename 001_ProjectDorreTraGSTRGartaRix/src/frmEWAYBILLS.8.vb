@@ -107,12 +107,7 @@ Partial Public Class frmEWAYBILLS
 
         Catch ex As Exception
             CreateTextFile("eWayBillExcelF1.txt", ex.Message, "ErrLog")
-            If xlapp IsNot Nothing Then
-                xlapp.DisplayAlerts = False
-                xlapp.Quit()
-                xlwb = Nothing
-                xlapp = Nothing
-            End If
+            QuitExcel(xlapp)
             MessageBox.Show("Excel export failed: " & ex.Message)
         End Try
 

@@ -91,10 +91,7 @@ Partial Public Class frmGSTR
 
 
             CreateTextFile("GSTR1Excel.txt", ex.Message, "ErrLog")
-            If xlapp IsNot Nothing Then
-                xlapp.DisplayAlerts = False
-                xlapp.Quit()
-            End If
+            QuitExcel(xlapp)
             MsgBox(ex.Message)
 
         End Try

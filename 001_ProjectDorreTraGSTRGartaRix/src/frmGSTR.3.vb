@@ -155,11 +155,7 @@ Partial Public Class frmGSTR
             ' user.
             CreateTextFile("GSTR1F2.txt", ex.Message, "ErrLog")
             If rs IsNot Nothing AndAlso Not rs.IsClosed Then rs.Close()
-            If XcelApp IsNot Nothing Then
-                XcelApp.DisplayAlerts = False
-                XcelApp.Quit()
-                XcelApp = Nothing
-            End If
+            QuitExcel(XcelApp)
             MsgBox(ex.Message)
         End Try
 

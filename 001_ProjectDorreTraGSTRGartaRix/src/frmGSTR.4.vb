@@ -135,12 +135,7 @@ Partial Public Class frmGSTR
         Catch ex
             CreateTextFile("GSTR1.txt", ex.Message, "ErrLog")
             If rsTmp IsNot Nothing AndAlso Not rsTmp.IsClosed Then rsTmp.Close()
-            If xlapp IsNot Nothing Then
-                xlapp.DisplayAlerts = False
-                xlapp.Quit()
-                xlsBook = Nothing
-                xlapp = Nothing
-            End If
+            QuitExcel(xlapp)
             MsgBox(ex.Message, MsgBoxStyle.Critical)
         End Try
     End Sub

@@ -75,10 +75,7 @@ Partial Public Class frmGSTR
         Catch ex As Exception
             CreateTextFile("GSTR1B2BorB2C.txt", ex.Message, "ErrLog")
             If rsExcel IsNot Nothing AndAlso Not rsExcel.IsClosed Then rsExcel.Close()
-            If xlapp IsNot Nothing Then
-                xlapp.DisplayAlerts = False
-                xlapp.Quit()
-            End If
+            QuitExcel(xlapp)
             MsgBox(ex.Message)
         End Try
     End Sub
@@ -155,10 +152,7 @@ Partial Public Class frmGSTR
         Catch ex As Exception
             CreateTextFile("GSTR1CNDN.txt", ex.Message, "ErrLog")
             If rsExcel IsNot Nothing AndAlso Not rsExcel.IsClosed Then rsExcel.Close()
-            If xlapp IsNot Nothing Then
-                xlapp.DisplayAlerts = False
-                xlapp.Quit()
-            End If
+            QuitExcel(xlapp)
             MsgBox(ex.Message)
         End Try
     End Sub

@@ -232,12 +232,7 @@ Partial Public Class frmGSTR
                                 ProgressBar1.Visible = False
                                 Exit Sub
                             End If
-                            For nRow As Integer = mBatch - Module1.gBatch To K
-                                If grid_SaleInvoice.Item("Tag", nRow).Value = True Then
-                                    grid_SaleInvoice.Rows(nRow).DefaultCellStyle.ForeColor = Color.Green
-                                    grid_SaleInvoice.Rows(nRow).DefaultCellStyle.SelectionForeColor = Color.Green
-                                End If
-                            Next
+                            MarkSent(grid_SaleInvoice, mBatch - Module1.gBatch, K, True)
                             JO = JObject.Parse(mStrResponse)
                             ' If the response has no transid, the database is not updated for this
                             ' batch and no status is fetched.
@@ -403,10 +398,7 @@ Partial Public Class frmGSTR
                                 ProgressBar1.Visible = False
                                 Exit Sub
                             End If
-                            For nRow As Integer = mBatch - Module1.gBatch To K
-                                GridInvoice.Rows(nRow).DefaultCellStyle.ForeColor = Color.Green
-                                GridInvoice.Rows(nRow).DefaultCellStyle.SelectionForeColor = Color.Green
-                            Next
+                            MarkSent(GridInvoice, mBatch - Module1.gBatch, K)
                             JO = JObject.Parse(mStrResponse)
                             Dim lTransId = CType(JO.GetValue("transid"), JValue)
                             If Not lTransId Is Nothing Then

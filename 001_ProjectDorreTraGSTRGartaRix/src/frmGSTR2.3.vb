@@ -125,10 +125,7 @@ Partial Public Class frmGSTR2
                                 ProgressBar1.Visible = False
                                 Exit Sub
                             End If
-                            For nRow As Integer = lBatchCounter - gBatch To I
-                                GridInvoice.Rows(nRow).DefaultCellStyle.ForeColor = Color.Green
-                                GridInvoice.Rows(nRow).DefaultCellStyle.SelectionForeColor = Color.Green
-                            Next
+                            MarkSent(GridInvoice, lBatchCounter - gBatch, I)
 
                             jsonObj = JObject.Parse(mStrResponse)
 

@@ -70,10 +70,7 @@ Partial Public Class frmGSTR2
             End If
         Catch ex As Exception
             CreateTextFile("GSTR1SaleFailedInv_Errlog_.txt", ex.Message, "ErrLog")
-            If xlapp IsNot Nothing Then
-                xlapp.DisplayAlerts = False
-                xlapp.Quit()
-            End If
+            QuitExcel(xlapp)
             MsgBox(ex.Message)
         End Try
     End Sub

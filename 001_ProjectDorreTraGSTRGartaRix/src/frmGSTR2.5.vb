@@ -168,12 +168,7 @@ Label1:
                             ' Exit Sub here still runs the Finally block, but it skips
                             ' DropTempTables below.
                             If CheckStatusErr() = True Then CreateTextFile("PurInv_Errlog" + mStatusCode.ToString + ".txt", mStrResponse, "ErrLog") : ProgressBar1.Value = 0 : ProgressBar1.Visible = False : Exit Sub
-                            For nRow As Integer = mLastBatch - gBatch To lRow
-                                If grid_SaleInvoice.Item("Tag", nRow).Value = True Then
-                                    grid_SaleInvoice.Rows(nRow).DefaultCellStyle.ForeColor = Color.Green
-                                    grid_SaleInvoice.Rows(nRow).DefaultCellStyle.SelectionForeColor = Color.Green
-                                End If
-                            Next
+                            MarkSent(grid_SaleInvoice, mLastBatch - gBatch, lRow, True)
                             lResponseObj = JObject.Parse(mStrResponse)
                             Dim lTransID As JValue
                             lTransID = lResponseObj.GetValue("transid")

@@ -491,10 +491,7 @@ Partial Public Class frmGSTR2
             wb = Nothing : xlapp = Nothing
         Catch ex As Exception
             CreateTextFile(lErrFile, ex.Message, "ErrLog")
-            If xlapp IsNot Nothing Then
-                xlapp.DisplayAlerts = False
-                xlapp.Quit()
-            End If
+            QuitExcel(xlapp)
             MsgBox(ex.Message)
         End Try
     End Sub

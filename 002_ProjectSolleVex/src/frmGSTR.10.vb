@@ -86,11 +86,7 @@ Partial Public Class frmGSTR
 
         Catch excError As Exception
             CreateTextFile("GSTR1Excel.txt", excError.Message, "ErrLog")
-            If xlApp IsNot Nothing Then
-                xlApp.DisplayAlerts = False
-                xlApp.Quit()
-                xlApp = Nothing
-            End If
+            QuitExcel(xlApp)
             MsgBox("Excel export failed: " & excError.Message, MsgBoxStyle.Exclamation)
 
         End Try

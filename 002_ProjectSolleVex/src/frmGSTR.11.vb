@@ -194,11 +194,7 @@ Partial Public Class frmGSTR
             ' Errors are written to the log file and shown to the user.
             CreateTextFile("GSTR1F2.txt", ex.Message, "ErrLog")
             If Dtr IsNot Nothing AndAlso Not Dtr.IsClosed Then Dtr.Close()
-            If excel IsNot Nothing Then
-                excel.DisplayAlerts = False
-                excel.Quit()
-                excel = Nothing
-            End If
+            QuitExcel(excel)
             MsgBox(ex.Message)
         End Try
 

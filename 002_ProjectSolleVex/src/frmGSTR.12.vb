@@ -201,10 +201,7 @@ Partial Public Class frmGSTR
             ' Errors are written to the log file and shown.
             CreateTextFile("GSTR1F3.txt", ex.Message, "ErrLog")
             If rsTmp IsNot Nothing AndAlso Not rsTmp.IsClosed Then rsTmp.Close()
-            If xlapp IsNot Nothing Then
-                xlapp.DisplayAlerts = False
-                xlapp.Quit()
-            End If
+            QuitExcel(xlapp)
             MsgBox(ex.Message)
         End Try
     End Sub

@@ -235,10 +235,7 @@ Partial Public Class frmGSTR
                                 ProgressBar1.Visible = False
                                 Exit Sub
                             Else
-                                For nRow As Integer = lBatch - gBatch To cntRow
-                                    GridInvoice.Rows(nRow).DefaultCellStyle.ForeColor = Color.Green
-                                    GridInvoice.Rows(nRow).DefaultCellStyle.SelectionForeColor = Color.Green
-                                Next
+                                MarkSent(GridInvoice, lBatch - gBatch, cntRow)
 
                                 mjson = JObject.Parse(mStrResponse)
                                 Dim mtransid As JValue = mjson.GetValue("transid")

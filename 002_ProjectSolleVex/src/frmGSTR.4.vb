@@ -147,10 +147,7 @@ Partial Public Class frmGSTR
                             If CheckStatusErr() Then
                                 CreateTextFile("GSTR1SaleInv_Errlog_" & mStatusCode.ToString & "_" & Replace(System.DateTime.Now, ":", ".") & ".txt", mStrResponse & vbCrLf & strFinal, "ErrLog")
                             Else
-                                For nRow As Integer = lBatchEndRow - lBatchSize To k
-                                    GridInvoice.Rows(nRow).DefaultCellStyle.ForeColor = Color.Green
-                                    GridInvoice.Rows(nRow).DefaultCellStyle.SelectionForeColor = Color.Green
-                                Next
+                                MarkSent(GridInvoice, lBatchEndRow - lBatchSize, k)
                                 jObject = JObject.Parse(mStrResponse)
 
                                 mStrResponse = ""
@@ -338,12 +335,7 @@ Partial Public Class frmGSTR
                                 CreateTextFile("GSTR1SaleFailedInv_Errlog_" & mStatusCode.ToString & "_" & Replace(System.DateTime.Now, ":", ".") & ".txt", mStrResponse & vbCrLf & strFinal, "ErrLog")
                             Else
                                 ' Ticked rows turn green once the service has answered for their batch.
-                                For nRow As Integer = lBatchEndRow - lBatchSize To k
-                                    If grid_SaleInvoice.Item("Tag", nRow).Value = True Then
-                                        grid_SaleInvoice.Rows(nRow).DefaultCellStyle.ForeColor = Color.Green
-                                        grid_SaleInvoice.Rows(nRow).DefaultCellStyle.SelectionForeColor = Color.Green
-                                    End If
-                                Next
+                                MarkSent(grid_SaleInvoice, lBatchEndRow - lBatchSize, k, True)
                                 jObject = JObject.Parse(mStrResponse)
 
                                 mStrResponse = ""

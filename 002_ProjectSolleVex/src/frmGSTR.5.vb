@@ -32,7 +32,6 @@ Partial Public Class frmGSTR
         Dim lDtHeading As DataTable = New DataTable()
 
         Dim J As Integer
-        Dim K As Integer
         Dim lBatch As Integer
         lBatch = gBatch
 
@@ -116,12 +115,7 @@ Partial Public Class frmGSTR
                                 Exit Sub
                             End If
 
-                            For K = lBatch - gBatch To J
-                                If grid_SaleInvoice.Item("Tag", K).Value = True Then
-                                    grid_SaleInvoice.Rows(K).DefaultCellStyle.ForeColor = Color.Green
-                                    grid_SaleInvoice.Rows(K).DefaultCellStyle.SelectionForeColor = Color.Green
-                                End If
-                            Next
+                            MarkSent(grid_SaleInvoice, lBatch - gBatch, J, True)
 
                             lRespObject = JObject.Parse(mStrResponse)
                             lTransid = lRespObject.GetValue("transid")

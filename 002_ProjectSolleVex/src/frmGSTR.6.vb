@@ -194,10 +194,7 @@ Partial Public Class frmGSTR
             ' Failures are logged to the ErrLog file and shown.
             CreateTextFile("GSTR1B2BorB2C.txt", ex.Message, "ErrLog")
             If rsExcel IsNot Nothing AndAlso Not rsExcel.IsClosed Then rsExcel.Close()
-            If xlApp IsNot Nothing Then
-                xlApp.DisplayAlerts = False
-                xlApp.Quit()
-            End If
+            QuitExcel(xlApp)
             MsgBox(ex.Message)
         End Try
     End Sub
@@ -339,10 +336,7 @@ Partial Public Class frmGSTR
         Catch ex As Exception
             CreateTextFile("GSTR2.txt", ex.Message, "ErrLog")
             If rsExcel IsNot Nothing AndAlso Not rsExcel.IsClosed Then rsExcel.Close()
-            If xlApp IsNot Nothing Then
-                xlApp.DisplayAlerts = False
-                xlApp.Quit()
-            End If
+            QuitExcel(xlApp)
             MsgBox(ex.Message)
         End Try
 

@@ -107,10 +107,7 @@ Partial Public Class frmGSTR
         Catch ex As Exception
             ' Failures are written to the log file and shown.
             CreateTextFile("GSTR1Excel.txt", ex.Message, "ErrLog")
-            If ExlApp IsNot Nothing Then
-                ExlApp.DisplayAlerts = False
-                ExlApp.Quit()
-            End If
+            QuitExcel(ExlApp)
             MsgBox(ex.Message)
         End Try
 

@@ -360,10 +360,7 @@ Partial Public Class frmGSTR
             ' Only the message is written, to a file named after the sale type, e.g.
             ' B2B_SaleInv_Errlog.txt. Rows posted before the failure are not saved.
             CreateTextFile(lSaleType_SaleInv + "_Errlog.txt", ex.Message, "ErrLog")
-            If xlApp IsNot Nothing Then
-                xlApp.DisplayAlerts = False
-                xlApp.Quit()
-            End If
+            QuitExcel(xlApp)
             MsgBox(ex.Message)
         End Try
     End Sub

@@ -234,12 +234,7 @@ Partial Public Class frmGSTR2
                                 ProgressBar1.Visible = False
                                 Exit Sub
                             End If
-                            For nRow As Integer = lBatchEndRow - gBatch To I
-                                If grid_SaleInvoice.Item("Tag", nRow).Value = True Then
-                                    grid_SaleInvoice.Rows(nRow).DefaultCellStyle.ForeColor = Color.Green
-                                    grid_SaleInvoice.Rows(nRow).DefaultCellStyle.SelectionForeColor = Color.Green
-                                End If
-                            Next
+                            MarkSent(grid_SaleInvoice, lBatchEndRow - gBatch, I, True)
 
                             objJson_Response = JObject.Parse(mStrResponse)
                             Dim Id As JValue = objJson_Response.GetValue("transid")

@@ -106,10 +106,7 @@ Partial Public Class frmGSTR2
                                     ProgressBar1.Visible = False
                                     Exit Sub
                                 Else
-                                    For nRow As Integer = lBatchCntr - gBatch To i
-                                        GridInvoice.Rows(nRow).DefaultCellStyle.ForeColor = Color.Green
-                                        GridInvoice.Rows(nRow).DefaultCellStyle.SelectionForeColor = Color.Green
-                                    Next
+                                    MarkSent(GridInvoice, lBatchCntr - gBatch, i)
                                     lJsonObj = JObject.Parse(mStrResponse)
                                     lTransId = CType(lJsonObj.GetValue("transid"), JValue)
                                     ' Without a transid nothing is marked, and the invoices keep
@@ -267,10 +264,7 @@ Partial Public Class frmGSTR2
                             If CheckStatusErr() = True Then
                                 CreateTextFile("GSTR2SaleInv_Errlog_" & mStatusCode.ToString & "_" & Replace(Date.Now, ":", ".") & ".txt", mStrResponse & vbNewLine & lAllDataJson, "ErrLog")
                             Else
-                                For nRow As Integer = lBatchCntr - gBatch To i
-                                    GridInvoice.Rows(nRow).DefaultCellStyle.ForeColor = Color.Green
-                                    GridInvoice.Rows(nRow).DefaultCellStyle.SelectionForeColor = Color.Green
-                                Next
+                                MarkSent(GridInvoice, lBatchCntr - gBatch, i)
                                 lJsonObj = JObject.Parse(mStrResponse)
                                 mStrResponse = ""
                                 ' If "allData" is missing, no invoice status changes.

@@ -79,10 +79,7 @@ Partial Public Class frmGSTR2
             End If
         Catch ex As Exception
             CreateTextFile("GSTR1SaleFailedInv_Errlog_.txt", ex.Message, "ErrLog")
-            If xlApp IsNot Nothing Then
-                xlApp.DisplayAlerts = False
-                xlApp.Quit()
-            End If
+            QuitExcel(xlApp)
             MsgBox(ex.Message)
         End Try
 
@@ -185,10 +182,7 @@ Partial Public Class frmGSTR2
         Catch ex As Exception
             CreateTextFile("GSTR2B2BExcel.txt", ex.Message, "ErrLog")
             If rsExcel IsNot Nothing AndAlso Not rsExcel.IsClosed Then rsExcel.Close()
-            If xlApp IsNot Nothing Then
-                xlApp.DisplayAlerts = False
-                xlApp.Quit()
-            End If
+            QuitExcel(xlApp)
             MsgBox(ex.Message)
         End Try
     End Sub
@@ -249,10 +243,7 @@ Partial Public Class frmGSTR2
         Catch ex As Exception
             CreateTextFile("GSTR2CDNExcel.txt", ex.Message, "ErrLog")
             If rsExcel IsNot Nothing AndAlso Not rsExcel.IsClosed Then rsExcel.Close()
-            If xlApp IsNot Nothing Then
-                xlApp.DisplayAlerts = False
-                xlApp.Quit()
-            End If
+            QuitExcel(xlApp)
             MsgBox(ex.Message)
         End Try
     End Sub

@@ -107,10 +107,7 @@ Partial Public Class frmGSTR2
         Catch ex As Exception
             ' Errors, including Excel failing to start, are logged and shown to the user.
             CreateTextFile("GSTR2Excel.txt", ex.Message, "ErrLog")
-            If ObjExcel IsNot Nothing Then
-                ObjExcel.DisplayAlerts = False
-                ObjExcel.Quit()
-            End If
+            QuitExcel(ObjExcel)
             MsgBox(ex.Message)
 
         End Try

@@ -155,12 +155,7 @@ Partial Public Class frmGSTR2
             ' Errors are written to the log file and shown to the user.
             CreateTextFile("GSTR2F2.txt", ex.Message, "ErrLog")
             If tDR IsNot Nothing AndAlso Not tDR.IsClosed Then tDR.Close()
-            If objXLS IsNot Nothing Then
-                objXLS.DisplayAlerts = False
-                objXLS.Quit()
-                objbook = Nothing
-                objXLS = Nothing
-            End If
+            QuitExcel(objXLS)
             MsgBox(ex.Message)
         End Try
 

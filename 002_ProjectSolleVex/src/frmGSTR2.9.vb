@@ -154,11 +154,7 @@ Partial Public Class frmGSTR2
             ' Only the message is written, so the stack trace is lost; the user is shown the
             ' message.
             If drSG IsNot Nothing AndAlso Not drSG.IsClosed Then drSG.Close()
-            If xlApp IsNot Nothing Then
-                xlApp.DisplayAlerts = False
-                xlApp.Quit()
-                xlApp = Nothing
-            End If
+            QuitExcel(xlApp)
             CreateTextFile("GSTR2" & "F" & "3.txt", ex.Message, "ErrLog")
             MsgBox(ex.Message)
         End Try
