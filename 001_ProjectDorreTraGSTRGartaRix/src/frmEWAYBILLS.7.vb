@@ -68,7 +68,16 @@ Partial Public Class frmEWAYBILLS
                     cmbState.SelectedValue = mydata.Rows(0).Item("StateCode").ToString
                 End If
 
-                Dim result As Integer = getDistance("110086", "110063")
+                ' The distance runs from the company's PIN to the PIN of the first tagged invoice's party.
+                Dim lToPin As String = ""
+                For i As Integer = 0 To GridInv.RowCount - 1
+                    If GridInv.Item("Tag", i).Value = True Then
+                        Dim lPins As DataTable = RunSql("select PIN from acmextra where code = @p0", GridInv.Item("acno", i).Value)
+                        If lPins.Rows.Count > 0 Then lToPin = lPins.Rows(0)("PIN").ToString
+                        Exit For
+                    End If
+                Next
+                Dim result As Integer = getDistance(txtPin.Text.Trim, lToPin)
                 If result <> 0 Then
                     ' The Integer divides into a Double of kilometres, e.g. 12350 gives 12.35.
                     txtDistance.Text = Math.Round(result / 1000, 2)
@@ -245,12 +254,12 @@ Partial Public Class frmEWAYBILLS
         c = CType(sender, TextBox)
         Dim txtname As String = c.Name.ToString
 
-        ' Every branch tests txtTransCode, whichever listed box raised the key. The "00" test must
-        ' stay ahead of the <> "00" branch.
-        If e.KeyCode = Keys.Enter AndAlso txtTransCode.Text.Trim = "00" Then
+        ' Enter in txtTransCode acts on its code; Enter in any other listed box moves on. The "00"
+        ' test must stay ahead of the <> "00" branch.
+        If e.KeyCode = Keys.Enter AndAlso txtname = "txtTransCode" AndAlso txtTransCode.Text.Trim = "00" Then
             ClearForm("TM")
             SendKeys.Send("{TAB}")
-        ElseIf e.KeyCode = Keys.Enter AndAlso txtTransCode.Text.Trim = "" Then
+        ElseIf e.KeyCode = Keys.Enter AndAlso txtname = "txtTransCode" AndAlso txtTransCode.Text.Trim = "" Then
             ' The code is reset so that a value still 0 after the dialog is read as no selection.
             mTransCode = 0
             txtTransName.Text = ""
@@ -261,11 +270,11 @@ Partial Public Class frmEWAYBILLS
             Else
                 txtTransCode.Focus()
             End If
-        ElseIf e.KeyCode = Keys.Enter AndAlso txtTransCode.Text.Trim <> "00" Then
+        ElseIf e.KeyCode = Keys.Enter AndAlso txtname = "txtTransCode" AndAlso txtTransCode.Text.Trim <> "00" Then
             FillMasterDetails("TM", txtTransCode.Text.Trim)
         ElseIf e.KeyCode = Keys.Up Then
             SendKeys.Send("+{TAB}")
-        ElseIf e.KeyCode = Keys.Down Or (e.KeyCode = Keys.Enter And txtname = "txtTransCode") Then
+        ElseIf e.KeyCode = Keys.Down Or (e.KeyCode = Keys.Enter And txtname <> "txtTransCode") Then
             SendKeys.Send("{tab}")
         End If
     End Sub

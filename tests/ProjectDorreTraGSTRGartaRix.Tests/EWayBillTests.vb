@@ -79,7 +79,14 @@ Public Class EWayBillTests
                  End Sub)
             Assert.True(f.gbEwaySettings.Visible)
             Assert.Equal({"Dorre Demo Traders", "07AABCD1234E1ZA", "Delhi", "Outward", "Road"}, {f.txtPartyName.Text, f.txtGSTIN.Text, f.cmbState.Text, f.cmbSupplyType.Text, f.cmbTransMode.Text})
-            Assert.True(Val(f.txtDistance.Text) > 0)
+            ' From the company's PIN 110024 to C101's 110005.
+            Assert.Equal("7.6", f.txtDistance.Text)
+            ' Enter in a box other than the transporter code moves on; it does not look up the code.
+            OnUi(Sub()
+                     f.txtTransCode.Text = "ZZ"
+                     GetType(frmEWAYBILLS).GetMethod("txtTransCode_KeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {f.txtPartyName, New KeyEventArgs(Keys.Enter)})
+                 End Sub)
+            Assert.Empty(Messages)
         Finally
             OnUi(Sub() Forms.MainScreen.Close())
         End Try
