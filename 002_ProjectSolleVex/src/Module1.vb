@@ -353,7 +353,7 @@ err1:
                        "str(s1.acno),s1.TrfAc)= str(a.code) " & _
                        "and iif(s1.trfac ='' or isnull(s1.TrfAc) or LEFT(s1.trfac,1)='#'  or s1.localcent = 'C',s1.slcd,a.slcd)= a.slcd  ) " & _
                        "left join master m  on (G.HSNCode=m.altercode and G.CGSTPer = m.CGST and G.SGSTPer=m.SGST and G.IGSTPer = m.IGST and m.slcd = 'HC') )  where " & _
-                       "(GS.Vtype = 'PB' or GS.vtype = 'BR' or GS.vtype = 'VP' and GS.Lorc = 'C') " & _
+                       "(GS.Vtype = 'PB' or GS.vtype = 'BR' and GS.Lorc = 'C' or GS.vtype = 'VP') " & _
                        " and G.vdt between #" & dtfrom & "# and #" & dtto & "# and (s1.GSTvnoParty in ( " & gstvno & ") " & _
                        " or s1.PBillNo  in (" & gstvno & "))"
 
